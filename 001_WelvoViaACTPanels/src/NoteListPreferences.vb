@@ -1,0 +1,57 @@
+Public Class NoteListPreferences
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+    End Sub
+
+    Private _NoteInfo As NoteInfo
+
+    Private ReadOnly Property NoteInfo() As NoteInfo
+        Get
+            Return _NoteInfo
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Must run before the form loads, because the Load handler reads NoteInfo.
+    ''' </summary>
+    Public Overrides Sub SetComponent(ByVal Component As Act.Framework.IDataComponent)
+        _NoteInfo = DirectCast(Component, NoteInfo)
+    End Sub
+
+    Private Sub ActivitiesGraphPreferences_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim I As Int32
+        Dim Desc As Act.Framework.Notes.NoteFieldDescriptor
+        For Each Desc In Globals.ACTApp.Notes.GetFieldDescriptors
+            If Desc.ACTFieldType = Act.Framework.Database.FieldDataType.DateField OrElse Desc.ACTFieldType = Act.Framework.Database.FieldDataType.DateTime Then
+                If Desc.DisplayName <> "Date" Then
+                    I = cboDateField.Items.Add(New ACTField(Desc, Globals.ComponentTypes.Note))
+                    If Me.NoteInfo.DateFieldDescriptorName = Desc.DisplayName Then
+                        cboDateField.SelectedIndex = I
+                    End If
+                End If
+            End If
+        Next
+        ' Falls back to the second entry, so at least two date fields other than "Date" must be
+        ' listed.
+        If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = 1
+        dfFrom.Text = Me.NoteInfo.DateFrom
+        ' An empty saved range defaults to the last and next 30 days, and OK then saves these
+        ' defaults.
+        If dfFrom.Text = "" Then dfFrom.Text = "Last 30 Days"
+        dfTo.Text = Me.NoteInfo.DateTo
+        If dfTo.Text = "" Then dfTo.Text = "Next 30 Days"
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        Me.NoteInfo.SetDateField(DirectCast(cboDateField.SelectedItem, ACTField))
+        Me.NoteInfo.DateFrom = dfFrom.Text
+        Me.NoteInfo.DateTo = dfTo.Text
+    End Sub
+
+End Class

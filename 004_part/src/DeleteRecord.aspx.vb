@@ -1,0 +1,34 @@
+Imports ACT
+Imports Infragistics.WebUI.UltraWebGrid.Excel
+Imports Infragistics.WebUI.UltraWebGrid
+Imports Act.Web.Framework
+Imports Act.Framework.CustomEntities
+Imports System.Web.UI
+
+Partial Public Class Designer_DeleteRecord
+    Inherits System.Web.UI.Page
+
+    Protected Sub btnYes_Click(sender As Object, e As EventArgs) Handles btnYes.Click
+        ' The page that opens this dialog must first put both the table and the chosen record into
+        ' session.
+        Dim designs As DRARAVAN.CustomTable = CType(Session("DeleteTable"), DRARAVAN.CustomTable)
+        Dim objInfo As Act.Framework.CustomEntities.CustomSubEntity
+        objInfo = CType(Session("DeleteRecord"), Act.Framework.CustomEntities.CustomSubEntity)
+        Try
+            designs.DeleteRow(objInfo)
+        Catch Ex As Exception
+
+        End Try
+        ' The window closes whether or not DeleteRow succeeded.
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "Close", "<script language='javascript'> window.close();</script>", False)
+    End Sub
+
+    Protected Sub btnNo_Click(sender As Object, e As EventArgs) Handles btnNo.Click
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "Close", "<script language='javascript'> window.close();</script>", False)
+    End Sub
+
+    Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' No gets initial focus so pressing Enter cancels instead of deleting.
+        btnNo.Focus()
+    End Sub
+End Class

@@ -1,0 +1,5 @@
+Public Class Constants
+
+    Public Const COMPANYNAME As String = "WelvoVia Results"
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Docking puts footer lowest, hidden progress bar above, list filling rest.
+''' </summary>
+Public Class ImportLog
+
+End Class
