@@ -70,7 +70,7 @@ Public Class CellStrip
             xw.WriteAttributeString("SizePct", CellSize(i))
             If Me.Panel(i) IsNot Nothing Then
                 xw.WriteStartElement("Panel")
-                xw.WriteAttributeString("PanelType", PluginController.GetPanelName(Panel(i).GetType))
+                xw.WriteAttributeString("PanelType", Globals.PluginController.GetPanelName(Panel(i).GetType))
                 xw.WriteAttributeString("ID", Me.Panel(i).ID)
                 xw.WriteAttributeString("Title", Me.Panel(i).Title)
                 Me.Panel(i).Serialize(xw)
@@ -101,7 +101,7 @@ Public Class CellStrip
                         Case "Panel"
                             PanelType = reader.GetAttribute("PanelType")
                             ' A Panel element always belongs to the most recently read Cell.
-                            Me.Panel(i - 1) = PanelFactory.CreateNewPanel(PluginController.GetPanelType(PanelType))
+                            Me.Panel(i - 1) = PanelFactory.CreateNewPanel(Globals.PluginController.GetPanelType(PanelType))
                             ' In Visual Basic a missing attribute compares equal to "", so the
                             ' panel keeps its default ID and Title.
                             If reader.GetAttribute("ID") <> "" Then

@@ -471,12 +471,13 @@ Public Class DashboardGrid
     ''' <param name="StripIndex">The index of the strip containing the panel to be deleted</param>
     ''' <param name="CellIndex">The index in the strip of the cell to be deleted</param>
     ''' <remarks></remarks>
-    Public Sub RemovePanel(ByVal StripIndex As Integer, ByVal CellIndex As Integer)
+    Public Function RemovePanel(ByVal StripIndex As Integer, ByVal CellIndex As Integer) As BasePanel
         ' Indices at or past the end are ignored.
         If StripIndex < Me.NumStrips AndAlso CellIndex < Me.NumCells(StripIndex) Then
-            GetStrip(StripIndex).RemovePanel(CellIndex, False)
+            Return GetStrip(StripIndex).RemovePanel(CellIndex, False)
         End If
-    End Sub
+        Return Nothing
+    End Function
     ''' <summary>
     ''' Deletes a cell (and hence, a panel) from the strip and then resize the DashboardGrid
     ''' </summary>

@@ -46,8 +46,8 @@ Public Class Excel
     ''' Save failures are only logged, and the caller is not told.
     ''' </summary>
     Public Sub Save(ByVal Filename As String)
-        If Filename.Contains(".") Then
-            Filename = Filename.Substring(0, Filename.LastIndexOf("."))
+        If IO.Path.HasExtension(Filename) Then
+            Filename = IO.Path.ChangeExtension(Filename, Nothing)
 
         End If
         ' With alerts off, SaveAs overwrites an existing file without asking.

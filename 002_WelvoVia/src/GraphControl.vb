@@ -524,7 +524,7 @@ Public Class GraphControl
         Dim value As String = ""
         If Not Field Is Nothing Then
             Dim oValue As Object
-            oValue = Field.Item(Item)
+            oValue = Field(Item)
             If Not oValue Is Nothing Then
                 value = oValue.ToString
             End If

@@ -47,57 +47,57 @@ Public Class InfragisticsPrintManager
     Private Function GetPaperSize() As Printing.PaperSize
 
         Select Case _report.Preferences.Printing.PaperSize
-            Case Preferences.Printing.PaperSize.Letter
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Letter
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Letter
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Legal
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Legal
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Legal
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Tabloid
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Tabloid
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Tabloid
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Ledger
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Ledger
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Ledger
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Statement
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Statement
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Statement
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Executive
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Executive
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Executive
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Folio
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Folio
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Folio
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.Quarto
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Quarto
                 Dim kind As Printing.PaperKind = Printing.PaperKind.Quarto
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.A5
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.A5
                 Dim kind As Printing.PaperKind = Printing.PaperKind.A5
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.A4
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.A4
                 Dim kind As Printing.PaperKind = Printing.PaperKind.A4
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
                 Next
-            Case Preferences.Printing.PaperSize.A3
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.A3
                 Dim kind As Printing.PaperKind = Printing.PaperKind.A3
                 For Each p As Printing.PaperSize In _paperSizes
                     If kind = p.Kind Then Return p
@@ -190,9 +190,9 @@ Public Class InfragisticsPrintManager
 
         Select Case _report.Preferences.Printing.PaperSize
             ' Default leaves the printer's paper and orientation unchanged.
-            Case Preferences.Printing.PaperSize.Default
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Default
 
-            Case Preferences.Printing.PaperSize.UseReportSettings
+            Case Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.UseReportSettings
                 Dim page As IProjectionPage = _pages(_index)
                 ' Points to hundredths of an inch: 612 pt becomes 850.
                 w = page.Width * 100.0F / 72.0F
@@ -252,12 +252,12 @@ Public Class InfragisticsPrintManager
         End If
         Dim Report As New Infragistics.Documents.Report.Report()
         If PrintOptions.IsLandscape Then
-            Report.Preferences.Printing.PaperOrientation = Preferences.Printing.PaperOrientation.Horizontal
+            Report.Preferences.Printing.PaperOrientation = Global.Infragistics.Documents.Report.Preferences.Printing.PaperOrientation.Horizontal
         Else
-            Report.Preferences.Printing.PaperOrientation = Preferences.Printing.PaperOrientation.Vertical
+            Report.Preferences.Printing.PaperOrientation = Global.Infragistics.Documents.Report.Preferences.Printing.PaperOrientation.Vertical
         End If
         ' Fixed to Letter, which QueryPageSettings maps to the printer's Letter entry.
-        Report.Preferences.Printing.PaperSize = Preferences.Printing.PaperSize.Letter
+        Report.Preferences.Printing.PaperSize = Global.Infragistics.Documents.Report.Preferences.Printing.PaperSize.Letter
         For Each o As Object In CurrentPrintList
             'Create a new section.
             Dim section As Section.ISection = Report.AddSection()

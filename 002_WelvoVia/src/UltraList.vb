@@ -542,7 +542,7 @@ Public Class UltraList
                 ' The menu is rebuilt on every right click from the actions the component offers
                 ' for the current selection.
                 ContextMenu1.Items.Clear()
-                Dim l As List(Of RightClickAction) = ParentPanel.Component.Item(SelectedItems)
+                Dim l As List(Of RightClickAction) = ParentPanel.Component.RightClickActions(SelectedItems)
                 If Not ParentPanel.Component Is Nothing AndAlso Not l Is Nothing Then
                     For Each rca As RightClickAction In l
                         Dim item As ToolStripItem = ContextMenu1.Items.Add(rca.Name, Nothing, AddressOf ContextMenu_Click)

@@ -56,7 +56,7 @@ Public Class Driver
                 Application.Run()
             End If
         Catch ex As Exception
-            Logging.WriteToLog("Could not show dashform: " & ex.ToString, Logging.DiagnosticLevel.Error)
+            Logging.WriteToLog("Could not show dashform: " & ex.ToString, Logging.DiagnosticLevel.ErrorLog)
         End Try
 
     End Sub
