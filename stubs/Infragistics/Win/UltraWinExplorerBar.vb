@@ -126,7 +126,7 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class UltraExplorerBarGroupsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraExplorerBarGroup)
+        Inherits OwnedCollection(Of UltraExplorerBarGroup)
 
         Private ReadOnly _bar As UltraExplorerBar
 
@@ -142,31 +142,15 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             End Get
         End Property
 
-        Public Sub AddRange(ByVal groups As UltraExplorerBarGroup())
-            For Each g In groups
-                Add(g)
-            Next
+        Friend Overrides Sub Attach(ByVal group As UltraExplorerBarGroup, ByVal index As Integer)
+            group.Bar = _bar
+            _bar.Nodes.Insert(index, group.Node)
+            group.Expanded = group.Expanded
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As UltraExplorerBarGroup)
-            MyBase.InsertItem(index, item)
-            item.Bar = _bar
-            _bar.Nodes.Insert(index, item.Node)
-            item.Expanded = item.Expanded
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            Me(index).Bar = Nothing
+        Friend Overrides Sub Detach(ByVal group As UltraExplorerBarGroup, ByVal index As Integer)
+            group.Bar = Nothing
             _bar.Nodes.RemoveAt(index)
-            MyBase.RemoveItem(index)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each g In Me
-                g.Bar = Nothing
-            Next
-            _bar.Nodes.Clear()
-            MyBase.ClearItems()
         End Sub
     End Class
 
@@ -212,7 +196,7 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class UltraExplorerBarItemsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraExplorerBarItem)
+        Inherits OwnedCollection(Of UltraExplorerBarItem)
 
         Private ReadOnly _group As UltraExplorerBarGroup
 
@@ -220,31 +204,15 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             _group = group
         End Sub
 
-        Public Sub AddRange(ByVal items As UltraExplorerBarItem())
-            For Each i In items
-                Add(i)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As UltraExplorerBarItem)
-            MyBase.InsertItem(index, item)
+        Friend Overrides Sub Attach(ByVal item As UltraExplorerBarItem, ByVal index As Integer)
             item.Group = _group
             _group.Node.Nodes.Insert(index, item.Node)
             If item.Checked Then item.Checked = True
         End Sub
 
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            Me(index).Group = Nothing
+        Friend Overrides Sub Detach(ByVal item As UltraExplorerBarItem, ByVal index As Integer)
+            item.Group = Nothing
             _group.Node.Nodes.RemoveAt(index)
-            MyBase.RemoveItem(index)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each i In Me
-                i.Group = Nothing
-            Next
-            _group.Node.Nodes.Clear()
-            MyBase.ClearItems()
         End Sub
     End Class
 

@@ -87,7 +87,7 @@ Namespace Infragistics.Win.UltraWinTabControl
     End Class
 
     Public Class UltraTabsCollection
-        Inherits System.Collections.ObjectModel.Collection(Of UltraTab)
+        Inherits OwnedCollection(Of UltraTab)
 
         Private ReadOnly _control As UltraTabControl
 
@@ -95,15 +95,13 @@ Namespace Infragistics.Win.UltraWinTabControl
             _control = control
         End Sub
 
-        Public Sub AddRange(ByVal tabs As UltraTab())
-            For Each t In tabs
-                Add(t)
-            Next
+        Friend Overrides Sub Attach(ByVal tab As UltraTab, ByVal index As Integer)
+            tab.TabControl = _control
+            _control.ShowSelected()
         End Sub
 
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As UltraTab)
-            MyBase.InsertItem(index, item)
-            item.TabControl = _control
+        Friend Overrides Sub Detach(ByVal tab As UltraTab, ByVal index As Integer)
+            tab.TabControl = Nothing
             _control.ShowSelected()
         End Sub
     End Class
@@ -116,7 +114,6 @@ Namespace Infragistics.Win.UltraWinTabControl
         End Sub
 
         Public Property Text As String
-        Public Property Key As String
 
         Public Property TabControl As UltraTabControl
             Get

@@ -164,4 +164,35 @@ Namespace Infragistics.Win
         End Function
     End Class
 
+    ''' <summary>A collection that tells its owner (a bar, a group, a tab control) when members come and go.</summary>
+    Public MustInherit Class OwnedCollection(Of T)
+        Inherits System.Collections.ObjectModel.Collection(Of T)
+
+        Public Sub AddRange(ByVal members As T())
+            For Each m In members
+                Add(m)
+            Next
+        End Sub
+
+        Friend MustOverride Sub Attach(ByVal member As T, ByVal index As Integer)
+        Friend MustOverride Sub Detach(ByVal member As T, ByVal index As Integer)
+
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            Attach(item, index)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            Detach(Me(index), index)
+            MyBase.RemoveItem(index)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For i As Integer = Count - 1 To 0 Step -1
+                Detach(Me(i), i)
+            Next
+            MyBase.ClearItems()
+        End Sub
+    End Class
+
 End Namespace

@@ -113,23 +113,28 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
     End Class
 
-    Public Class ColumnsCollection
-        Implements IEnumerable(Of UltraGridColumn)
+    ''' <summary>The columns, sorted columns or totals of a band: read-only outside, kept by the band.</summary>
+    Public MustInherit Class BandList(Of T)
+        Inherits System.Collections.ObjectModel.ReadOnlyCollection(Of T)
 
-        Private ReadOnly _band As UltraGridBand
-        Private ReadOnly _columns As New List(Of UltraGridColumn)
+        Friend ReadOnly Band As UltraGridBand
+        Friend ReadOnly Members As List(Of T)
 
         Friend Sub New(ByVal band As UltraGridBand)
-            _band = band
+            MyBase.New(New List(Of T))
+            Me.Band = band
+            Members = DirectCast(Items, List(Of T))
+        End Sub
+    End Class
+
+    Public Class ColumnsCollection
+        Inherits BandList(Of UltraGridColumn)
+
+        Friend Sub New(ByVal band As UltraGridBand)
+            MyBase.New(band)
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridColumn
-            Get
-                Return _columns(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal key As String) As UltraGridColumn
+        Default Public Overloads ReadOnly Property Item(ByVal key As String) As UltraGridColumn
             Get
                 Dim column = Find(key)
                 If column Is Nothing Then Throw New ArgumentException("Key not found: " & key, "key")
@@ -137,23 +142,17 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _columns.Count
-            End Get
-        End Property
-
         ''' <summary>Columns laid out by the designer; they keep their settings across bindings.</summary>
         Public Sub AddRange(ByVal columns As Object())
             For Each c As UltraGridColumn In columns
                 c.FromDesigner = True
-                _columns.Add(c)
+                Members.Add(c)
             Next
             Reindex()
         End Sub
 
         Friend Function Find(ByVal key As String) As UltraGridColumn
-            Return _columns.Find(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
+            Return Members.Find(Function(c) String.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase))
         End Function
 
         ''' <summary>
@@ -161,17 +160,17 @@ Namespace Infragistics.Win.UltraWinGrid
         ''' column, and columns of an earlier binding go.
         ''' </summary>
         Friend Sub Bind(ByVal pds As PropertyDescriptorCollection)
-            _columns.RemoveAll(Function(c) Not c.FromDesigner)
-            For Each c In _columns
+            Members.RemoveAll(Function(c) Not c.FromDesigner)
+            For Each c In Members
                 c.PropertyDescriptor = Nothing
             Next
             If pds IsNot Nothing Then
                 For Each pd As PropertyDescriptor In pds
-                    Dim c = _columns.Find(Function(x) x.FromDesigner AndAlso x.PropertyDescriptor Is Nothing AndAlso String.Equals(x.Key, pd.Name, StringComparison.OrdinalIgnoreCase))
+                    Dim c = Members.Find(Function(x) x.FromDesigner AndAlso x.PropertyDescriptor Is Nothing AndAlso String.Equals(x.Key, pd.Name, StringComparison.OrdinalIgnoreCase))
                     If c Is Nothing Then
                         c = New UltraGridColumn(pd.Name)
-                        c.Header.VisiblePosition = _columns.Count
-                        _columns.Add(c)
+                        c.Header.VisiblePosition = Members.Count
+                        Members.Add(c)
                     End If
                     c.PropertyDescriptor = pd
                 Next
@@ -180,19 +179,11 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         Private Sub Reindex()
-            For i As Integer = 0 To _columns.Count - 1
-                _columns(i).Index = i
-                _columns(i).Band = _band
+            For i As Integer = 0 To Members.Count - 1
+                Members(i).Index = i
+                Members(i).Band = Band
             Next
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of UltraGridColumn) Implements IEnumerable(Of UltraGridColumn).GetEnumerator
-            Return _columns.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class ColumnHeader
@@ -390,111 +381,67 @@ Namespace Infragistics.Win.UltraWinGrid
 
     ''' <summary>The sort of a band; group-by columns always come first.</summary>
     Public Class SortedColumnsCollection
-        Implements IEnumerable(Of UltraGridColumn)
-
-        Private ReadOnly _band As UltraGridBand
-        Private _columns As New List(Of UltraGridColumn)
+        Inherits BandList(Of UltraGridColumn)
 
         Friend Sub New(ByVal band As UltraGridBand)
-            _band = band
+            MyBase.New(band)
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridColumn
-            Get
-                Return _columns(index)
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _columns.Count
-            End Get
-        End Property
-
         Public Function Add(ByVal key As String, ByVal descending As Boolean, Optional ByVal groupBy As Boolean = False) As UltraGridColumn
-            Return Add(_band.Columns(key), descending, groupBy)
+            Return Add(Band.Columns(key), descending, groupBy)
         End Function
 
         Public Function Add(ByVal column As UltraGridColumn, ByVal descending As Boolean, Optional ByVal groupBy As Boolean = False) As UltraGridColumn
             column.SetSort(If(descending, SortIndicator.Descending, SortIndicator.Ascending), groupBy)
-            If Not _columns.Contains(column) Then _columns.Add(column)
-            _columns = _columns.OrderBy(Function(c) If(c.IsGroupByColumn, 0, 1)).ToList()
-            _band.Changed(True)
+            If Not Members.Contains(column) Then Members.Add(column)
+            Dim ordered = Members.OrderBy(Function(c) If(c.IsGroupByColumn, 0, 1)).ToList()
+            Members.Clear()
+            Members.AddRange(ordered)
+            Band.Changed(True)
             Return column
         End Function
 
         Public Sub Clear()
-            For Each c In _columns
+            For Each c In Members
                 c.SetSort(SortIndicator.None, False)
             Next
-            _columns.Clear()
-            _band.Changed(True)
+            Members.Clear()
+            Band.Changed(True)
         End Sub
 
         Friend Sub Remove(ByVal column As UltraGridColumn)
             column.SetSort(SortIndicator.None, False)
-            _columns.Remove(column)
-            _band.Changed(True)
+            Members.Remove(column)
+            Band.Changed(True)
         End Sub
 
         Friend Sub Prune()
-            _columns.RemoveAll(Function(c) Not _band.Columns.Contains(c))
+            Members.RemoveAll(Function(c) Not Band.Columns.Contains(c))
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of UltraGridColumn) Implements IEnumerable(Of UltraGridColumn).GetEnumerator
-            Return _columns.ToList().GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class SummariesCollection
-        Implements IEnumerable(Of SummarySettings)
-
-        Private ReadOnly _band As UltraGridBand
-        Private ReadOnly _summaries As New List(Of SummarySettings)
+        Inherits BandList(Of SummarySettings)
 
         Friend Sub New(ByVal band As UltraGridBand)
-            _band = band
+            MyBase.New(band)
         End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As SummarySettings
-            Get
-                Return _summaries(index)
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _summaries.Count
-            End Get
-        End Property
 
         Public Function Add(ByVal key As String, ByVal summaryType As SummaryType, ByVal sourceColumn As UltraGridColumn) As SummarySettings
             Dim s As New SummarySettings(key, summaryType, sourceColumn)
-            _summaries.Add(s)
-            _band.Changed(False)
+            Members.Add(s)
+            Band.Changed(False)
             Return s
         End Function
 
         Friend Sub Remove(ByVal summary As SummarySettings)
-            _summaries.Remove(summary)
-            _band.Changed(False)
+            Members.Remove(summary)
+            Band.Changed(False)
         End Sub
 
         Friend Sub Prune()
-            _summaries.RemoveAll(Function(s) Not _band.Columns.Contains(s.SourceColumn))
+            Members.RemoveAll(Function(s) Not Band.Columns.Contains(s.SourceColumn))
         End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of SummarySettings) Implements IEnumerable(Of SummarySettings).GetEnumerator
-            Return _summaries.ToList().GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A total of one column, computed from the filtered-in rows.</summary>
@@ -544,29 +491,31 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
     End Class
 
-    ''' <summary>One filter per column of the band, made when first asked for.</summary>
-    Public Class ColumnFiltersCollection
-        Implements IEnumerable(Of ColumnFilter)
+    ''' <summary>One part per column of a band (a row's cells, a band's filters), made when first asked for.</summary>
+    Public MustInherit Class PerColumnCollection(Of T)
+        Implements IEnumerable(Of T)
 
         Private ReadOnly _band As UltraGridBand
-        Private ReadOnly _filters As New Dictionary(Of UltraGridColumn, ColumnFilter)
+        Private ReadOnly _make As Func(Of UltraGridColumn, T)
+        Friend ReadOnly Parts As New Dictionary(Of UltraGridColumn, T)
 
-        Friend Sub New(ByVal band As UltraGridBand)
+        Friend Sub New(ByVal band As UltraGridBand, ByVal make As Func(Of UltraGridColumn, T))
             _band = band
+            _make = make
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal column As UltraGridColumn) As ColumnFilter
+        Default Public ReadOnly Property Item(ByVal column As UltraGridColumn) As T
             Get
-                Dim f As ColumnFilter = Nothing
-                If Not _filters.TryGetValue(column, f) Then
-                    f = New ColumnFilter(column)
-                    _filters.Add(column, f)
+                Dim part As T = Nothing
+                If Not Parts.TryGetValue(column, part) Then
+                    part = _make(column)
+                    Parts.Add(column, part)
                 End If
-                Return f
+                Return part
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal key As String) As ColumnFilter
+        Default Public ReadOnly Property Item(ByVal key As String) As T
             Get
                 Return Item(_band.Columns(key))
             End Get
@@ -578,23 +527,34 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        Friend Function Passes(ByVal row As UltraGridRow) As Boolean
-            Return _filters.Values.All(Function(f) f.Passes(row))
-        End Function
-
-        Friend Sub Prune()
-            For Each c In _filters.Keys.Where(Function(k) Not _band.Columns.Contains(k)).ToList()
-                _filters.Remove(c)
-            Next
-        End Sub
-
-        Public Function GetEnumerator() As IEnumerator(Of ColumnFilter) Implements IEnumerable(Of ColumnFilter).GetEnumerator
+        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
             Return _band.Columns.Select(Function(c) Item(c)).ToList().GetEnumerator()
         End Function
 
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
         End Function
+    End Class
+
+    Public Class ColumnFiltersCollection
+        Inherits PerColumnCollection(Of ColumnFilter)
+
+        Private ReadOnly _band As UltraGridBand
+
+        Friend Sub New(ByVal band As UltraGridBand)
+            MyBase.New(band, Function(c) New ColumnFilter(c))
+            _band = band
+        End Sub
+
+        Friend Function Passes(ByVal row As UltraGridRow) As Boolean
+            Return Parts.Values.All(Function(f) f.Passes(row))
+        End Function
+
+        Friend Sub Prune()
+            For Each c In Parts.Keys.Where(Function(k) Not _band.Columns.Contains(k)).ToList()
+                Parts.Remove(c)
+            Next
+        End Sub
     End Class
 
     Public Class ColumnFilter
@@ -618,10 +578,6 @@ Namespace Infragistics.Win.UltraWinGrid
                 Changed()
             End Set
         End Property
-
-        Public Sub ClearFilterConditions()
-            FilterConditions.Clear()
-        End Sub
 
         Friend Sub Changed()
             If Column.Band IsNot Nothing Then Column.Band.Changed(True)

@@ -9,33 +9,20 @@ Namespace Infragistics.Win.UltraWinGrid
     ''' rows stay in the collection but are hidden.
     ''' </summary>
     Public Class RowsCollection
-        Implements IEnumerable(Of UltraGridRow)
+        Inherits System.Collections.ObjectModel.ReadOnlyCollection(Of UltraGridRow)
 
-        Private ReadOnly _rows As List(Of UltraGridRow)
         Private _filteredIn As UltraGridRow()
 
         Friend Sub New(ByVal rows As IEnumerable(Of UltraGridRow))
-            _rows = rows.ToList()
-            For i As Integer = 0 To _rows.Count - 1
-                _rows(i).Index = i
+            MyBase.New(rows.ToList())
+            For i As Integer = 0 To Count - 1
+                Me(i).Index = i
             Next
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridRow
-            Get
-                Return _rows(index)
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _rows.Count
-            End Get
-        End Property
-
         Public ReadOnly Property VisibleRowCount As Integer
             Get
-                Return _rows.Where(Function(r) Not r.Hidden).Count()
+                Return Me.Where(Function(r) Not r.Hidden).Count()
             End Get
         End Property
 
@@ -52,7 +39,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Function GetFilteredInNonGroupByRows() As UltraGridRow()
             If _filteredIn IsNot Nothing Then Return _filteredIn
             Dim result As New List(Of UltraGridRow)
-            For Each r In _rows
+            For Each r In Me
                 If r.IsGroupByRow Then
                     result.AddRange(DirectCast(r, UltraGridGroupByRow).Rows.GetFilteredInNonGroupByRows())
                 ElseIf Not r.IsFilteredOut Then
@@ -61,14 +48,6 @@ Namespace Infragistics.Win.UltraWinGrid
             Next
             _filteredIn = result.ToArray()
             Return _filteredIn
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator(Of UltraGridRow) Implements IEnumerable(Of UltraGridRow).GetEnumerator
-            Return _rows.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
         End Function
     End Class
 
@@ -194,54 +173,23 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class CellsCollection
-        Implements IEnumerable(Of UltraGridCell)
+        Inherits PerColumnCollection(Of UltraGridCell)
 
         Private ReadOnly _row As UltraGridRow
-        Private ReadOnly _cells As New Dictionary(Of UltraGridColumn, UltraGridCell)
 
         Friend Sub New(ByVal row As UltraGridRow)
+            MyBase.New(row.Band, Function(c) New UltraGridCell(row, c))
             _row = row
         End Sub
 
-        Default Public ReadOnly Property Item(ByVal column As UltraGridColumn) As UltraGridCell
-            Get
-                Dim cell As UltraGridCell = Nothing
-                If Not _cells.TryGetValue(column, cell) Then
-                    cell = New UltraGridCell(_row, column)
-                    _cells.Add(column, cell)
-                End If
-                Return cell
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As UltraGridCell
+        Default Public Overloads ReadOnly Property Item(ByVal index As Integer) As UltraGridCell
             Get
                 Return Item(_row.Band.Columns(index))
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal key As String) As UltraGridCell
-            Get
-                Return Item(_row.Band.Columns(key))
-            End Get
-        End Property
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _row.Band.Columns.Count
-            End Get
-        End Property
-
         Public Function HasCell(ByVal key As String) As Boolean
             Return _row.Band.Columns.Find(key) IsNot Nothing
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator(Of UltraGridCell) Implements IEnumerable(Of UltraGridCell).GetEnumerator
-            Return _row.Band.Columns.Select(Function(c) Item(c)).ToList().GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
         End Function
     End Class
 

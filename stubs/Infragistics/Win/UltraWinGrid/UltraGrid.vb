@@ -17,6 +17,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private _viewDirty As Boolean
         Private _editCell As UltraGridCell
         Private _editText As String
+        Private _columnOffset As Integer
 
         Public Event AfterSortChange(ByVal sender As Object, ByVal e As BandEventArgs)
         Public Event AfterColPosChanged(ByVal sender As Object, ByVal e As AfterColPosChangedEventArgs)
@@ -97,6 +98,7 @@ Namespace Infragistics.Win.UltraWinGrid
         End Function
 
         Private Function ColumnAt(ByVal line As GridLine, ByVal index As Integer) As UltraGridColumn
+            index -= _columnOffset
             Return If(line IsNot Nothing AndAlso index >= 0 AndAlso index < line.Columns.Count, line.Columns(index), Nothing)
         End Function
 
@@ -129,7 +131,7 @@ Namespace Infragistics.Win.UltraWinGrid
         ''' <summary>Rebuilds the shown lines, keeping the selection, the current row and the scroll.</summary>
         Private Sub RefreshView()
             _refreshPosted = False
-            If _view.IsCurrentCellInEditMode OrElse _editCell IsNot Nothing Then Return
+            If IsDisposed OrElse _view.IsCurrentCellInEditMode OrElse _editCell IsNot Nothing Then Return
             _viewDirty = False
             _refreshing = True
             Try
@@ -146,6 +148,8 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim extra = _lines.Where(Function(l) l.Kind = LineKind.BandHeader).Select(Function(l) l.Texts.Count).DefaultIfEmpty(0).Max()
                 _view.Rows.Clear()
                 _view.Columns.Clear()
+                _columnOffset = If(_lines.Any(Function(l) l.Kind = LineKind.GroupBy), 1, 0)
+                If _columnOffset = 1 Then AddColumn(Nothing)
                 For i As Integer = 0 To Math.Max(shown.Count, extra) - 1
                     AddColumn(If(i < shown.Count, shown(i), Nothing))
                 Next
@@ -157,7 +161,7 @@ Namespace Infragistics.Win.UltraWinGrid
                         _view.Rows(i).ReadOnly = True
                     ElseIf Not _view.ReadOnly Then
                         For j As Integer = 0 To _lines(i).Columns.Count - 1
-                            If Not CanEdit(_lines(i).Columns(j)) Then _view.Rows(i).Cells(j).ReadOnly = True
+                            If Not CanEdit(_lines(i).Columns(j)) Then _view.Rows(i).Cells(j + _columnOffset).ReadOnly = True
                         Next
                     End If
                 Next
@@ -169,7 +173,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 For i As Integer = 0 To _lines.Count - 1
                     If _lines(i).Kind = LineKind.Data AndAlso wasSelected.Contains(_lines(i).Row) Then _view.Rows(i).Selected = True
                 Next
-                If firstShown >= 0 AndAlso firstShown < _view.Rows.Count Then _view.FirstDisplayedScrollingRowIndex = firstShown
+                If firstShown >= 0 AndAlso firstShown < _view.Rows.Count AndAlso _view.DisplayedRowCount(False) > 0 Then _view.FirstDisplayedScrollingRowIndex = firstShown
             Finally
                 _refreshing = False
             End Try
@@ -205,7 +209,10 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Sub AddColumn(ByVal column As UltraGridColumn)
             Dim dc As New DataGridViewTextBoxColumn With {.SortMode = DataGridViewColumnSortMode.Programmatic, .Tag = column}
             _view.Columns.Add(dc)
-            If column Is Nothing Then Return
+            If column Is Nothing Then
+                If _view.Columns.Count = 1 AndAlso _columnOffset = 1 Then dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+                Return
+            End If
             dc.HeaderText = column.Header.Caption
             dc.ToolTipText = column.Header.ToolTipText
             dc.Width = Math.Max(5, column.Width)
@@ -221,14 +228,16 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim r As New DataGridViewRow
             Dim ov = DisplayLayout.Override
             For i As Integer = 0 To _view.Columns.Count - 1
-                Dim text = If(i < line.Texts.Count, line.Texts(i), "")
-                If i = 0 AndAlso line.Depth > 0 Then text = New String(" "c, 4 * line.Depth) & text
+                Dim t = If(line.Kind = LineKind.GroupBy, i, i - _columnOffset)
+                Dim text = If(t >= 0 AndAlso t < line.Texts.Count, line.Texts(t), "")
+                If t = 0 AndAlso line.Depth > 0 AndAlso line.Kind <> LineKind.Data Then text = New String(" "c, 4 * line.Depth) & text
                 Dim column = If(line.Kind = LineKind.Data, ColumnAt(line, i), Nothing)
                 If column IsNot Nothing AndAlso column.Style = ColumnStyle.Button Then
                     r.Cells.Add(New DataGridViewButtonCell With {.Value = text})
                 ElseIf column IsNot Nothing AndAlso column.IsCheckBox Then
-                    Dim value = line.Row.Cells(column).Value
-                    r.Cells.Add(New DataGridViewCheckBoxCell With {.Value = TypeOf value Is Boolean AndAlso CBool(value)})
+                    Dim ticked As Boolean
+                    Boolean.TryParse(Convert.ToString(line.Row.Cells(column).Value), ticked)
+                    r.Cells.Add(New DataGridViewCheckBoxCell With {.Value = ticked})
                 Else
                     r.Cells.Add(New DataGridViewTextBoxCell With {.Value = text})
                 End If
@@ -351,7 +360,7 @@ Namespace Infragistics.Win.UltraWinGrid
             RefreshView()
             Dim index = _lines.FindIndex(Function(l) l.Kind = LineKind.Data AndAlso l.Row.ListObject Is item)
             If index < 0 Then Return
-            _view.CurrentCell = _view(Math.Max(0, _lines(index).Columns.IndexOf(column)), index)
+            _view.CurrentCell = _view(Math.Max(0, _lines(index).Columns.IndexOf(column)) + _columnOffset, index)
             _view.BeginEdit(True)
         End Sub
 
@@ -425,7 +434,7 @@ Namespace Infragistics.Win.UltraWinGrid
             If e.Button <> MouseButtons.Left OrElse (action <> HeaderClickAction.SortSingle AndAlso action <> HeaderClickAction.SortMulti) Then Return
             Dim band = column.Band
             If action = HeaderClickAction.SortSingle OrElse (ModifierKeys And Keys.Control) = 0 Then
-                For Each c In band.SortedColumns
+                For Each c In band.SortedColumns.ToList()
                     If Not c.IsGroupByColumn AndAlso c IsNot column Then band.SortedColumns.Remove(c)
                 Next
             End If
