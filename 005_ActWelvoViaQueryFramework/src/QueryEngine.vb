@@ -262,14 +262,14 @@ Public Class QueryEngine
         If QueryItems.IsQueryValid Then
             Dim xs As XmlSerializer = New XmlSerializer(GetType(BaseQuery))
             Dim text As New StringBuilder
-            Dim textWriter As New StringWriter(text)
+            Dim textWriter As New StringWriter(text) With {.NewLine = vbCrLf}
             xs.Serialize(textWriter, QueryItems.BaseQuery)
             text.Replace("<?xml version=""1.0"" encoding=""utf-16""?>", "")
             text.Remove(0, 2)
 
             xs = New XmlSerializer(GetType(QueryItemsList), New Type() {GetType(QueryItem), GetType(Table), GetType(Field), GetType(BaseQuery)})
             Dim text2 As New StringBuilder
-            Dim textWriter2 As New StringWriter(text2)
+            Dim textWriter2 As New StringWriter(text2) With {.NewLine = vbCrLf}
             xs.Serialize(textWriter2, QueryItems)
             text2.Remove(0, text2.ToString.IndexOf(">") + 3)   'Get rid of XML header
 

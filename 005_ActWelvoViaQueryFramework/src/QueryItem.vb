@@ -163,7 +163,7 @@ Public Class QueryItem
                     sb.Append(" NOT ")
                 End If
                 sb.Append("(")
-                sb.Append(Me.Operator.Item(Me.Table.TableAlias, Me.Field.FunctionColumn, s))
+                sb.Append(Me.Operator.Clause(Me.Table.TableAlias, Me.Field.FunctionColumn, s))
                 sb.Append(")")
                 sb.Append(RParenthesis)
                 Return sb.ToString()

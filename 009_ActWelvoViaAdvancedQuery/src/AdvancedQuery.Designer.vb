@@ -280,7 +280,6 @@ Partial Class AdvancedQuery
         'QueryLineBindingSource
         '
         Me.QueryLineBindingSource.DataSource = GetType(Act.WelvoVia.QueryFramework.QueryItemsList)
-        Me.QueryLineBindingSource.Sort = "Index"
         '
         'Panel1
         '

@@ -96,6 +96,9 @@ Public Class AdvancedQuery
         cboNextOperation.Items.Add("OR")
 
         QueryLineBindingSource.DataSource = QueryItems
+        ' Sorted by Index once the list itself is bound: Mono's BindingSource refuses a sort on the
+        ' designer's type placeholder.
+        QueryLineBindingSource.Sort = "Index"
         UpdatePlainText()
 
         ' Holding Ctrl while the dialog opens shows the SQL and base-query edit buttons instead of
@@ -669,6 +672,8 @@ Public Class AdvancedQuery
             System.Threading.Thread.Sleep(100)
             Application.DoEvents()
         Loop While ShowUpdatingForm
+        ' Windows destroys the window when its thread ends; Mono leaves it on screen unless closed.
+        frmProgress.Close()
     End Sub
 
 #End Region

@@ -1,0 +1,78 @@
+Imports System.Reflection
+Imports Act.WelvoVia.AdvancedQuery
+Imports Act.WelvoVia.QueryFramework
+Imports Infragistics.Win.UltraWinEditors
+Imports Infragistics.Win.UltraWinGrid
+
+''' <summary>Q1 through the AdvancedQuery dialog (shown modeless, so nothing waits for a user).</summary>
+Public Class AdvancedQueryDialogTests
+    Implements IClassFixture(Of DemoQueryEngine)
+
+    Private ReadOnly Demo As DemoQueryEngine
+
+    Public Sub New(ByVal Demo As DemoQueryEngine)
+        Me.Demo = Demo
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(ByVal dialog As Form, ByVal name As String) As T
+        Return CType(dialog.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Function ShowWithLine(ByVal Line As QueryItem) As AdvancedQuery
+        Dim contacts As New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT CONTACT.* FROM CONTACT", .FinalSQL = "SELECT CONTACT.* FROM CONTACT"}
+        Demo.Engine.BaseQueries.Add(contacts)
+        Dim dialog As New AdvancedQuery(Demo.Engine)
+        dialog.Show()
+        Find(Of ComboBox)(dialog, "cboQueries").SelectedItem = contacts
+        dialog.QueryItems.Add(Line)
+        Return dialog
+    End Function
+
+    <Fact>
+    Public Sub PreviewShowsTheRecordsOfTheChosenBaseQueryAndLines()
+        Using dialog As AdvancedQuery = ShowWithLine(Demo.Line("CONTACT", "ID/Status", "Equals", "Prospect"))
+            Dim results As UltraGrid = Find(Of UltraGrid)(dialog, "grdResults")
+
+            Find(Of Button)(dialog, "btnPreview2").PerformClick()
+
+            Assert.True(DialogDriver.WaitFor(Function() results.DataSource IsNot Nothing))
+            Dim names As New List(Of String)
+            For Each row As DataRow In CType(results.DataSource, DataTable).Rows
+                names.Add(CStr(row("CONTACT__FULLNAME")))
+            Next
+            names.Sort()
+            Assert.Equal("David Miller, Lucas Brown, Noah Kim", String.Join(", ", names))
+            Assert.True(results.DisplayLayout.Bands(0).Columns(0).Hidden)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnbalancedParenthesesAreRefusedWithTheValidationMessage()
+        Dim line As QueryItem = Demo.Line("CONTACT", "City", "Equals", "Boston")
+        line.LParenthesis = "(("
+        line.RParenthesis = ")"
+        Using dialog As AdvancedQuery = ShowWithLine(line), driver As New DialogDriver()
+            Find(Of Button)(dialog, "btnPreview2").PerformClick()
+
+            Assert.Equal(New String() {"Your query is not valid.", "The query could not be run because it was invalid."}, driver.Messages)
+            Assert.Null(Find(Of UltraGrid)(dialog, "grdResults").DataSource)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("CONTACT", "ID/Status", "Customer, Prospect, Vendor, Partner")>
+    <InlineData("ACTIVITY", "Activity Type", "Call, Meeting, To-do, Personal Activity")>
+    <InlineData("HISTORY", "History Type", "Call Completed, Meeting Held, To-do Done, E-mail Sent")>
+    Public Sub ValueListOffersTheFieldsChoices(ByVal View As String, ByVal FieldName As String, ByVal Expected As String)
+        Using dialog As New AdvancedQuery(Demo.Engine)
+            Dim populate As MethodInfo = GetType(AdvancedQuery).GetMethod("PopulateValueDropdown", BindingFlags.Instance Or BindingFlags.NonPublic)
+            populate.Invoke(dialog, New Object() {Demo.Engine.TableController.GetTable(View).GetField(FieldName)})
+
+            Dim values As New List(Of String)
+            For Each item As Infragistics.Win.ValueListItem In Find(Of UltraComboEditor)(dialog, "cboValues").Items
+                values.Add(CStr(item.DataValue))
+            Next
+            Assert.Equal(Expected, String.Join(", ", values))
+        End Using
+    End Sub
+End Class
