@@ -10,13 +10,17 @@ Public Class ActivationTests
 
     <Fact>
     Public Sub OnlineActivationShowsTheServiceRefusal()
-        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "LicenceServer.exe") & """ 8731") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim FreePort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        FreePort.Start()
+        Dim Port As Integer = CType(FreePort.LocalEndpoint, Net.IPEndPoint).Port
+        FreePort.Stop()
+        Dim Server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "LicenceServer.exe") & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Try
             Server.StandardOutput.ReadLine()
             ' The program's .config points the service at this machine; the test host's config is
             ' not read for settings, so the test points the setting there itself.
             Dim Settings As Configuration.ApplicationSettingsBase = GetType(Globals).Assembly.GetType("WelvoVia.My.MySettings").GetProperty("Default").GetValue(Nothing)
-            Settings("Dashboard_com_dalvivel_dashboard_Activation") = "http://127.0.0.1:8731/activation/activation.asmx"
+            Settings("Dashboard_com_dalvivel_dashboard_Activation") = "http://127.0.0.1:" & Port & "/activation/activation.asmx"
             Dim Wizard As New Activate
             Using d As New DialogDriver()
                 Wizard.Show()
