@@ -5,6 +5,12 @@ Imports WelvoVia
 ''' D1 and D6: the dashboard program's start through Driver.Main, as a user or a schedule runs it.
 ''' </summary>
 Public Class DriverTests
+    Implements IDisposable
+
+    ''' <summary>Later tests' dashboards must not take these switches for an unattended run.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Globals.Args.Clear()
+    End Sub
 
     <Fact>
     Public Sub StartShowsTheActivationWizardThenTheDashboardWindow()
