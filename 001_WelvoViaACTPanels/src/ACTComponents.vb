@@ -81,7 +81,7 @@ Public Class ProductInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Shared.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
@@ -146,14 +146,14 @@ Public Class ProductInfo
 
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, _
                 ACTComponentController.FieldNameType.Name, "Manager")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -403,7 +403,7 @@ Public Class SyncInfo : Inherits BaseACTComponent
         Return False
     End Function
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Shared.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return Nothing
         End Get
@@ -456,14 +456,14 @@ Public Class SyncInfo : Inherits BaseACTComponent
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField( _
                Globals.ComponentTypes.Sync, ACTComponentController.FieldNameType.Name, "RemoteName")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get
@@ -593,7 +593,7 @@ Public Class UserInfo : Inherits BaseACTComponent
         Return False
     End Function
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Shared.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.User, ACTComponentController.FieldNameType.Name, "DisplayName")
         End Get
@@ -622,13 +622,13 @@ Public Class UserInfo : Inherits BaseACTComponent
 
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.User, ACTComponentController.FieldNameType.Name, "Role")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Shared.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get

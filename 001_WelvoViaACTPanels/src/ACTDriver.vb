@@ -7,7 +7,6 @@ Imports Act.Framework.Extensibility
 Imports Act.UI
 Imports Act.UI.Core
 Imports DevComponents.DotNetBar
-Imports Dashboard
 Imports WelvoVia
 Imports Infragistics.Win.UltraWinGrid
 Imports System.Drawing
@@ -41,7 +40,7 @@ Public Class ACTDriver : Implements IPluginDriver
 
   Private LoadPlugin As Boolean = False
 
-  Public Function Init() As Boolean Implements Act.Framework.Extensibility.IPluginDriver.Init
+  Public Function Init() As Boolean Implements IPluginDriver.Init
     If Globals.IsVersionAllowed Then LoadPlugin = True
 
     ' When the version check fails, Init returns False and no handlers are attached, so nothing
@@ -60,12 +59,39 @@ Public Class ACTDriver : Implements IPluginDriver
       End If
     Next
 
+    ' Started alone with a database named on the command line (/f /u /p): log on to ACT! here.
+    If Globals.ACTApp Is Nothing AndAlso Globals.Args.ContainsKey("DatabasePath") Then LogOnToACT()
+
     If Globals.ACTUI IsNot Nothing Then
       AddHandler Globals.ACTUI.AfterLogon, AddressOf ACTApp_AfterLogon
       AddHandler Globals.ACTUI.BeforeLogoff, AddressOf ACTApp_BeforeLogoff
     End If
     Return True
   End Function
+
+  ''' <summary>
+  ''' Logs on to the database with the user and password of the command line, showing the progress
+  ''' window; ACT!'s refusal is shown to the user. A run with no window only logs it.
+  ''' </summary>
+  Private Sub LogOnToACT()
+    Dim Unattended As Boolean = Globals.Args.ContainsKey("OutputFile") OrElse Environment.UserName = "SYSTEM"
+    Dim Progress As New LogIntoACTProgress
+    If Not Unattended Then
+      Progress.Show()
+      Application.DoEvents()
+    End If
+    Try
+      Dim ACTApp As New ActFramework
+      ACTApp.LogOn(Globals.Args("DatabasePath"), Globals.Args("Username"), Globals.Args("Password"))
+      Globals.SetACTApp(ACTApp)
+    Catch ex As Exception
+      Logging.WriteToLog("Could not log on to ACT!: " & ex.ToString, Logging.DiagnosticLevel.Error)
+      Progress.Close()
+      If Not Unattended Then MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ACT!")
+    Finally
+      Progress.Close()
+    End Try
+  End Sub
 
   Private Sub ACTApp_AfterLogon(ByVal sender As Object, ByVal e As System.EventArgs)
     If LoadPlugin = False Then

@@ -140,7 +140,7 @@ Public MustInherit Class ACTEntityComponent
                 Me.GroupID = reader("GroupID")
                 ' Mirrors the condition in Serialize, which writes the descriptor only when
                 ' DateField is set.
-                If Me.DateField IsNot Nothing Then _DateField = ACTField.Deserialize(reader, -1, Me)
+                If Me.DateField IsNot Nothing Then _DateField = ACTField.Deserialize(reader, Nothing, Me)
                 Logging.WriteBeginDeserializationLoopToLog()
                 ' Reads up to the closing General tag. Elements other than Users, including the
                 ' date field's own children, are passed over.

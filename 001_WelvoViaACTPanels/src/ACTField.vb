@@ -180,12 +180,12 @@ Public Class ACTField
         End Get
     End Property
 
-    Public ReadOnly Property PrecisionLeft() As Integer
+    Public ReadOnly Property PrecisionLeft() As Integer Implements IField.PrecisionLeft
         Get
             If Me.FieldDescriptor IsNot Nothing Then
-                Dim attr As Attribute = Me.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute))
+                Dim attr As Attribute = Me.FieldDescriptor.Attributes(GetType(Act.Framework.Database.DecimalPrecisionAttribute))
                 If attr IsNot Nothing Then
-                    Return CType(attr, Act.Framework.MutableEntities.DecimalPrecisionAttribute).Left
+                    Return CType(attr, Act.Framework.Database.DecimalPrecisionAttribute).Left
                 End If
             End If
             ' Defaults to 0 digits before the decimal point when the field has no precision
@@ -194,12 +194,12 @@ Public Class ACTField
         End Get
     End Property
 
-    Public ReadOnly Property PrecisionRight() As Integer
+    Public ReadOnly Property PrecisionRight() As Integer Implements IField.PrecisionRight
         Get
             If Me.FieldDescriptor IsNot Nothing Then
-                Dim attr As Attribute = Me.FieldDescriptor.Attributes(GetType(Act.Framework.MutableEntities.DecimalPrecisionAttribute))
+                Dim attr As Attribute = Me.FieldDescriptor.Attributes(GetType(Act.Framework.Database.DecimalPrecisionAttribute))
                 If attr IsNot Nothing Then
-                    Return CType(attr, Act.Framework.MutableEntities.DecimalPrecisionAttribute).Right
+                    Return CType(attr, Act.Framework.Database.DecimalPrecisionAttribute).Right
                 End If
             End If
             ' Defaults to 2 decimal places when the field has no precision attribute.
@@ -236,10 +236,12 @@ Public Class ACTField
         If Not String.IsNullOrEmpty(DisplayCategory) Then
             xw.WriteAttributeString("DisplayCategory", Me.DisplayCategory)
         End If
+#If DESIGNER Then
         If Me.Tag IsNot Nothing Then
             ' Tag must be Nothing or a DRARAVAN.Relationship here, or the cast throws.
             xw.WriteAttributeString("RelationshipName", CType(Me.Tag, DRARAVAN.Relationship).RelationshipName)
         End If
+#End If
         xw.WriteEndElement()
     End Sub
 
@@ -286,7 +288,7 @@ Public Class ACTField
                     Component = New WelvoVia.ACTPanels.CompanyInfo
                 Case ComponentTypes.CompanyQuery
                     Component = New WelvoVia.ACTPanels.CompanyQueryInfo
-                Case ComponentTypes.ContactQuery
+                Case ComponentTypes.Contact, ComponentTypes.ContactQuery
                     Component = New WelvoVia.ACTPanels.ContactQueryInfo
                 Case ComponentTypes.GroupQuery
                     Component = New WelvoVia.ACTPanels.GroupQueryInfo
@@ -313,6 +315,7 @@ Public Class ACTField
                     End If
 
             End Select
+#If DESIGNER Then
             Dim RelationshipName As String = reader("RelationshipName")
             Dim Rel As DRARAVAN.Relationship = Nothing
             If RelationshipName IsNot Nothing AndAlso RelationshipName.Length > 0 Then
@@ -326,6 +329,9 @@ Public Class ACTField
                     End If
                 Next
             End If
+#Else
+            Dim Rel As Object = Nothing
+#End If
             If Component IsNot Nothing Then
                 Try
                     For Each F As ACTField In Component.Fields
@@ -442,7 +448,7 @@ Public Class ACTField
 
     Private _CompareMethod As IField.dCompare
 
-    Public Sub SetCompareDelegate(ByVal CompareMethod As IField.dCompare)
+    Public Sub SetCompareDelegate(ByVal CompareMethod As IField.dCompare) Implements IField.SetCompareDelegate
         _CompareMethod = CompareMethod
     End Sub
 

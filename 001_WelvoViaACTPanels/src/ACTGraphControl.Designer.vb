@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ACTGraphControl
-    Inherits WelvoVia.Framework.PanelFramework.GraphControl
+    Inherits WelvoVia.GraphControl
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

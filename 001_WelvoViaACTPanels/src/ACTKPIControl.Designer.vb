@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ACTKPIControl
-    Inherits WelvoVia.Framework.PanelFramework.KPIControl
+    Inherits WelvoVia.KPIControl
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

@@ -43,7 +43,7 @@ Public Class ACTUltraKPI
        ''' <summary>
        ''' Throws if Component does not implement IACTDataComponent.
        ''' </summary>
-       Public ReadOnly Property ComponentType() As Act.WelvoVia.Globals.ComponentTypes
+       Public ReadOnly Property ComponentType() As Globals.ComponentTypes
            Get
                Return CType(Me.Component, IACTDataComponent).ComponentType
            End Get

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ACTUltraListControl
-    Inherits WelvoVia.Framework.PanelFramework.UltraList
+    Inherits WelvoVia.UltraList
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

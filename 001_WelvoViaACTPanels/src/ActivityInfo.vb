@@ -379,7 +379,7 @@ Public Class ActivityInfo
                         ' The two calls differ only in the recurrence restriction: NotSet here,
                         ' OnlyIfActivityCriteriaMatchesSeriesDefinition otherwise.
                         If Globals.CheckCustomOption("Wellspring") Then
-                            activities = Globals.ACTApp.Activities.GetTaskListItems(New Framework.Activities.ActivitySortCriteria(New Framework.Activities.ActivityFieldDescriptor(Framework.Activities.ActivityField.OccurDate), ComponentModel.ListSortDirection.Ascending), _
+                            activities = Globals.ACTApp.Activities.GetTaskListItems(New Framework.Activities.ActivitySortCriteria(New Framework.Activities.ActivityFieldDescriptor(Framework.Activities.ActivityField.OccurDate), System.ComponentModel.ListSortDirection.Ascending), _
                                                                                          FilterCriteria, _
                                                                                          Date.Parse(DateFrom), _
                                                                                          Date.Parse(DateTo), _
@@ -387,7 +387,7 @@ Public Class ActivityInfo
                                                                                          False)
                         Else
                             activities = Globals.ACTApp.Activities.GetTaskListItems(New Framework.Activities.ActivitySortCriteria(New Framework.Activities.ActivityFieldDescriptor(Framework.Activities.ActivityField.OccurDate), _
-                                                                                             ComponentModel.ListSortDirection.Ascending), _
+                                                                                             System.ComponentModel.ListSortDirection.Ascending), _
                                                                                          FilterCriteria, _
                                                                                          Date.Parse(DateFrom), _
                                                                                          Date.Parse(DateTo), _

@@ -26,15 +26,16 @@ Public Class ActivityListPreferences
         End Get
     End Property
 
-    Public Overrides Sub SetComponent(ByVal Component As Act.Shared.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As IDataComponent)
         ' Must be called before the form loads, because Load reads every field from this object.
         _ActivityInfo = Component
 
     End Sub
 
     Private Sub ActivitiesListPreferences_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        dfFrom.Text = Me.ActivityInfo.DateFrom
-        dfTo.Text = Me.ActivityInfo.DateTo
+        ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
+        dfFrom.Text = Me.ActivityInfo.DateFrom(False)
+        dfTo.Text = Me.ActivityInfo.DateTo(False)
         txtRegardings.Text = Me.ActivityInfo.Regardings
         optCleared.Checked = ActivityInfo.ShowCleared
         optUnCleared.Checked = Not ActivityInfo.ShowCleared

@@ -45,7 +45,7 @@ Public Class BaseACTComponent
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ComponentType() As Globals.ComponentTypes Implements IDataComponent.ComponentType
+    Public Overridable ReadOnly Property ComponentType() As Globals.ComponentTypes Implements IACTDataComponent.ComponentType
         Get
             Return Globals.ComponentTypes.Opportunity
         End Get
@@ -265,4 +265,17 @@ Public Class BaseACTComponent
             Return "None"
         End Get
     End Property
+
+    ''' <summary>
+    ''' The records behind the selected items of a right-click action. Every selected object must
+    ''' be a ListViewItem whose Tag holds the record; any other element type throws an
+    ''' InvalidCastException. Untagged items are skipped.
+    ''' </summary>
+    Protected Overridable Function GetSelectedComponents(ByVal SelectedObjects As System.Collections.ICollection) As ArrayList
+        Dim Selected As New ArrayList
+        For Each Item As ListViewItem In SelectedObjects
+            If Not Item.Tag Is Nothing Then Selected.Add(Item.Tag)
+        Next
+        Return Selected
+    End Function
 End Class

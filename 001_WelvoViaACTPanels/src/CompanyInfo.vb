@@ -180,12 +180,12 @@ Public Class CompanyInfo
 
     Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of RightClickAction)
         Get
-            Dim al As New List(Of WelvoVia.ACTPanels.RightClickAction)
+            Dim al As New List(Of WelvoVia.RightClickAction)
 
-            al.Add(New WelvoVia.ACTPanels.RightClickAction("Delete Company", AddressOf DeleteCompany))
+            al.Add(New WelvoVia.RightClickAction("Delete Company", AddressOf DeleteCompany))
             ' Go To Company needs the UI host. Delete Company is always offered.
             If (Not Globals.ACTUI Is Nothing) Then
-                al.Add(New WelvoVia.ACTPanels.RightClickAction("Go To Company", AddressOf GoToCompany))
+                al.Add(New WelvoVia.RightClickAction("Go To Company", AddressOf GoToCompany))
             End If
 
             Return al

@@ -1,5 +1,4 @@
-Imports Dashboard
-Imports Dashboard.Framework
+Imports WelvoVia
 Imports Act.Framework.Lookups
 Imports System.Collections.Generic
 Imports System.ComponentModel
@@ -253,7 +252,7 @@ Public Class CompanyQueryInfo
             ' Go To Company is offered only when the UI host is present. This source offers no
             ' delete action.
             If (Not Globals.ACTUI Is Nothing) Then
-                al.Add(New WelvoVia.ACTPanels.RightClickAction("Go To Company", AddressOf GoToCompany))
+                al.Add(New WelvoVia.RightClickAction("Go To Company", AddressOf GoToCompany))
             End If
 
             Return al

@@ -2,14 +2,14 @@ Imports Act.Framework
 Imports Act.Framework.Contacts
 Imports Act.Framework.Groups
 Imports Act.Shared.Collections
-Imports Dashboard
+Imports WelvoVia
 
 ''' <summary>
 ''' Dashboard data source that lists the contacts of the group held in GroupID. The group is
 ''' chosen through the SelectGroup dialog returned by PropertiesForm.
 ''' </summary>
 Public Class ContactByGroupInfo
-    Inherits Dashboard.ACTEntityComponent
+    Inherits ACTEntityComponent
 
 
     Public Overrides ReadOnly Property Name() As String
@@ -32,7 +32,7 @@ Public Class ContactByGroupInfo
 
     Public Overrides ReadOnly Property ComponentType() As Globals.ComponentTypes
         Get
-            Return Dashboard.Globals.ComponentTypes.Contact
+            Return Globals.ComponentTypes.Contact
         End Get
     End Property
 
@@ -40,7 +40,7 @@ Public Class ContactByGroupInfo
         Get
             ' Data is read through the ACT! application object, so the panel is offered only
             ' when ACTApp exists as well as the version check passing.
-            Return Dashboard.Globals.IsVersionAllowed AndAlso Not (Dashboard.Globals.ACTApp Is Nothing)
+            Return Globals.IsVersionAllowed AndAlso Not (Globals.ACTApp Is Nothing)
         End Get
     End Property
 
@@ -71,9 +71,9 @@ Public Class ContactByGroupInfo
     End Sub
 
 
-    Public Overrides ReadOnly Property fdRecordManager() As Dashboard.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
-            Return ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
+            Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
 
@@ -91,13 +91,13 @@ Public Class ContactByGroupInfo
     Public Overrides ReadOnly Property GraphShortFieldList() As System.Collections.ICollection
         Get
             Dim al As New ArrayList
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"))                        'CITY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_COUNTRYNAME"))           'COUNTRY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CREATEDATE"))                        'CREATE DATE
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"))                           'CATEGORY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME"))             'RECORD MANAGER
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"))              'STATE
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.REFERREDBY"))                       'REFERRED BY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"))                        'CITY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_COUNTRYNAME"))           'COUNTRY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CREATEDATE"))                        'CREATE DATE
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"))                           'CATEGORY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME"))             'RECORD MANAGER
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"))              'STATE
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.REFERREDBY"))                       'REFERRED BY
             Return al
         End Get
     End Property
@@ -105,25 +105,25 @@ Public Class ContactByGroupInfo
     Public Overrides ReadOnly Property DefaultFields() As System.Collections.ICollection
         Get
             Dim al As New ArrayList
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.COMPANYNAME"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.FULLNAME"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_PHONE"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_LINE1"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_EMAIL"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.COMPANYNAME"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.FULLNAME"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_PHONE"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_LINE1"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_EMAIL"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
             Return al
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
-            Return ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
+            Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get
@@ -137,7 +137,7 @@ Public Class ContactByGroupInfo
         MyBase.InnerDeserialize(reader)
     End Sub
 
-    Public Overrides ReadOnly Property DateField() As Dashboard.ACTField
+    Public Overrides ReadOnly Property DateField() As ACTField
         Get
             Return Nothing
         End Get
@@ -184,7 +184,7 @@ Public Class ContactByGroupInfo
             Dim ret As New Generic.List(Of RightClickAction)
             ' Going to a contact drives the ACT! user interface, so the action is offered only
             ' when ACTUI is available.
-            If Not Dashboard.Globals.ACTUI Is Nothing Then
+            If Not Globals.ACTUI Is Nothing Then
                 ret.Add(New RightClickAction("Go To Contact", AddressOf GoToContact))
             End If
             Return ret
@@ -203,13 +203,13 @@ Public Class ContactByGroupInfo
             Next
             ' Replaces the ACT! current contact list with exactly the selected contacts, in
             ' selection order.
-            Dashboard.Globals.ACTUI.ApplicationState.SetCurrentContactList(Dashboard.Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(cids.ToArray(GetType(Guid)), Guid())), Nothing)
+            Globals.ACTUI.ApplicationState.SetCurrentContactList(Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(cids.ToArray(GetType(Guid)), Guid())), Nothing)
             ' Several contacts open the list view. One contact opens the detail view, and so
             ' does zero when every selected item lacked a Tag.
             If cids.Count > 1 Then
-                Dashboard.Globals.ACTUI.UIContactManager.ShowListView()
+                Globals.ACTUI.UIContactManager.ShowListView()
             Else
-                Dashboard.Globals.ACTUI.UIContactManager.ShowDetailView()
+                Globals.ACTUI.UIContactManager.ShowDetailView()
             End If
 
         End If
@@ -226,7 +226,7 @@ Public Class ContactByGroupInfo
     ''' runtime type. A subclass therefore clones as itself and needs a parameterless
     ''' constructor.
     ''' </summary>
-    Public Overrides Function Clone() As Dashboard.IDataComponent
+    Public Overrides Function Clone() As IDataComponent
         'USING THE XML WORKS FOR MULTIPLE GROUPS
         Dim x As IDataComponent
         Dim xw As Xml.XmlWriterSettings = New Xml.XmlWriterSettings()

@@ -234,9 +234,8 @@ Public Class ContactDetails
 
     
   Private Sub ContactDetails_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
-      If ParentPanel IsNot Nothing Then
-          ' The button is added each time a parent panel is attached. Close removes all header
-          ' buttons.
+      If ParentPanel IsNot Nothing AndAlso Not ParentPanel.HeaderButtons.ContainsKey("Save") Then
+          ' Close removes all header buttons.
           ParentPanel.AddButtonToHeader("Save", "Save the current contact", My.Resources.Save, AddressOf picSave_Click)
       End If
   End Sub

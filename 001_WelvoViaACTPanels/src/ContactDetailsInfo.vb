@@ -1,11 +1,11 @@
 Imports Act.Framework.Contacts
-Imports Dashboard
+Imports WelvoVia
 
 ''' <summary>
 ''' Panel that shows the ACT! contact detail view. It supplies no list data of its own.
 ''' </summary>
 Public Class ContactDetailsInfo
-    Inherits Dashboard.ACTEntityComponent
+    Inherits ACTEntityComponent
 
     Public Overrides ReadOnly Property Name() As String
         Get
@@ -27,14 +27,14 @@ Public Class ContactDetailsInfo
 
     Public Overrides ReadOnly Property ComponentType() As Globals.ComponentTypes
         Get
-            Return Dashboard.Globals.ComponentTypes.ContactDetails
+            Return Globals.ComponentTypes.ContactDetails
         End Get
     End Property
 
     Public Overrides ReadOnly Property IsAllowed() As Boolean
         Get
             ' Needs ACTUI, not just ACTApp, because what it shows is a user interface view.
-            Return Dashboard.Globals.IsVersionAllowed AndAlso Not (Dashboard.Globals.ACTUI Is Nothing)
+            Return Globals.IsVersionAllowed AndAlso Not (Globals.ACTUI Is Nothing)
         End Get
     End Property
 
@@ -48,7 +48,7 @@ Public Class ContactDetailsInfo
         End Set
     End Property
 
-    Public Overrides ReadOnly Property DateField() As Dashboard.ACTField
+    Public Overrides ReadOnly Property DateField() As ACTField
         Get
             Return Nothing
         End Get

@@ -38,11 +38,11 @@ Public Class ContactDetailsPropertiesControl
   ''' <summary>
   ''' RW Component
   ''' </summary>
-  Public Property Component() As Act.Framework.IDataComponent
+  Public Property Component() As IDataComponent
     Get
       Return _Component
     End Get
-    Set(ByVal Value As Act.Framework.IDataComponent)
+    Set(ByVal Value As IDataComponent)
       _Component = Value
     End Set
   End Property

@@ -1,13 +1,13 @@
 Imports Act.Framework.Contacts
 Imports Act.Framework.Lookups
-Imports Dashboard
+Imports WelvoVia
 
 ''' <summary>
 ''' Data source for contacts matching an advanced query. The query is kept twice: as XML text
 ''' for saving and as parsed Criteria for running, and both are updated together.
 ''' </summary>
 Public Class ContactQueryInfo
-    Inherits Dashboard.BaseACTComponent
+    Inherits BaseACTComponent
 
     Private _Criteria() As Criteria
     ''' <summary>
@@ -34,13 +34,13 @@ Public Class ContactQueryInfo
 
     Public Overrides ReadOnly Property ComponentType() As Globals.ComponentTypes
         Get
-            Return Dashboard.Globals.ComponentTypes.Contact
+            Return Globals.ComponentTypes.Contact
         End Get
     End Property
 
     Public Overrides ReadOnly Property IsAllowed() As Boolean
         Get
-            Return Dashboard.Globals.IsVersionAllowed AndAlso Not (Dashboard.Globals.ACTApp Is Nothing)
+            Return Globals.IsVersionAllowed AndAlso Not (Globals.ACTApp Is Nothing)
         End Get
     End Property
 
@@ -51,7 +51,7 @@ Public Class ContactQueryInfo
         Get
             ' Restricted to contact lookups, and preloaded with the saved query so editing
             ' starts from it.
-            Dim Q As New QueryDialog(Dashboard.Globals.ACTApp, QueryDialog.LookupComponents.Contact)
+            Dim Q As New QueryDialog(Globals.ACTApp, QueryDialog.LookupComponents.Contact)
             ' Uses Closing rather than Closed, so the dialog's lookup is read while the form
             ' is still intact. The close is never cancelled.
             AddHandler Q.Closing, AddressOf QL_Closing
@@ -71,9 +71,9 @@ Public Class ContactQueryInfo
     End Sub
 
 
-    Public Overrides ReadOnly Property fdRecordManager() As Dashboard.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
-            Return ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
+            Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
 
@@ -91,13 +91,13 @@ Public Class ContactQueryInfo
     Public Overrides ReadOnly Property GraphShortFieldList() As System.Collections.ICollection
         Get
             Dim al As New ArrayList
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"))                        'CITY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_COUNTRYNAME"))           'COUNTRY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CREATEDATE"))                        'CREATE DATE
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"))                           'CATEGORY
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME"))             'RECORD MANAGER
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"))              'STATE
-            al.Add(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.REFERREDBY"))                       'REFERRED BY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"))                        'CITY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_COUNTRYNAME"))           'COUNTRY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CREATEDATE"))                        'CREATE DATE
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"))                           'CATEGORY
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME"))             'RECORD MANAGER
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"))              'STATE
+            al.Add(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.REFERREDBY"))                       'REFERRED BY
             Return al
         End Get
     End Property
@@ -105,25 +105,25 @@ Public Class ContactQueryInfo
     Public Overrides ReadOnly Property DefaultFields() As System.Collections.ICollection
         Get
             Dim al As New ArrayList
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.COMPANYNAME"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.FULLNAME"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_PHONE"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_LINE1"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_EMAIL"), 100))
-            al.Add(New ListColumn(ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.COMPANYNAME"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.FULLNAME"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_PHONE"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_LINE1"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_CITY"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_STATE"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.BUSINESS_EMAIL"), 100))
+            al.Add(New ListColumn(ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.CATEGORY"), 100))
             Return al
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
-            Return ACTComponentController.GetField(Dashboard.Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
+            Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Dashboard.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get
@@ -136,7 +136,7 @@ Public Class ContactQueryInfo
     ''' </summary>
     Public Overrides Sub Serialize(ByRef xw As System.Xml.XmlWriter)
         xw.WriteStartElement("ACTComponent")
-        xw.WriteAttributeString("Type", Dashboard.Globals.ComponentTypes.Contact)
+        xw.WriteAttributeString("Type", Globals.ComponentTypes.Contact)
 
         xw.WriteStartElement("ContactQuery")
         ' The whole query XML is stored as an attribute value; the writer escapes its markup.
@@ -237,7 +237,7 @@ Public Class ContactQueryInfo
     Public Overloads Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of RightClickAction)
         Get
             Dim ret As New Generic.List(Of RightClickAction)
-            If Not Dashboard.Globals.ACTUI Is Nothing Then
+            If Not Globals.ACTUI Is Nothing Then
                 ret.Add(New RightClickAction("Go To Contact", AddressOf GoToContact))
             End If
 
@@ -259,11 +259,11 @@ Public Class ContactQueryInfo
                 ' Contact.
                 If Not lvw.Tag Is Nothing Then cids.Add(CType(CType(lvw.Tag, Act.Framework.Contacts.Contact).ID, Guid))
             Next
-            Dashboard.Globals.ACTUI.ApplicationState.SetCurrentContactList(Dashboard.Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(cids.ToArray(GetType(Guid)), Guid())), Nothing)
+            Globals.ACTUI.ApplicationState.SetCurrentContactList(Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(cids.ToArray(GetType(Guid)), Guid())), Nothing)
             If cids.Count > 1 Then
-                Dashboard.Globals.ACTUI.UIContactManager.ShowListView()
+                Globals.ACTUI.UIContactManager.ShowListView()
             Else
-                Dashboard.Globals.ACTUI.UIContactManager.ShowDetailView()
+                Globals.ACTUI.UIContactManager.ShowDetailView()
             End If
 
         End If
@@ -276,7 +276,7 @@ Public Class ContactQueryInfo
         End Get
     End Property
 
-    Public Overrides Function Clone() As Dashboard.IDataComponent
+    Public Overrides Function Clone() As IDataComponent
         ' Unlike the group panel's clone, no reads are done before Deserialize, because
         ' Deserialize scans forward to ContactQuery itself.
         Dim x As IDataComponent

@@ -16,7 +16,9 @@ Public Class CustomSubEntityInfo
     Private _SubEntityName As String
     Private _SubEntityDescriptor As CustomEntityDescriptor
     Private _SubEntityManager As CustomSubEntityManager(Of CustomSubEntity)
+#If DESIGNER Then
     Private _CustomTable As CustomTable
+#End If
     Private _Field As ACTField
     Private _Operator As String
     Private _Value As String
@@ -96,6 +98,7 @@ Public Class CustomSubEntityInfo
         End Get
     End Property
 
+#If DESIGNER Then
     Public ReadOnly Property CustomTable() As CustomTable
         Get
             ' Without ACTApp there is no custom table manager to ask.
@@ -104,13 +107,14 @@ Public Class CustomSubEntityInfo
             Return DRARAVAN.Globals.CTM.CustomTables(SubEntityName)
         End Get
     End Property
+#End If
 
 
 #End Region
 
 #Region " ACTPanel Specific "
 
-    Public ReadOnly Overrides Property fdRecordManager() As Act.Framework.IField
+    Public ReadOnly Overrides Property fdRecordManager() As IField
         Get
             For Each f As ACTField In ACTComponentController.GetCustomSubEntityFields(SubEntityManager)
                 ' Returns the first field whose Name contains MANAGERUSERNAME. If none does,
@@ -136,6 +140,7 @@ Public Class CustomSubEntityInfo
                 alReturn.AddRange(ACTComponentController.GetGroupFields)
             End If
 
+#If DESIGNER Then
             Try
                 If Not Me.CustomTable Is Nothing Then
                     For Each rel As Relationship In Me.CustomTable.Relationships
@@ -156,6 +161,7 @@ Public Class CustomSubEntityInfo
                     mmeExceptionShown = True
                 End If
             End Try
+#End If
 
             Return alReturn
         End Get
@@ -200,19 +206,19 @@ Public Class CustomSubEntityInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return Me.fdRecordManager
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphValueField() As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphValueField() As IField
         Get
             Return Nothing
         End Get
@@ -610,6 +616,7 @@ Public Class CustomSubEntityInfo
 #Region " Display Data Properly "
 
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
+#If DESIGNER Then
         If Not ACTUI Is Nothing Then
             Dim tblEntity As CustomTable = DRARAVAN.Globals.CTM.CustomTables(Me.SubEntityName)
 
@@ -640,6 +647,7 @@ Public Class CustomSubEntityInfo
                 End If
             End If
         End If
+#End If
     End Sub
 
     Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of RightClickAction)
@@ -812,24 +820,6 @@ Public Class CustomSubEntityInfo
             End If
         End If
     End Sub
-
-#End Region
-
-#Region " Utility "
-
-    Protected Overridable Function GetSelectedComponents(ByVal SelectedObjects As System.Collections.ICollection) As System.Collections.ArrayList
-        Dim alReturn As New ArrayList
-
-        ' Every selected object must be a ListViewItem whose Tag holds the component. Items
-        ' with no Tag are skipped.
-        For Each lviItem As ListViewItem In SelectedObjects
-            If Not lviItem.Tag Is Nothing Then
-                alReturn.Add(lviItem.Tag)
-            End If
-        Next
-
-        Return alReturn
-    End Function
 
 #End Region
 

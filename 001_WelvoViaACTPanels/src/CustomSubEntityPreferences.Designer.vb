@@ -7,8 +7,8 @@ Imports WelvoVia.ComponentPreferences
 Partial Class CustomSubEntityPreferences
     Inherits BaseComponentProperties
 
-    Friend WithEvents dtTo As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dtFrom As WelvoVia.ACTPanels.DateField
+    Friend WithEvents dtTo As WelvoVia.DateField
+    Friend WithEvents dtFrom As WelvoVia.DateField
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
@@ -47,8 +47,8 @@ Partial Class CustomSubEntityPreferences
         Me.cboValue = New System.Windows.Forms.ComboBox()
         Me.cboDateField = New System.Windows.Forms.ComboBox()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.dtFrom = New WelvoVia.ACTPanels.DateField()
-        Me.dtTo = New WelvoVia.ACTPanels.DateField()
+        Me.dtFrom = New WelvoVia.DateField()
+        Me.dtTo = New WelvoVia.DateField()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.chkFilterByDate = New System.Windows.Forms.CheckBox()
         Me.Label3 = New System.Windows.Forms.Label()

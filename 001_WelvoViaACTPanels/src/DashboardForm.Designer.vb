@@ -22,7 +22,7 @@ Partial Class DashboardForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Dashboard1 = New Dashboard.Dashboard
+        Me.Dashboard1 = New WelvoVia.Dashboard
         Me.SuspendLayout()
         '
         'Dashboard1
@@ -50,5 +50,5 @@ Partial Class DashboardForm
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Dashboard1 As Dashboard.Dashboard
+    Friend WithEvents Dashboard1 As WelvoVia.Dashboard
 End Class

@@ -1,4 +1,4 @@
-Imports Dashboard
+Imports WelvoVia
 Imports System.ComponentModel
 
 Public Class DashboardForm

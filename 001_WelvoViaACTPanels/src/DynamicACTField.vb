@@ -55,7 +55,7 @@ Public Class DynamicACTField
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DataType() As Global.WelvoVia.ACTPanels.IField.DataTypes
+    Public Overrides ReadOnly Property DataType() As IField.DataTypes
         Get
             Return _DataType
         End Get

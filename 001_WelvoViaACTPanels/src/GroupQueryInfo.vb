@@ -169,7 +169,7 @@ Public Class GroupQueryInfo
                     Globals.ACTApp.Lookups.ValidateCriteria(Crit)
                 Catch ex As Exception
                     MsgBox("Your query is invalid.", MsgBoxStyle.Critical)
-                    Logging.WriteToLog("Your query is invalid.", ACTPanels.Logging.DiagnosticLevel.Minimal)
+                    Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.Minimal)
                     onRetrieveDataComplete(Me, New System.EventArgs)
                     Return Nothing
                 End Try

@@ -1,6 +1,5 @@
 Imports WelvoVia.Panel
 
-Imports ACT = Act.Framework
 Imports ACTUI = Act.UI.Framework
 Imports System.ComponentModel
 Imports System.Xml
@@ -87,7 +86,7 @@ Public Class HistoryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Panel.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.History, ACTComponentController.FieldNameType.Name, "ManageUserName")
         End Get
@@ -133,13 +132,13 @@ Public Class HistoryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Panel.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.History, ACTComponentController.FieldNameType.Name, "ManageUserName")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Panel.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -153,7 +152,7 @@ Public Class HistoryInfo
         xw.WriteAttributeString("Regardings", Regardings)
         ' The Types element is written only when there is at least one type; InnerDeserialize
         ' relies on this shape.
-        If Types.Length > 0 Then
+        If Types IsNot Nothing AndAlso Types.Length > 0 Then
             xw.WriteStartElement("Types")
             For Each Type As String In Types
                 xw.WriteStartElement("Type")
@@ -224,13 +223,13 @@ Public Class HistoryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property Group() As ACT.Groups.Group
+    Public Overrides ReadOnly Property Group() As Act.Framework.Groups.Group
         Get
-            Dim aGroup As ACT.Groups.Group = Nothing
+            Dim aGroup As Act.Framework.Groups.Group = Nothing
             ' An empty GroupID means no group was chosen, and the query runs against all
             ' contacts.
             If Not GroupID = "" Then
-                Dim groupList As ACT.Groups.GroupList = Globals.ACTApp.Groups.GetGroupsByID(Nothing, New Guid() {New Guid(GroupID)})
+                Dim groupList As Act.Framework.Groups.GroupList = Globals.ACTApp.Groups.GetGroupsByID(Nothing, New Guid() {New Guid(GroupID)})
 
                 ' The lookup returns an empty list when the ID no longer exists. The check
                 ' below then falls back to all contacts.
@@ -252,15 +251,15 @@ Public Class HistoryInfo
         End Get
     End Property
 
-    Public NotOverridable Overrides ReadOnly Property FilterCriteria() As ACT.IFilterCriteria()
+    Public NotOverridable Overrides ReadOnly Property FilterCriteria() As Act.Framework.IFilterCriteria()
         Get
             'HistoryField.Regarding ManageUserName StartDate
             _FilterCriteria = New ArrayList
             ' The date range, user names and type names each become one criterion, alongside
             ' the optional regarding clause.
-            Dim dateFC As New ACT.DateFilterCriteria(CType(DateField.FieldDescriptor, PropertyDescriptor), DateFrom, DateTo)
-            Dim usersFC As New ACT.InFilterCriteria(New ACT.Histories.HistoryFieldDescriptor(ACT.Histories.HistoryField.ManageUserName), UserNames)
-            Dim typesFC As New ACT.InFilterCriteria(New ACT.Histories.HistoryFieldDescriptor(ACT.Histories.HistoryField.HistoryType), Types)
+            Dim dateFC As New Act.Framework.DateFilterCriteria(CType(DateField.FieldDescriptor, PropertyDescriptor), DateFrom, DateTo)
+            Dim usersFC As New Act.Framework.InFilterCriteria(New Act.Framework.Histories.HistoryFieldDescriptor(Act.Framework.Histories.HistoryField.ManageUserName), UserNames)
+            Dim typesFC As New Act.Framework.InFilterCriteria(New Act.Framework.Histories.HistoryFieldDescriptor(Act.Framework.Histories.HistoryField.HistoryType), Types)
 
             ' The regarding clause is added only when text is present, so an empty Regardings
             ' puts no limit on subject.
@@ -275,11 +274,11 @@ Public Class HistoryInfo
                 For Each Regarding As String In arrString
                     ' Single quotes are doubled so each term stays inside the SQL string
                     ' literal. Each term matches anywhere in the regarding text.
-                    Dim stf As New ACT.StaticTextFilterCriteria("H1.Regarding like '%" & Regarding.Replace("'", "''") & "%'")
+                    Dim stf As New Act.Framework.StaticTextFilterCriteria("H1.Regarding like '%" & Regarding.Replace("'", "''") & "%'")
                     stfColl.Add(stf)
                 Next
 
-                Dim lol As New ACT.FilterClause(stfColl.ToArray(GetType(ACT.StaticTextFilterCriteria)), ACT.FilterClause.LogicalConnector.Or_)
+                Dim lol As New Act.Framework.FilterClause(stfColl.ToArray(GetType(Act.Framework.StaticTextFilterCriteria)), Act.Framework.FilterClause.LogicalConnector.Or_)
                 _FilterCriteria.Add(lol)
 
             End If
@@ -288,7 +287,7 @@ Public Class HistoryInfo
             _FilterCriteria.Add(usersFC)
             _FilterCriteria.Add(typesFC)
 
-            Return _FilterCriteria.ToArray(GetType(ACT.IFilterCriteria))
+            Return _FilterCriteria.ToArray(GetType(Act.Framework.IFilterCriteria))
         End Get
     End Property
 
@@ -301,11 +300,11 @@ Public Class HistoryInfo
             Else
                 onRetrieveDataBegin(Me, New EventArgs)
 
-                Dim hists As ACT.Histories.HistoryList = Nothing
+                Dim hists As Act.Framework.Histories.HistoryList = Nothing
                 ' Results come back newest first on the chosen date field.
-                Dim TheSorts As ACT.Histories.HistorySortCriteria() = {New ACT.Histories.HistorySortCriteria(DateField.FieldDescriptor, ComponentModel.ListSortDirection.Descending)}
+                Dim TheSorts As Act.Framework.Histories.HistorySortCriteria() = {New Act.Framework.Histories.HistorySortCriteria(DateField.FieldDescriptor, System.ComponentModel.ListSortDirection.Descending)}
                 Try
-                    hists = Globals.ACTApp.Histories.GetHistories(TheSorts, Group, ACT.ComponentModel.AggregationType.None, FilterCriteria, False)
+                    hists = Globals.ACTApp.Histories.GetHistories(TheSorts, Group, Act.Framework.ComponentModel.AggregationType.None, FilterCriteria, False)
                 Catch sqlEx As System.Data.SqlClient.SqlException
                     If Globals.IsErrorATimeoutMessage(sqlEx) Then
 
@@ -399,7 +398,7 @@ Public Class HistoryInfo
             For Each lvi As ListViewItem In e.SelectedObjects
                 If Not lvi.Tag Is Nothing Then
                     Try
-                        Dim hist As ACT.Histories.History = CType(lvi.Tag, ACT.Histories.History)
+                        Dim hist As Act.Framework.Histories.History = CType(lvi.Tag, Act.Framework.Histories.History)
                         ' Details starting with "{\" are treated as RTF and loaded into a
                         ' RichTextBox to get plain text. The length check keeps Substring in
                         ' range.
@@ -462,7 +461,7 @@ Public Class HistoryInfo
                     Try
                         ' All collected histories are deleted in one call. A failure is
                         ' reported once for the whole batch.
-                        Globals.ACTApp.Histories.DeleteHistories(CType(history.ToArray(GetType(ACT.Histories.History)), ACT.Histories.History()))
+                        Globals.ACTApp.Histories.DeleteHistories(CType(history.ToArray(GetType(Act.Framework.Histories.History)), Act.Framework.Histories.History()))
                     Catch ex As Exception
                         ErrorController.HandleError(ex, "There was an error deleting history")
                     End Try

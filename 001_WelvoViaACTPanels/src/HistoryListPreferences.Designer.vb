@@ -1,9 +1,9 @@
 Partial Class HistoryListPreferences
     Inherits BaseComponentProperties
 
-    Friend WithEvents dfFrom As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dfTo As WelvoVia.ACTPanels.DateField
-    Friend WithEvents cblHistoryTypes As WelvoVia.Shared.Windows.Forms.CheckBoxList
+    Friend WithEvents dfFrom As WelvoVia.DateField
+    Friend WithEvents dfTo As WelvoVia.DateField
+    Friend WithEvents cblHistoryTypes As WelvoVia.CheckBoxList
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
     Friend WithEvents txtRegardings As System.Windows.Forms.TextBox
@@ -26,9 +26,9 @@ Partial Class HistoryListPreferences
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.cblHistoryTypes = New WelvoVia.Shared.Windows.Forms.CheckBoxList
-        Me.dfFrom = New WelvoVia.ACTPanels.DateField
-        Me.dfTo = New WelvoVia.ACTPanels.DateField
+        Me.cblHistoryTypes = New WelvoVia.CheckBoxList
+        Me.dfFrom = New WelvoVia.DateField
+        Me.dfTo = New WelvoVia.DateField
         Me.Label1 = New System.Windows.Forms.Label
         Me.cboDateField = New System.Windows.Forms.ComboBox
         Me.txtRegardings = New System.Windows.Forms.TextBox

@@ -21,7 +21,7 @@ Public Class HistoryListPreferences
     ''' <summary>
     ''' Must run before the form loads, because the Load handler reads HistoryInfo.
     ''' </summary>
-    Public Overrides Sub SetComponent(ByVal Component As Act.Framework.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As IDataComponent)
         _HistoryInfo = DirectCast(Component, HistoryInfo)
     End Sub
 
@@ -44,8 +44,9 @@ Public Class HistoryListPreferences
         ' With no saved match, the second entry is selected, so at least two date fields must be
         ' listed.
         If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = 1
-        dfFrom.Text = Me.HistoryInfo.DateFrom
-        dfTo.Text = Me.HistoryInfo.DateTo
+        ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
+        dfFrom.Text = Me.HistoryInfo.DateFrom(False)
+        dfTo.Text = Me.HistoryInfo.DateTo(False)
         txtRegardings.Text = Me.HistoryInfo.Regardings
         LoadCheckboxFilters()
     End Sub

@@ -108,13 +108,13 @@ Public Class NoteInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Framework.ObjectModel.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Note, ACTComponentController.FieldNameType.Name, "ManageUserName")
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Framework.ObjectModel.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -140,7 +140,7 @@ Public Class NoteInfo
 
 #Region " Dynamic  Filters and Sort Criteria "
 
-    Public Overrides ReadOnly Property DateField() As Act.WelvoVia.QueryFramework.ACTField
+    Public Overrides ReadOnly Property DateField() As ACTField
         Get
             ' A date field set on the component replaces the DisplayDate default for the date
             ' filter.

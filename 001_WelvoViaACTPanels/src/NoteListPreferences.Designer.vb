@@ -1,8 +1,8 @@
 Partial Class NoteListPreferences
     Inherits BaseComponentProperties
 
-    Friend WithEvents dfFrom As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dfTo As WelvoVia.ACTPanels.DateField
+    Friend WithEvents dfFrom As WelvoVia.DateField
+    Friend WithEvents dfTo As WelvoVia.DateField
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
 
@@ -23,8 +23,8 @@ Partial Class NoteListPreferences
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Me.dfFrom = New WelvoVia.ACTPanels.DateField
-        Me.dfTo = New WelvoVia.ACTPanels.DateField
+        Me.dfFrom = New WelvoVia.DateField
+        Me.dfTo = New WelvoVia.DateField
         Me.Label1 = New System.Windows.Forms.Label
         Me.cboDateField = New System.Windows.Forms.ComboBox
         Me.Panel2.SuspendLayout()

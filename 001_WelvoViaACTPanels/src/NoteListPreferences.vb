@@ -20,7 +20,7 @@ Public Class NoteListPreferences
     ''' <summary>
     ''' Must run before the form loads, because the Load handler reads NoteInfo.
     ''' </summary>
-    Public Overrides Sub SetComponent(ByVal Component As Act.Framework.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As IDataComponent)
         _NoteInfo = DirectCast(Component, NoteInfo)
     End Sub
 
@@ -40,11 +40,12 @@ Public Class NoteListPreferences
         ' Falls back to the second entry, so at least two date fields other than "Date" must be
         ' listed.
         If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = 1
-        dfFrom.Text = Me.NoteInfo.DateFrom
+        ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
+        dfFrom.Text = Me.NoteInfo.DateFrom(False)
         ' An empty saved range defaults to the last and next 30 days, and OK then saves these
         ' defaults.
         If dfFrom.Text = "" Then dfFrom.Text = "Last 30 Days"
-        dfTo.Text = Me.NoteInfo.DateTo
+        dfTo.Text = Me.NoteInfo.DateTo(False)
         If dfTo.Text = "" Then dfTo.Text = "Next 30 Days"
     End Sub
 

@@ -85,7 +85,7 @@ Public Class OpportunityInfo
 
     ' The field used to assign an Opportunity to a user
     ' For example, this field determines which users will see the Opportunity in their orbit.
-    Public Overrides ReadOnly Property fdRecordManager() As Global.Act.Framework.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
@@ -146,7 +146,7 @@ Public Class OpportunityInfo
     End Property
 
     ' Field available by default for use by graphing this entity component
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Global.Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
@@ -154,7 +154,7 @@ Public Class OpportunityInfo
 
     ' Field available by default for use by graphing this entity component
 
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Global.Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return MyBase.DefaultGraphGroupField
         End Get
@@ -222,16 +222,20 @@ Public Class OpportunityInfo
                         Process = reader("Name")
                         Dim myStages As New ArrayList
                         Logging.WriteBeginDeserializationLoopToLog()
-                        Do
-                            reader.Read()
-                            Logging.WriteReaderToLog(reader)
-                            Logging.WriteBeginElementToLog(reader)
-                            Select Case reader.LocalName
-                                Case "Stage"
-                                    myStages.Add(reader("Name"))
-                            End Select
-                            Logging.WriteEndElementToLog(reader)
-                        Loop Until reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "Process"
+                        ' A process saved without stages is an empty element with no end
+                        ' element to wait for.
+                        If Not reader.IsEmptyElement Then
+                            Do
+                                reader.Read()
+                                Logging.WriteReaderToLog(reader)
+                                Logging.WriteBeginElementToLog(reader)
+                                Select Case reader.LocalName
+                                    Case "Stage"
+                                        myStages.Add(reader("Name"))
+                                End Select
+                                Logging.WriteEndElementToLog(reader)
+                            Loop Until reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "Process"
+                        End If
                         Logging.WriteEndDeserializationLoopToLog()
                         ' An empty Stages element, or none at all, gives an empty array and
                         ' therefore no stage filter.
@@ -255,7 +259,7 @@ Public Class OpportunityInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DateField() As ACTField ' Need to return ACTField because Business Object Inheritance prevented use of Act.Framework.IField
+    Public Overrides ReadOnly Property DateField() As ACTField ' Need to return ACTField because Business Object Inheritance prevented use of IField
         Get
             If _DateField Is Nothing Then
                 ' With no date field chosen, the date range applies to the estimated close
@@ -535,23 +539,6 @@ Public Class OpportunityInfo
         End If
     End Sub
 
-    ''' <summary>
-    ''' Returns an array list of the currently selected Opportunity
-    ''' </summary>
-    ''' <param name="SelectedObjects">The selected objects.</param>
-    ''' <returns></returns>
-    Protected Overridable Function GetSelectedComponents(ByVal SelectedObjects As System.Collections.ICollection) As ArrayList
-        Dim myComponents As New ArrayList
-        ' Every selected object must be a ListViewItem whose Tag holds the opportunity. Any
-        ' other element type throws an InvalidCastException. Untagged items are skipped.
-        For Each myCurrentItem As ListViewItem In SelectedObjects
-            If Not myCurrentItem.Tag Is Nothing Then
-                myComponents.Add(myCurrentItem.Tag)
-            End If
-        Next
-        Return myComponents
-    End Function
-
 #End Region
 
 #Region "KPIs"
@@ -669,9 +656,8 @@ Public Class OpportunityInfo
         Next
 
         For Each sCurrentName As String In dWon.Keys
-            ' A user with no won or lost opportunities gives 0 / 0, which in Double arithmetic
-            ' is NaN rather than 0.
-            dratio(sCurrentName) = dWon(sCurrentName) / (dWon(sCurrentName) + dLost(sCurrentName)) * 100
+            ' A user with no won or lost opportunities keeps a ratio of 0.
+            If dWon(sCurrentName) + dLost(sCurrentName) > 0 Then dratio(sCurrentName) = dWon(sCurrentName) / (dWon(sCurrentName) + dLost(sCurrentName)) * 100
         Next
         Results = New KPI.KPIReturnSet(dratio)
         Return Results

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class OpportunityListPreferences
-    Inherits WelvoVia.ACTPanels.BaseComponentProperties
+    Inherits WelvoVia.BaseComponentProperties
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -22,9 +22,9 @@ Partial Class OpportunityListPreferences
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.cboProcess = New System.Windows.Forms.ComboBox
-        Me.dfFrom = New WelvoVia.ACTPanels.DateField
-        Me.dfTo = New WelvoVia.ACTPanels.DateField
-        Me.lstStages = New WelvoVia.ACTPanels.CheckBoxList
+        Me.dfFrom = New WelvoVia.DateField
+        Me.dfTo = New WelvoVia.DateField
+        Me.lstStages = New WelvoVia.CheckBoxList
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.chkLost = New System.Windows.Forms.CheckBox
         Me.chkWon = New System.Windows.Forms.CheckBox
@@ -176,9 +176,9 @@ Partial Class OpportunityListPreferences
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cboDateField As System.Windows.Forms.ComboBox
     Friend WithEvents cboProcess As System.Windows.Forms.ComboBox
-    Friend WithEvents dfFrom As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dfTo As WelvoVia.ACTPanels.DateField
-    Friend WithEvents lstStages As WelvoVia.ACTPanels.CheckBoxList
+    Friend WithEvents dfFrom As WelvoVia.DateField
+    Friend WithEvents dfTo As WelvoVia.DateField
+    Friend WithEvents lstStages As WelvoVia.CheckBoxList
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents chkOpen As System.Windows.Forms.CheckBox
     Friend WithEvents chkWon As System.Windows.Forms.CheckBox

@@ -23,7 +23,7 @@ Public Class OpportunityListPreferences
     ''' <summary>
     ''' Must run before the form loads, because Load reads OpportunityInfo without a null check.
     ''' </summary>
-    Public Overrides Sub SetComponent(ByVal Component As Act.Framework.ComponentModel.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As IDataComponent)
         _OpportunityInfo = Component
     End Sub
 
@@ -56,8 +56,9 @@ Public Class OpportunityListPreferences
             cboDateField.SelectedIndex = 3
         End If
 
-        dfFrom.Text = Me.OpportunityInfo.DateFrom
-        dfTo.Text = Me.OpportunityInfo.DateTo
+        ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
+        dfFrom.Text = Me.OpportunityInfo.DateFrom(False)
+        dfTo.Text = Me.OpportunityInfo.DateTo(False)
 
         cboProcess.Text = Me.OpportunityInfo.Process
         ' When the saved process name matches no item, Text stays empty and the first process is

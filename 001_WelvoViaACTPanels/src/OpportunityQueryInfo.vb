@@ -115,12 +115,12 @@ Public Class OpportunityQueryInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Opportunity, ACTComponentController.FieldNameType.Name, "Manager")
         End Get
     End Property
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get

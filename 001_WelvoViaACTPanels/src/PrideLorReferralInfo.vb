@@ -45,7 +45,7 @@ Public Class PrideLorReferralInfo
     ''' Formatted. Formatted returns the resolved date text; unformatted returns the raw
     ''' setting, such as "Next 30 Days".
     ''' </summary>
-    Public Overridable Default Property DateTo(ByVal Formatted As Boolean) As String
+    Public Overridable Property DateTo(Optional ByVal Formatted As Boolean = True) As String
         Get
             ' An empty or Nothing value is replaced by the default and kept, so later
             ' serialization writes the default.
@@ -92,7 +92,7 @@ Public Class PrideLorReferralInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property fdRecordManager() As Act.Framework.IField
+    Public Overrides ReadOnly Property fdRecordManager() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
@@ -135,12 +135,12 @@ Public Class PrideLorReferralInfo
         End Get
     End Property
 
-    Public Overrides ReadOnly Property DefaultGraphCategoryField() As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphCategoryField() As IField
         Get
             Return ACTComponentController.GetField(Globals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.MANAGERUSERNAME")
         End Get
     End Property
-    Public Overrides ReadOnly Property DefaultGraphGroupField() As Act.Framework.IField
+    Public Overrides ReadOnly Property DefaultGraphGroupField() As IField
         Get
             Return Nothing
         End Get

@@ -26,18 +26,19 @@ Public Class PrideLorReferralPreferences
         End Get
     End Property
 
-    Public Overrides Sub SetComponent(ByVal Component As Act.Shared.IDataComponent)
+    Public Overrides Sub SetComponent(ByVal Component As IDataComponent)
         ' Must be called before Load, which reads both dates from this object.
         _PrideLorReferralInfo = Component
     End Sub
 
     Private Sub ActivitiesGraphPreferences_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        dfFrom.Text = Me.PrideLorReferralInfo.DateFrom
+        ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
+        dfFrom.Text = Me.PrideLorReferralInfo.DateFrom(False)
         ' An empty saved date falls back to a relative range, and pressing OK then stores these
         ' defaults.
         If dfFrom.Text = "" Then dfFrom.Text = "Last 30 Days"
-        dfTo.Text = Me.PrideLorReferralInfo.DateTo
+        dfTo.Text = Me.PrideLorReferralInfo.DateTo(False)
         If dfTo.Text = "" Then dfTo.Text = "Next 30 Days"
 
     End Sub

@@ -12,10 +12,10 @@ Partial Class ProductsListPreferences
     End Sub
 
     Friend WithEvents cboProcess As System.Windows.Forms.ComboBox
-    Friend WithEvents dfTo As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dfFrom As WelvoVia.ACTPanels.DateField
-    Friend WithEvents lstProducts As WelvoVia.ACTPanels.CheckBoxList
-    Friend WithEvents lstStages As WelvoVia.ACTPanels.CheckBoxList
+    Friend WithEvents dfTo As WelvoVia.DateField
+    Friend WithEvents dfFrom As WelvoVia.DateField
+    Friend WithEvents lstProducts As WelvoVia.CheckBoxList
+    Friend WithEvents lstStages As WelvoVia.CheckBoxList
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents chkLost As System.Windows.Forms.CheckBox
     Friend WithEvents chkWon As System.Windows.Forms.CheckBox
@@ -32,10 +32,10 @@ Partial Class ProductsListPreferences
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.cboProcess = New System.Windows.Forms.ComboBox()
-        Me.dfTo = New WelvoVia.ACTPanels.DateField()
-        Me.dfFrom = New WelvoVia.ACTPanels.DateField()
-        Me.lstProducts = New WelvoVia.ACTPanels.CheckBoxList()
-        Me.lstStages = New WelvoVia.ACTPanels.CheckBoxList()
+        Me.dfTo = New WelvoVia.DateField()
+        Me.dfFrom = New WelvoVia.DateField()
+        Me.lstProducts = New WelvoVia.CheckBoxList()
+        Me.lstStages = New WelvoVia.CheckBoxList()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.chkLost = New System.Windows.Forms.CheckBox()
         Me.chkWon = New System.Windows.Forms.CheckBox()

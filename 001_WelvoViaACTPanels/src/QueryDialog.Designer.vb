@@ -1,5 +1,5 @@
 Partial Class QueryDialog
-    Inherits WelvoVia.ACTPanels.BaseDialog
+    Inherits WelvoVia.BaseDialog
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)

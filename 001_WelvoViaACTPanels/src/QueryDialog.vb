@@ -9,7 +9,6 @@ Imports Act.Framework.Contacts
 Imports Act.Framework.ComponentModel
 Imports Act.Framework.Groups
 Imports Act.Framework.Lookups
-Imports Act.Framework.Lookups.Criteria
 
 
 ''' <summary>
@@ -17,7 +16,7 @@ Imports Act.Framework.Lookups.Criteria
 ''' to 100 matches, validate the criteria on OK, and save or load them as XML.
 ''' </summary>
 Public Class QueryDialog
-    Inherits WelvoVia.ACTPanels.BaseDialog
+    Inherits WelvoVia.BaseDialog
     ''' <summary>
     ''' The ordinal order here is the one LoadComponents uses as the combo index.
     ''' </summary>

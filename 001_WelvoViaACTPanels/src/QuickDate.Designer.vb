@@ -20,8 +20,8 @@ Partial Class QuickDate
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.grpDateFilter = New System.Windows.Forms.GroupBox
-        Me.dfFrom = New WelvoVia.ACTPanels.DateField
-        Me.dfTo = New WelvoVia.ACTPanels.DateField
+        Me.dfFrom = New WelvoVia.DateField
+        Me.dfTo = New WelvoVia.DateField
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.btnAllDates = New System.Windows.Forms.Button
         Me.btnToday = New System.Windows.Forms.Button
@@ -148,8 +148,8 @@ Partial Class QuickDate
 
     End Sub
     Friend WithEvents grpDateFilter As System.Windows.Forms.GroupBox
-    Friend WithEvents dfFrom As WelvoVia.ACTPanels.DateField
-    Friend WithEvents dfTo As WelvoVia.ACTPanels.DateField
+    Friend WithEvents dfFrom As WelvoVia.DateField
+    Friend WithEvents dfTo As WelvoVia.DateField
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents btnAllDates As System.Windows.Forms.Button
     Friend WithEvents btnToday As System.Windows.Forms.Button

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class UpdateDBDates
-    Inherits WelvoVia.ACTPanels.BaseDisplayStyle
+    Inherits WelvoVia.BaseDisplayStyle
 
     'UserControl overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -4,7 +4,7 @@ Imports Act.Framework.Notes
 Imports Act.Framework.Opportunities
 
 Public Class UpdateDBDates
-    Inherits WelvoVia.ACTPanels.BaseDisplayStyle
+    Inherits WelvoVia.BaseDisplayStyle
 
     Private Sub UpdateDBDates_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         txtIntro.Rtf = My.Resources.UpdateDBDatesDescription
@@ -205,6 +205,8 @@ Public Class UpdateDBDates
                     Opp.Status = TempState
 
                 End If
+                ' Opportunities are saved through their non-public Update, as UpdateFields does.
+                GetType(Opportunity).GetMethod("Update", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Opp, New Object() {})
 
             Catch ex As Exception
                 ErrorController.HandleError(ex)

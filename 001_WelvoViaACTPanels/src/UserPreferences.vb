@@ -56,8 +56,10 @@ Partial Public Class UserPreferences
         Next
 
         ' The lists are filled before being locked, so a stored selection is still shown when it
-        ' cannot be changed.
-        If Globals.IsPersonalEdition OrElse Globals.IsInReducedMode Then
+        ' cannot be changed. Other users' records are shown only in the manager editions (see
+        ' ACTEntityComponent.UserNames), so the choice is locked in the others; IsPersonalEdition
+        ' alone would be "Personal or higher" and lock it exactly where it counts.
+        If Not Globals.IsManagerEdition OrElse Globals.IsInReducedMode Then
             Me.lstUsers.Enabled = False
             Me.lstSelectedUsers.Enabled = False
             Me.btnAddUser.Enabled = False

@@ -5,6 +5,17 @@ Public Class Logging
         ErrorLog = 0
         WarningLog = 1
         InfoLog = 2
+        ' The levels the plug-ins log at; all but Off are written.
+        OnlyCritical
+        Minimal
+        Errors
+        [Error]
+        Warning
+        Basic
+        Normal
+        AdditionalInfo
+        Verbose
+        Off
     End Enum
 
     Public Shared Sub Init()
@@ -44,6 +55,9 @@ Public Class Logging
             Case DiagnosticLevel.WarningLog
                 Trace.WriteLine(Message)
             Case DiagnosticLevel.InfoLog
+                Trace.WriteLine(Message)
+            Case DiagnosticLevel.Off
+            Case Else
                 Trace.WriteLine(Message)
         End Select
     End Sub

@@ -668,8 +668,8 @@ Partial Public Class ACTPlugin
         Group = MetadataManager.ActUI.ApplicationState.CurrentGroup
 
         If Not Group Is Nothing Then
-            LicenseRows = LicenseTable.GetRows(Group)
-            BuyerOppRows = BuyerOppTable.GetRows(Group)
+            LicenseRows = LicenseTable.GetRows(Group, Nothing)
+            BuyerOppRows = BuyerOppTable.GetRows(Group, Nothing)
             ' The merge needs exactly one license row and exactly one Buyer Opp row on the
             ' current group. Zero or several rows show a message and nothing is merged.
             If LicenseRows.Count = 1 Then
@@ -708,8 +708,8 @@ Partial Public Class ACTPlugin
         Group = MetadataManager.ActUI.ApplicationState.CurrentGroup
 
         If Not Group Is Nothing Then
-            LicenseRows = LicenseTable.GetRows(Group)
-            BuyerOppRows = BuyerOppTable.GetRows(Group)
+            LicenseRows = LicenseTable.GetRows(Group, Nothing)
+            BuyerOppRows = BuyerOppTable.GetRows(Group, Nothing)
             If LicenseRows.Count = 1 Then
                 If BuyerOppRows.Count = 1 Then
                     'call merge code passing in these two rows and both custom tables.
@@ -758,13 +758,13 @@ Partial Public Class ACTPlugin
         ' The view name is lowercased and tested by substring in the order contact, company,
         ' group, opportunity. The first match wins, and any other view merges nothing.
         If LCase(MetadataManager.ActUI.CurrentViewName).Contains("contact") Then
-            mtw.MergeToWord(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
+            mtw.PerformMerge(MetadataManager.ActUI.ApplicationState.CurrentContact, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("company") Then
-            mtw.MergeToWord(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
+            mtw.PerformMerge(MetadataManager.ActUI.ApplicationState.CurrentCompany, MetadataManager.ATM(MetaDataManager.EntityTypes.Company), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("group") Then
-            mtw.MergeToWord(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
+            mtw.PerformMerge(MetadataManager.ActUI.ApplicationState.CurrentGroup, MetadataManager.ATM(MetaDataManager.EntityTypes.Group), Nothing, MergeToWord.MergeTypes.Word)
         ElseIf LCase(MetadataManager.ActUI.CurrentViewName).Contains("opportunity") Then
-            mtw.MergeToWord(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
+            mtw.PerformMerge(MetadataManager.ActUI.ApplicationState.CurrentOpportunity, MetadataManager.ATM(MetaDataManager.EntityTypes.Opportunity), Nothing, MergeToWord.MergeTypes.Word)
         Else
             Exit Sub
         End If
@@ -831,7 +831,7 @@ Partial Public Class ACTPlugin
                             ' name.
                             filename = fbd.SelectedPath & "\" & nameField.GetValue(Item) & " " & Now.ToShortDateString
                             filename = filename.Replace("/", "-")
-                            mtw.MergeToWord(Item, ent, dlg.FileName, filename, MergeToWord.MergeTypes.Word)
+                            mtw.PerformMerge(Item, ent, dlg.FileName, filename, MergeToWord.MergeTypes.Word)
                         Next
                     End If
                 End If
@@ -917,7 +917,7 @@ Partial Public Class ACTPlugin
             If Control.ModifierKeys = Keys.Control Then
                 frmQuickView.StartPosition = FormStartPosition.Manual
                 'ADDED to set the size of the form, based on the screen
-                Dim r As Rectangle = Screen.FromControl(frmQuickView).WorkingArea
+                Dim r As Rectangle = System.Windows.Forms.Screen.FromControl(frmQuickView).WorkingArea
 
                 frmQuickView.Width = 200
                 frmQuickView.Height = r.Height

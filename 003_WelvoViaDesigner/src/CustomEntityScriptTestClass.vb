@@ -44,7 +44,7 @@ Public Class CustomEntityScriptTestClass
             ' on the form.
             Me.SetContactFieldValue(currUserContact, "NextServiceId", CInt(nextServicId) + 1)
 
-            Me.SetValue(fieldName, callId)
+            Me.SetValue(fieldName) = callId
         End If
 
 

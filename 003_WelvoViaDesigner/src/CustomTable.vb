@@ -168,7 +168,7 @@ Public Class CustomTable
   ''' A manual unlock in LockInfo overrides the stored flag when read. The setter always writes
   ''' the stored flag.
   ''' </summary>
-  Friend Property IsLocked() As Boolean
+  Friend Property IsLocked() As Boolean Implements ILockableItem.IsLocked
     Get
       If Not Me.LockInfo Is Nothing Then
         If Me.LockInfo.IsManuallyUnlocked Then
@@ -319,7 +319,7 @@ Public Class CustomTable
 
 #Region " Used by new Provider "
 
-  Default Public Overrides ReadOnly Property GetRecordByID(ByVal sID As String) As Object
+  Default Public Overrides ReadOnly Property Item(ByVal sID As String) As Object
     Get
       ' The Guid constructor throws FormatException on a malformed ID. Only the first record
       ' returned is used.
@@ -861,12 +861,12 @@ Public Class CustomTable
   End Function
 
   Public Sub DeleteField(ByVal Field As Field)
-    If Field Is Nothing OrElse Field.ac Is Nothing Then
+    If Field Is Nothing OrElse Field.Field Is Nothing Then
       Exit Sub
     End If
 
     Try
-      ATM.MetadataManager.ActFwk.Fields.Delete(Field.ac)
+      ATM.MetadataManager.ActFwk.Fields.Delete(Field.Field)
     Catch e As Exception
       Log.WriteToLog("There was an error deleting the field", e, Log.DiagnosticLevel.ErrorLog)
     End Try
@@ -883,7 +883,7 @@ Public Class CustomTable
     ' same column.
     ATM.MetadataManager.ActFwk.SchemaMetaData.Reload(False)
     Dim f As New Field(Me)
-    f.ac = fd
+    f.Field = fd
 
     Dim cfd As CustomEntityFieldDescriptor
     For Each cfd In CType(Me.Manager, CustomEntityManager(Of CustomSubEntity)).GetCustomEntityFieldDescriptors
@@ -926,7 +926,7 @@ Public Class CustomTable
         For Each fd In GetFields()
           'matching is now on column name
           If fd.ColumnName = cfd.ColumnName Then
-            f.ac = fd
+            f.Field = fd
           End If
         Next
 
@@ -1075,7 +1075,7 @@ Public Class CustomTable
     End Get
   End Property
 
-  Public ReadOnly Property GetRows(ByVal Sort() As Act.Shared.Collections.SortCriteria, ByVal fc() As IFilterCriteria) As CustomEntityList(Of CustomSubEntity)
+  Public ReadOnly Property GetRows(ByVal Sort() As Act.Shared.Collections.SortCriteria, ByVal ParamArray fc() As IFilterCriteria) As CustomEntityList(Of CustomSubEntity)
     Get
       If IsDisabled Then
         Return Nothing

@@ -599,7 +599,7 @@ Public Class DefineFields
 
         ' Field actions are enabled only for a field that has an ac object and no Relationship.
         ' All others get every field link disabled.
-        If Me.Field IsNot Nothing AndAlso Me.Field.ac IsNot Nothing AndAlso Me.Field.Relationship Is Nothing Then
+        If Me.Field IsNot Nothing AndAlso Me.Field.Field IsNot Nothing AndAlso Me.Field.Relationship Is Nothing Then
             If Me.CustomTable IsNot Nothing Then
                 lnkEditField.Enabled = Me.CustomTable.CanI(MetaDataManager.EntityPermissions.EditField)
                 lnkDeleteField.Enabled = Me.CustomTable.CanI(MetaDataManager.EntityPermissions.DeleteField)
@@ -622,7 +622,7 @@ Public Class DefineFields
             If Me.CustomTable.CanI(MetaDataManager.EntityPermissions.EditField) Then
                 ' Activity and Opportunity fields are never opened for editing. The wizard opens
                 ' only when the selected item is exactly a CustomTable, not a subtype.
-                If Me.Field IsNot Nothing AndAlso Me.Field.ac IsNot Nothing AndAlso Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
+                If Me.Field IsNot Nothing AndAlso Me.Field.Field IsNot Nothing AndAlso Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Activity AndAlso Me.Field.ACTFieldType <> MetaDataManager.FieldDataTypes.Opportunity Then
 
                     Dim fw As New FieldWizard(MetadataManager)
                     If cboTable.SelectedItem.GetType Is GetType(CustomTable) Then
@@ -669,9 +669,9 @@ Public Class DefineFields
             If grdFields.Selected.Rows(0).ListObject IsNot Nothing Then
                 Dim fld As Field = DirectCast(grdFields.Selected.Rows(0).ListObject, Field)
 
-                If fld.ac IsNot Nothing Then
+                If fld.Field IsNot Nothing Then
                     Dim fs As New FieldSecurity(MetadataManager)
-                    fs.Field = fld.ac
+                    fs.Field = fld.Field
                     fs.ShowDialog(Me)
                 End If
             End If
@@ -713,7 +713,7 @@ Public Class DefineFields
     Private Sub lnkAddTable_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAddTable.LinkClicked
 
         Dim frm As New TableWizard(MetadataManager)
-        If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If frm.ShowDialog(Me) = DialogResult.OK Then
             ' Reload only on OK so the new table appears in the list.
             LoadTableList()
         End If
@@ -749,7 +749,7 @@ Public Class DefineFields
 
         Dim frm As New TableWizard(MetadataManager)
         frm.CustomTable = DirectCast(Me.ACTEntity, CustomTable)
-        If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If frm.ShowDialog(Me) = DialogResult.OK Then
             ' Reload only on OK so changes to the table's display name are shown.
             LoadTableList()
         End If

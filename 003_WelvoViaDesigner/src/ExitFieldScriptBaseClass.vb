@@ -226,7 +226,7 @@ End Class
 Public Class ScriptRunEventArgs : Inherits EventArgs
     Public Args() As Object
 
-    Public Sub New(ByVal Args() As Object)
+    Public Sub New(ByVal ParamArray Args() As Object)
         Me.Args = Args
     End Sub
 End Class
@@ -234,7 +234,7 @@ End Class
 Public Class ExitFieldScriptRunEventArgs : Inherits EventArgs
     Public Args() As Object
 
-    Public Sub New(ByVal Args() As Object)
+    Public Sub New(ByVal ParamArray Args() As Object)
         Me.Args = Args
     End Sub
 End Class

@@ -12,11 +12,12 @@ Public Interface IACTScript
         ActivityCreated
         ActivityCleared
         ViewLoaded
-        TabLoading
+        TabsLoading
         ContactChanging
         CompanyChanging
         GroupChanging
         OpportunityChanging
+        CurrentOpportunityChanged
     End Enum
 
     Sub ACT_AfterLogon(ByVal e As ScriptRunEventArgs)

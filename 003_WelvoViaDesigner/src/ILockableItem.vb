@@ -5,4 +5,5 @@ Public Interface ILockableItem
     ReadOnly Property DisabledReason As String
     Property IsDisabled As Boolean
     Property LockInfo As LockInfo
+    Property IsLocked As Boolean
 End Interface

@@ -15,7 +15,7 @@ Public Class ManageScripts
     End Sub
 
     Private Sub ManageScripts_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        grdScripts.DataSource = MetadataManager.ScriptManager(Scripting.ScriptManager.Events.ACT)
+        grdScripts.DataSource = MetadataManager.ScriptManager.Scripts(Scripting.ScriptManager.Events.ACT)
     End Sub
 
     Private Sub grdScripts_DoubleClickRow(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs) Handles grdScripts.DoubleClickRow
@@ -77,7 +77,7 @@ Public Class ManageScripts
                 ' Clearing DataSource first makes the grid rebind even if the indexer hands back
                 ' the same list, so deleted rows disappear.
                 grdScripts.DataSource = Nothing
-                grdScripts.DataSource = MetadataManager.ScriptManager(Scripting.ScriptManager.Events.ACT)
+                grdScripts.DataSource = MetadataManager.ScriptManager.Scripts(Scripting.ScriptManager.Events.ACT)
             End If
         End If
     End Sub

@@ -895,7 +895,7 @@ Public Class MetaDataManager
                               gc = New GridColumn(r.ChildTable.GetField(CStr(xr("Field"))), CInt(xr("Width")), CInt(SortType), CStr(xr("SummaryType")))
                             Else
                               Dim RelatedRelationship As Relationship = GetRelationship(RelatedFieldRelationship)
-                              gc = New GridColumn(r.ChildTable.GetField(CStr(xr("Field")), RelatedRelationship, True), CInt(xr("Width")), CInt(SortType), CStr(xr("SummaryType")))
+                              gc = New GridColumn(r.ChildTable.GetField(CStr(xr("Field")), RelatedRelationship), CInt(xr("Width")), CInt(SortType), CStr(xr("SummaryType")))
                             End If
                           End If
                           If Not gc Is Nothing Then r.AddChildGridColumn(gc)
@@ -1300,6 +1300,46 @@ Public Class MetaDataManager
     Contact = 103
     Company = 104
     Group = 105
+
+    ' The names other parts of the Designer give the same types.
+    [Boolean] = YesNo
+    Text = Character
+    [String] = Character
+    BulletedList = Character
+    CheckedListBox = Character
+    ComboBox = Character
+    GroupBy = Character
+    HTML = Memo
+    [Integer] = Number
+    Integer_32 = Number
+    NumberData = Number
+    Money = Currency
+    FinancialNumeric_20_2 = Currency
+    Percent = [Decimal]
+    Numeric_15_7 = [Decimal]
+    Day = [Date]
+    DateAndTime = DateTime
+    DayandTime = DateTime
+    TimeList = Time
+    Image = Picture
+    Image120 = Picture
+    Image75 = Picture
+    Image75_ActProperty = Picture
+    Image75_CalendarEventCategory = Picture
+  End Enum
+
+  ''' <summary>The column types that field controls check values by, as the field types they are.</summary>
+  Public Enum ACTFieldType
+    [String] = FieldDataTypes.Character
+    Int = FieldDataTypes.Number
+    Int16 = FieldDataTypes.Number
+    Int64 = FieldDataTypes.Number
+    Money = FieldDataTypes.Currency
+    [Date] = FieldDataTypes.Date
+    DateTime = FieldDataTypes.DateTime
+    NullTerminatedDate = FieldDataTypes.AnnualEvent
+    FileAs = -1
+    Any = -2
   End Enum
 
   Public Enum EntityPermissions
@@ -1318,6 +1358,15 @@ Public Class MetaDataManager
     DeleteScreen = 4096
     DeleteRelationship = 8192
     EditScript = 16384
+
+    ' The names of a locked table's permissions.
+    ModifyField = EditField
+    ModifyTable = EditTable
+    Data_FieldsAdd = CreateField
+    Data_FieldsDelete = DeleteField
+    Data_FieldsModify = EditField
+    Data_FieldsDefine = 32768
+    Data_NavBar = 65536
   End Enum
 #End Region
 

@@ -134,7 +134,7 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
 
                 case Enums.Tasks.About:
                     AboutForm aboutForm = new AboutForm();
-                    aboutForm.LogoImage = Resources.BELLEVIO_Logo;
+                    aboutForm.LogoImage = Resources.TLR_Logo;
                     aboutForm.ShowDialog(this);
                     break;
                 default:

@@ -144,9 +144,7 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
             {
                 LoggingManager.LogEvent("Attempting to save License File", "Path: " + LicenseFileManager.CurrentLicenseFilePath, TraceEventType.Information);
 
-                // Saves to DefaultLicensePath, while the log lines report CurrentLicenseFilePath;
-                // these may differ when a custom file was chosen.
-                LicenseFileManager.Save(LicenseFileManager.DefaultLicensePath);
+                LicenseFileManager.Save(LicenseFileManager.CurrentLicenseFilePath);
 
                 LoggingManager.LogEvent("Successfully saved License File", "Path: " + LicenseFileManager.CurrentLicenseFilePath, TraceEventType.Information);
             }

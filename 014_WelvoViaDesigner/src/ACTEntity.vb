@@ -31,7 +31,7 @@ Public Class ACTEntity
         End Get
     End Property
 
-    Default Public Overridable ReadOnly Property GetRecordByID(ByVal sID As String) As Object
+    Default Public Overridable ReadOnly Property Item(ByVal sID As String) As Object
         Get
             ' The Guid is parsed before the Try, so a malformed ID throws FormatException to
             ' the caller instead of returning Nothing.
@@ -115,7 +115,7 @@ Public Class ACTEntity
                         ' unset.
                         For Each des As Act.Framework.Database.FieldDescriptor In [Lib]
                             If des.ColumnName = fd.ColumnName Then
-                                f.ae = des
+                                f.Field = des
                             End If
                         Next
                     End If

@@ -89,7 +89,7 @@ Public Class ACTScriptBaseClass : Implements IACTScript
                 ViewLoaded()
             Case IACTScript.EventTypes.CurrentOpportunityChanged
 
-            Case IACTScript.EventTypes.TabLoading
+            Case IACTScript.EventTypes.TabsLoading
                 ' The tab being loaded is passed in the first argument.
                 Dim Tab As ACTTabPage = CType(e.Args(0), ACTTabPage)
                 TabLoading(Tab)

@@ -78,7 +78,7 @@ Public Class ACTTableManager
         End Get
     End Property
 
-    Public ReadOnly Property ACTTable(ByVal EntityType As MetaDataManager.EntityTypes) As ACTTable
+    Default Public ReadOnly Property Item(ByVal EntityType As MetaDataManager.EntityTypes) As ACTTable
         Get
             ' The first table of the requested type wins, in the order the constructor added them.
             For Each Entity As ACTEntity In ACTEntities
@@ -110,7 +110,7 @@ Public Class ACTTableManager
 #Region "Entity Field Functions"
     'Simulate what the Form Designer does the properly modify a field
     Public Sub AssignPicklist(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal PickList As String, ByVal isLimitToList As Boolean,
-                            ByVal isMultiSelect As Boolean, ByVal isTypeAhead As Boolean, ByVal ShowDescription As Boolean, ByVal SaveChanges As Boolean)
+                            ByVal isMultiSelect As Boolean, ByVal isTypeAhead As Boolean, ByVal ShowDescription As Boolean, Optional ByVal SaveChanges As Boolean = False)
         ' An unknown pick list name clears the field's pick list instead of assigning one.
         Dim PL As Act.Framework.PickLists.PickList = MetadataManager.ActFwk.PickLists.GetPickList(PickList)
         If Not PL Is Nothing Then
@@ -129,7 +129,7 @@ Public Class ACTTableManager
 
 
     End Sub
-    Public Sub SetDefaultValue(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal DefaultValue As String, ByVal SaveChanges As Boolean)
+    Public Sub SetDefaultValue(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal DefaultValue As String, Optional ByVal SaveChanges As Boolean = False)
         ' Default values apply only to fields that accept a character pick list; other fields are
         ' skipped.
         If Not Field Is Nothing AndAlso Field.CanBindTo(Act.Framework.PickLists.PickListType.CharacterStandard) Then
@@ -140,7 +140,7 @@ Public Class ACTTableManager
         End If
 
     End Sub
-    Public Sub SetMaxLength(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal MaxLength As Integer, ByVal SaveChanges As Boolean)
+    Public Sub SetMaxLength(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal MaxLength As Integer, Optional ByVal SaveChanges As Boolean = False)
         ' Maximum length applies only to character fields; others are skipped.
         If Not Field Is Nothing AndAlso Field.CanBindTo(Act.Framework.PickLists.PickListType.CharacterStandard) Then
             Field.Attributes(Act.Framework.Database.FieldProperty.Length) = New Act.Framework.Database.LengthAttribute(MaxLength)
@@ -149,7 +149,7 @@ Public Class ACTTableManager
             End If
         End If
     End Sub
-    Public Sub SetRequired(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal Required As Boolean, ByVal SaveChanges As Boolean)
+    Public Sub SetRequired(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal Required As Boolean, Optional ByVal SaveChanges As Boolean = False)
         If Not Field Is Nothing Then
             ' Required is stored inverted: Required = True sets AllowEmpty = False.
             Field.AllowEmpty = Not Required
@@ -166,7 +166,7 @@ Public Class ACTTableManager
             End If
         End If
     End Sub
-    Public Sub SetPrecision(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal LeftPrecision As Integer, ByVal RightPrecision As Integer, ByVal SaveChanges As Boolean)
+    Public Sub SetPrecision(ByVal Field As Act.Framework.Database.FieldDescriptor, ByVal LeftPrecision As Integer, ByVal RightPrecision As Integer, Optional ByVal SaveChanges As Boolean = False)
         If Not Field Is Nothing Then
             ' Precision is set only on numeric fields, such as 10 digits left and 2 right of the
             ' point.

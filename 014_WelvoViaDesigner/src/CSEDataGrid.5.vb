@@ -44,7 +44,7 @@ Partial Public Class CSEDataGrid
         If ShowType = ShowTypes.ResultSet Then
             cel = CustomEntityList
         ElseIf ShowType = ShowTypes.CustomTable Then
-            cel = CustomTable.GetRows()
+            cel = CustomTable.GetRows(Nothing)
         ElseIf Not ChildTable Is Nothing Then
 
             If ParentTableName = "Contact" Then
@@ -56,7 +56,7 @@ Partial Public Class CSEDataGrid
                     Dim idlist As New ArrayList
 
                     'Get the children
-                    cel = ChildTable.GetRows(ParentRecord)
+                    cel = ChildTable.GetRows(CObj(ParentRecord), Nothing)
                     If Not cel Is Nothing Then
                         ' Above 10000 direct children, records linked through relationship
                         ' fields are not merged in, and cel stays the plain child list.
@@ -106,7 +106,7 @@ Partial Public Class CSEDataGrid
                 Dim idlist As New ArrayList
 
                 'Get the children
-                cel = ChildTable.GetRows(ParentRecord)
+                cel = ChildTable.GetRows(CObj(ParentRecord), Nothing)
 
                 'Now add any records that are linked via a contact to a contact company link
 
@@ -136,7 +136,7 @@ Partial Public Class CSEDataGrid
             ElseIf ParentTableName = "Group" Then
                 Dim idList As New ArrayList
                 'Get the children
-                cel = ChildTable.GetRows(ParentRecord)
+                cel = ChildTable.GetRows(CObj(ParentRecord), Nothing)
 
                 'Now add any records that are linked via a contact to a contact company link
                 For Each r As Relationship In MetadataManager.Relationships

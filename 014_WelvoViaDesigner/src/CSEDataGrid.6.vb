@@ -29,8 +29,6 @@ Partial Public Class CSEDataGrid
 #Region "Member Variables"
 #End Region
 
-	Friend WithEvents Datagrid As UltraGrid
-
 	Private Sub CreateColumnsInGrid(ByVal Columns As List(Of GridColumn))
 		If Not Datagrid Is Nothing AndAlso _
 		   Not Datagrid.DisplayLayout Is Nothing AndAlso _
@@ -338,7 +336,7 @@ Partial Public Class CSEDataGrid
 		Loop Until reader.NodeType = XmlNodeType.None
 	End Sub
 
-	Private Sub DataGrid_AfterColPosChanged(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.AfterColPosChangedEventArgs) Handles Datagrid.AfterColPosChanged
+	Private Sub DataGrid_AfterColPosChanged(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.AfterColPosChangedEventArgs) Handles _DataGrid.AfterColPosChanged
 		Select Case e.PosChanged
 			' Only the first header in the event is copied back to the stored column list.
 			Case Infragistics.Win.UltraWinGrid.PosChanged.Sized
@@ -368,7 +366,7 @@ Partial Public Class CSEDataGrid
 	''' Rebuilds the stored group list from the grid each time focus leaves, so the saved groups
 	''' match what the user last arranged. Child and parent modes need a non-null Relationship.
 	''' </summary>
-	Private Sub DataGrid_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Datagrid.LostFocus
+	Private Sub DataGrid_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles _DataGrid.LostFocus
 		If Me.ShowType = ShowTypes.ChildRecords Then
 			Me.Relationship.ChildGridGroups.Clear()
 		ElseIf Me.ShowType = ShowTypes.ParentRecords Then

@@ -249,7 +249,7 @@ Partial Public Class CSEDataGrid
             Next
             ' Only selected rows are merged, as their bound record objects.
             ' mnuGridRightClick_Opening disables the merge items when nothing is selected.
-            merger.Merge(values, PrimaryTable, Nothing, MergeToWord.MergeTypes.Word)
+            merger.PerformMerge(values, PrimaryTable, Nothing, MergeToWord.MergeTypes.Word)
         End If
     End Sub
 
@@ -260,7 +260,7 @@ Partial Public Class CSEDataGrid
             For Each r As UltraGridRow In Datagrid.Selected.Rows
                 values.Add(r.ListObject)
             Next
-            merger.Merge(values, PrimaryTable, Nothing, MergeToWord.MergeTypes.Email)
+            merger.PerformMerge(values, PrimaryTable, Nothing, MergeToWord.MergeTypes.Email)
         End If
     End Sub
 

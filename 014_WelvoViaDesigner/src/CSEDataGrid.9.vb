@@ -227,6 +227,8 @@ Partial Public Class CSEDataGrid
 		CustomTable
 		Activities
 		Opportunities
+		PrimaryEntityActivities
+		PrimaryEntityOpportunities
 	End Enum
 End Class
 
@@ -296,6 +298,13 @@ Public Class CtrlActivator
 	Private p_Disposed As Boolean
 	Public Event Click(ByVal sender As Object, ByVal e As EventArgs)
 	Public Event MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+
+	Public Sub New(ByVal CallingCtrl As Control, ByVal Ctrl As Control)
+		p_CallingCtrl = CallingCtrl
+		p_Ctrl = Ctrl
+		AddHandler p_CallingCtrl.Click, AddressOf p_CallingCtrl_Click
+		AddHandler p_CallingCtrl.MouseMove, AddressOf p_CallingCtrl_MouseMove
+	End Sub
 
 #Region " Dispose "
 	Public Overloads Sub Dispose() Implements IDisposable.Dispose

@@ -31,7 +31,7 @@ Public Class CustomTableManager
                     Dim SubEntities As CustomEntityDescriptor() = MetadataManager.ActFwk.CustomEntities.GetCustomSubEntities
                     For Each CSE As CustomEntityDescriptor In SubEntities
                         ' Without MoreThanOneTable, only the first sub-entity is kept.
-                        If MetadataManager.ContainsFeature(Features.MoreThanOneTable) Then
+                        If MetadataManager.ContainsFeature(Globals.Features.MoreThanOneTable) Then
                             Dim CT As New CustomTable(Me, CSE.Name)
                             _Tables.Add(CT)
                         ElseIf _Tables.Count = 0 Then
@@ -62,7 +62,7 @@ Public Class CustomTableManager
 
             ' An unknown name gets a new wrapper, cached only when it has a Manager. Otherwise the
             ' result is Nothing.
-            If MetadataManager.ContainsFeature(Features.MoreThanOneTable) OrElse CustomTables.Count <= 0 Then
+            If MetadataManager.ContainsFeature(Globals.Features.MoreThanOneTable) OrElse CustomTables.Count <= 0 Then
                 Dim CT As New CustomTable(Me, Name)
                 If CT IsNot Nothing Then
                     If CT.Manager IsNot Nothing Then
@@ -84,7 +84,7 @@ Public Class CustomTableManager
     Public Function CreateNewTable(ByVal Name As String, ByVal DisplayName As String, ByVal ParentEntities As ParentEntity) As CustomTable
         Try
 
-            If MetadataManager.ContainsFeature(Features.MoreThanOneTable) OrElse CustomTables.Count <= 0 Then
+            If MetadataManager.ContainsFeature(Globals.Features.MoreThanOneTable) OrElse CustomTables.Count <= 0 Then
                 MetadataManager.ActFwk.CustomEntities.CreateCustomSubEntity(Name, DisplayName, ParentEntities, True)
                 ' Refreshes the schema so the new entity can be found by the lookup below.
                 MetadataManager.ActFwk.Fields.RefreshSchema(False)

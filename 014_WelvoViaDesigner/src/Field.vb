@@ -395,7 +395,7 @@ Public Class Field
         End Get
     End Property
 
-    Default Public ReadOnly Property LookupRecord(ByVal ID As String) As Object
+    Default Public ReadOnly Property Item(ByVal ID As String) As Object
         Get
             Dim lID As Guid
             Try
@@ -934,7 +934,7 @@ Public Class Field
                             ' Only Script children are read; other elements are passed over until
                             ' the closing Field tag.
                             Case "Script"
-                                Dim lScript As New WelvoVia.Designer.Scripting.Script()
+                                Dim lScript As New WelvoVia.Designer.Scripting.Script(Me.Entity.ATM.MetadataManager)
 
                                 lScript.Deserialize(reader)
 

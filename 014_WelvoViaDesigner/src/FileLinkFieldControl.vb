@@ -27,8 +27,8 @@ Public Class FileLinkFieldControl
         txtText.CustomEntityList = CustomEntityList
         txtText.SetPosition(CustomEntity)
         txtText.CustomFieldDescriptor = field.FieldDescriptor
-        If Not field Is Nothing AndAlso Not field.ae Is Nothing Then
-            If field.ae.AccessType = 0 OrElse field.ae.AccessType = 1 Then 'either disabled or read only
+        If Not field Is Nothing AndAlso Not field.Field Is Nothing Then
+            If field.Field.AccessType = 0 OrElse field.Field.AccessType = 1 Then 'either disabled or read only
                 InputControl.Enabled = False
             End If
         End If

@@ -107,6 +107,7 @@ Public Class Globals
     Public Shared TemplateFolder As String       'File path for the data template folder
     Public Shared ScriptsFolder As String        'File path for text scripts
     Public Shared ShowNavBarGroups As Boolean = True
+    Public Shared AllowSolutionPlace As Boolean = True
 
     Public Shared FullFeatureSet As Features
     Public Shared ExpressFeatureSet As Features
@@ -332,6 +333,12 @@ Public Class Globals
     ''' Deserialize an object
     ''' </summary>
     ''' <param name="data">string containing the serialized object</param>
+    ''' <summary>Reads an object of the given type written by the XmlSerializer.</summary>
+    Public Shared Function DeserializeObjectFromXML(ByVal data As String, ByVal Type As System.Type) As Object
+        If String.IsNullOrEmpty(data) Then Return Nothing
+        Return New System.Xml.Serialization.XmlSerializer(Type).Deserialize(New System.IO.StringReader(data))
+    End Function
+
     Public Shared Function DeserializeObject(ByVal data As String) As Object
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         Dim ms As New System.IO.MemoryStream(Convert.FromBase64String(data))

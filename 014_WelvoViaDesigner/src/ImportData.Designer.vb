@@ -7,7 +7,7 @@ Imports System.IO
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ImportData
-    Inherits Act.UI.BaseDialog
+    Inherits WelvoVia.Designer.BaseDialog
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

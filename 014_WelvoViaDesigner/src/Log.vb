@@ -71,7 +71,7 @@ Public Class Log
     End Sub
 
     <DebuggerStepThrough()> _
-    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Err As Exception, ByVal Level As DiagnosticLevel, ByVal Severity As Integer, ByVal ShowMsgBox As Boolean)
+    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Err As Exception, ByVal Level As DiagnosticLevel, Optional ByVal Severity As Integer = 0, Optional ByVal ShowMsgBox As Boolean = False)
         Dim DisplayMessage As String
         DisplayMessage = Message
 

@@ -45,9 +45,9 @@ Public Class LookupFieldControl
 
         ' NoAccess and ReadOnly both disable InputControl, and through txtTextBox_EnabledChanged
         ' that also disables btnExtra.
-        If Not Field Is Nothing AndAlso Not Field.ae Is Nothing AndAlso _
-            (Field.ae.AccessType = Column.AccessTypeNum.NoAccess OrElse _
-             Field.ae.AccessType = Column.AccessTypeNum.ReadOnly) Then
+        If Not Field Is Nothing AndAlso Not Field.Field Is Nothing AndAlso _
+            (Field.Field.AccessType = Column.AccessTypeNum.NoAccess OrElse _
+             Field.Field.AccessType = Column.AccessTypeNum.ReadOnly) Then
             InputControl.Enabled = False
         End If
 

@@ -38,9 +38,9 @@ Public Class MemoFieldControl
 
         'Editing of NumberIDs and ReferenceNos should not be allowed.
         If Not Field Is Nothing Then
-            If Not Field.ae Is Nothing Then
-                If Field.ae.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly _
-                OrElse Field.ae.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.Registry Then
+            If Not Field.Field Is Nothing Then
+                If Field.Field.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly _
+                OrElse Field.Field.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.Registry Then
                     ' InputControl is txtTextBox, so read-only and registry columns cannot be
                     ' typed into.
                     Me.InputControl.Enabled = False

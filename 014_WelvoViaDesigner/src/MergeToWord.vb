@@ -495,7 +495,7 @@ Partial Public Class MergeToWord
                 Dim rel As Relationship = Nothing
                 ' The relationship is matched on the lower-cased child table display name.
                 ' With no match, tName is looked up as a built-in entity instead.
-                For Each r As Act.Framework.ComponentModel.Relationship In PrimaryTable.Relationships
+                For Each r As Relationship In PrimaryTable.Relationships
                     If r.ChildTable.DisplayName.ToLower = tName Then
                         rel = r
                         Exit For

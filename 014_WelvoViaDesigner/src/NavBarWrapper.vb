@@ -149,7 +149,7 @@ Public Class NavBarWrapper
         Dim key As String = selGroup.GetType.GetProperty("Key").GetValue(selGroup, Nothing)
 
         If key = Text Then
-            CType(MetadataManager.ActUI, Control).BeginInvoke(CType(Sub() RaiseEvent Clicked("Nav/" & Text), b))
+            CType(MetadataManager.ActUI, Control).BeginInvoke(CType(Sub() RaiseEvent Clicked("Nav/" & Text), t))
         End If
 
     End Sub

@@ -53,7 +53,7 @@ Public Class QuickView
     Protected Overrides Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         MyBase.btnOK_Click(sender, e)
         Globals.OnEntityManagerClosed(Me, New EventArgs)
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

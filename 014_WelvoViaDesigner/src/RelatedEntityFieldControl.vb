@@ -28,8 +28,8 @@ Public Class RelatedEntityFieldControl
         Me.txtText.Enabled = False
 
         ' Fields with AddOnly or ReadOnly access are disabled as well.
-        If Not Field Is Nothing AndAlso Not Field.ae Is Nothing AndAlso _
-            (Field.ae.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.AddOnly OrElse Field.ae.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly) Then
+        If Not Field Is Nothing AndAlso Not Field.Field Is Nothing AndAlso _
+            (Field.Field.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.AddOnly OrElse Field.Field.AccessType = Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly) Then
             Me.InputControl.Enabled = False
         End If
 

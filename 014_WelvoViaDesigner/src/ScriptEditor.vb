@@ -45,7 +45,7 @@ Public Class ScriptEditor
         ' A new script is registered with ScriptManager here so that the compile on OK includes
         ' it.
         If Script Is Nothing Then
-            Script = New Scripting.Script
+            Script = New Scripting.Script(MetadataManager)
             MetadataManager.ScriptManager.AddScript(Script)
         End If
 

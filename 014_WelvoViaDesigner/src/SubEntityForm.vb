@@ -582,11 +582,11 @@ Public Class SubEntityForm
             Dim fieldControl As ACTFieldControl = CType(sender, ACTFieldControl)
             If Not fieldControl.Field Is Nothing Then
 
-                Dim fld As Act.Framework.MutableEntities.Field = fieldControl.Field
+                Dim fld As Field = fieldControl.Field
                 Me.DoDragDrop(fld, DragDropEffects.Copy)
 
             ElseIf Not fieldControl.Relationship Is Nothing Then
-                Dim rel As Act.Framework.MutableEntities.Relationship = fieldControl.Relationship
+                Dim rel As Relationship = fieldControl.Relationship
                 Me.DoDragDrop(rel, DragDropEffects.Copy)
 
             End If
@@ -993,7 +993,7 @@ Public Class SubEntityForm
             Dim scriptEditor As New ScriptEditor(MetadataManager)
             Dim scriptObject As Scripting.Script = MetadataManager.ScriptManager.Script(Me.Screen)
             If scriptObject Is Nothing Then
-                scriptObject = New WelvoVia.Designer.Scripting.Script
+                scriptObject = New WelvoVia.Designer.Scripting.Script(MetadataManager)
                 scriptObject.Screen = Screen
                 MetadataManager.ScriptManager.AddScript(scriptObject)
             End If
@@ -1161,13 +1161,13 @@ Public Class SubEntityForm
         ' relationship or grid rows first.
         Dim data As Object = e.Data.GetData(e.Data.GetFormats(True)(0))
 
-        Dim fld As Act.Framework.MutableEntities.Field = Nothing
-        Dim rel As Act.Framework.MutableEntities.Relationship = Nothing
+        Dim fld As Field = Nothing
+        Dim rel As Relationship = Nothing
 
-        If data.GetType Is GetType(Act.Framework.MutableEntities.Field) Then
-            fld = CType(data, Act.Framework.MutableEntities.Field)
-        ElseIf data.GetType Is GetType(Act.Framework.MutableEntities.Relationship) Then
-            rel = CType(data, Act.Framework.MutableEntities.Relationship)
+        If data.GetType Is GetType(Field) Then
+            fld = CType(data, Field)
+        ElseIf data.GetType Is GetType(Relationship) Then
+            rel = CType(data, Relationship)
         ElseIf data.GetType Is GetType(Infragistics.Win.UltraWinGrid.SelectedRowsCollection) AndAlso data.Count > 0 Then
             fld = data(0).ListObject
         End If
@@ -1198,13 +1198,13 @@ Public Class SubEntityForm
     Private Sub Table_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Table.DragOver
         If DesignMode Then
             Dim data As Object = e.Data.GetData(e.Data.GetFormats(True)(0))
-            Dim fld As Act.Framework.MutableEntities.Field = Nothing
-            Dim rel As Act.Framework.MutableEntities.Relationship = Nothing
+            Dim fld As Field = Nothing
+            Dim rel As Relationship = Nothing
 
-            If data.GetType Is GetType(Act.Framework.MutableEntities.Field) Then
-                fld = CType(data, Act.Framework.MutableEntities.Field)
-            ElseIf data.GetType Is GetType(Act.Framework.MutableEntities.Relationship) Then
-                rel = CType(data, Act.Framework.MutableEntities.Relationship)
+            If data.GetType Is GetType(Field) Then
+                fld = CType(data, Field)
+            ElseIf data.GetType Is GetType(Relationship) Then
+                rel = CType(data, Relationship)
             ElseIf data.GetType Is GetType(Infragistics.Win.UltraWinGrid.SelectedRowsCollection) AndAlso data.Count > 0 Then
                 fld = data(0).ListObject
             End If
@@ -1279,7 +1279,7 @@ Public Class SubEntityForm
     ''' </summary>
     ''' <param name="relationship"></param>
     ''' <remarks></remarks>
-    Public Sub AddGridToScreen(ByVal relationship As Act.Framework.MutableEntities.Relationship)
+    Public Sub AddGridToScreen(ByVal relationship As Relationship)
         AddGridToScreen(relationship, -1, -1)
     End Sub
 
@@ -1290,7 +1290,7 @@ Public Class SubEntityForm
     ''' <param name="R"></param>
     ''' <param name="C"></param>
     ''' <remarks></remarks>
-    Public Sub AddGridToScreen(ByVal relationship As Act.Framework.MutableEntities.Relationship, ByVal R As Integer, ByVal C As Integer)
+    Public Sub AddGridToScreen(ByVal relationship As Relationship, ByVal R As Integer, ByVal C As Integer)
         ' Automatic placement makes a first pass over columns 0 and 1 only, then a second over
         ' every column. Both start at row 1, so row 0 is never used. A grid placed this way spans
         ' one row and two columns.
@@ -1399,7 +1399,7 @@ Public Class SubEntityForm
     ''' </summary>
     ''' <param name="f"></param>
     ''' <remarks></remarks>
-    Public Sub AddFieldToScreen(ByVal f As Act.Framework.MutableEntities.Field)
+    Public Sub AddFieldToScreen(ByVal f As Field)
         AddFieldToScreen(f, -1, -1)
     End Sub
 
@@ -1410,7 +1410,7 @@ Public Class SubEntityForm
     ''' <param name="R"></param>
     ''' <param name="C"></param>
     ''' <remarks></remarks>
-    Private Sub AddFieldToScreen(ByVal f As Act.Framework.MutableEntities.Field, ByVal R As Integer, ByVal C As Integer)
+    Private Sub AddFieldToScreen(ByVal f As Field, ByVal R As Integer, ByVal C As Integer)
         ' Same placement rules as AddGridToScreen, except that a field always spans a single cell.
         If R = -1 AndAlso C = -1 Then
             Dim fieldAdded As Boolean = False
@@ -1631,7 +1631,7 @@ Public Class SubEntityForm
         Dim f As Integer = 0
         Dim controlsAdded As New ArrayList()
 
-        If Screen.TabOrder = Layout.Screen.TabOrderType.Horizontal Then
+        If Screen.TabOrder = WelvoVia.Designer.Layout.Screen.TabOrderType.Horizontal Then
             For row As Integer = 0 To Table.RowCount
                 For cc As Integer = 0 To Table.ColumnCount
                     Dim ctrl As Control = Table.GetControlFromPosition(cc, row)

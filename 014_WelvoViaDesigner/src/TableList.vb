@@ -57,7 +57,7 @@ Public Class TableList
 #Region " Event Handlers "
 	Private Sub grdList_BeforeGridUpdate(ByVal sender As System.Object, ByVal e As BeforeGridUpdateEventArgs) Handles grdList.BeforeGridUpdate
 		' Rows are read from the table on every grid update rather than kept from an earlier load.
-		Dim newList = Me.CustomTable.GetRows
+		Dim newList = Me.CustomTable.GetRows(Nothing)
 		grdList.CustomEntityList = newList
 	End Sub
 #End Region

@@ -31,9 +31,9 @@ Public Class TextBoxFieldControl
         txtText.CustomFieldDescriptor = Field.FieldDescriptor
 
         ' System and SystemLookup columns are shown but cannot be edited.
-        If Field IsNot Nothing AndAlso Field.FieldColumn IsNot Nothing AndAlso _
-        (Field.FieldColumn.AccessType = Column.AccessTypeNum.System OrElse _
-        Field.FieldColumn.AccessType = Column.AccessTypeNum.SystemLookup) Then
+        If Field IsNot Nothing AndAlso Field.Field IsNot Nothing AndAlso _
+        (Field.Field.AccessType = Column.AccessTypeNum.System OrElse _
+        Field.Field.AccessType = Column.AccessTypeNum.SystemLookup) Then
             InputControl.Enabled = False
         End If
         ' Built after txtText is configured. The handlers added here are removed again in CleanUp.
@@ -162,7 +162,7 @@ Public Class TextBoxFieldControl
         Try
             ' With no field or column nothing is validated, and an earlier error is not cleared
             ' either.
-            If Field Is Nothing OrElse Field.FieldColumn Is Nothing Then
+            If Field Is Nothing OrElse Field.Field Is Nothing Then
                 Return
             End If
 
@@ -170,7 +170,7 @@ Public Class TextBoxFieldControl
             ' accepted.
             ClearError()
 
-            If Not Field.FieldColumn.AllowEmpty Then
+            If Not Field.Field.AllowEmpty Then
                 ' The blank check uses the control's descriptor type, while the format check below
                 ' uses Field.ACTFieldType.
                 Select Case CType(txtText.MutableEntityFieldDescriptor.ACTFieldType, MetaDataManager.ACTFieldType)

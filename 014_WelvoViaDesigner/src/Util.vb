@@ -80,6 +80,11 @@ Public Class Encryption
     End Function
 
 
+    ''' <summary>Encrypts the locked metadata: the same cipher as Encrypt.</summary>
+    Public Shared Function EncryptUnicode(ByVal vstrTextToBeEncrypted As String, ByVal vstrEncryptionKey As String) As String
+        Return Encrypt(vstrTextToBeEncrypted, vstrEncryptionKey)
+    End Function
+
     Public Shared Function Decrypt(ByVal vstrStringToBeDecrypted As String, _
                             ByVal vstrDecryptionKey As String) As String
 
@@ -249,7 +254,7 @@ End Class
 Public Class CustomEntityContactFieldDescriptor
     Inherits PropertyDescriptor
 
-    Sub New(ByVal name As String, ByVal attr() As Attribute)
+    Sub New(ByVal name As String, Optional ByVal attr() As Attribute = Nothing)
         MyBase.New("CustomContactFD", attr)
     End Sub
 
@@ -323,7 +328,7 @@ End Class
 Public Class CustomEntityCompanyFieldDescriptor
     Inherits PropertyDescriptor
 
-    Sub New(ByVal name As String, ByVal attr() As Attribute)
+    Sub New(ByVal name As String, Optional ByVal attr() As Attribute = Nothing)
         MyBase.New("CustomCompanyFD", attr)
     End Sub
 
@@ -390,7 +395,7 @@ End Class
 Public Class CustomEntityOpportunityFieldDescriptor
     Inherits PropertyDescriptor
 
-    Sub New(ByVal name As String, ByVal attr() As Attribute)
+    Sub New(ByVal name As String, Optional ByVal attr() As Attribute = Nothing)
         MyBase.New("CustomOpportunityFD", attr)
     End Sub
 
@@ -442,7 +447,7 @@ End Class
 Public Class CustomEntityGroupFieldDescriptor
     Inherits PropertyDescriptor
 
-    Sub New(ByVal name As String, ByVal attr() As Attribute)
+    Sub New(ByVal name As String, Optional ByVal attr() As Attribute = Nothing)
         MyBase.New("CustomGroupFD", attr)
     End Sub
 
@@ -509,7 +514,7 @@ End Class
 Public Class IDFieldDescriptor
     Inherits PropertyDescriptor
 
-    Sub New(ByVal name As String, ByVal attr() As Attribute)
+    Sub New(ByVal name As String, Optional ByVal attr() As Attribute = Nothing)
         MyBase.New("RecordID", attr)
     End Sub
 
@@ -528,6 +533,10 @@ Public Class IDFieldDescriptor
             Return "ID"
         End Get
     End Property
+
+    Public Overrides Function GetValue(ByVal component As Object) As Object
+        Return CType(component, MutableEntity).ID.ToString
+    End Function
 
     Public Overrides ReadOnly Property IsReadOnly() As Boolean
         Get

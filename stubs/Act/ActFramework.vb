@@ -43,18 +43,18 @@ Namespace Act.Framework
                 If i > 0 AndAlso line.Substring(0, i).Trim.ToUpper = "NAME" Then name = line.Substring(i + 1).Trim
                 If i > 0 AndAlso line.Substring(0, i).Trim.ToUpper = "FILE" Then file = line.Substring(i + 1).Trim
             Next
-            If file = "" Then Throw New InvalidDataException(DatabasePath & " names no database file.")
+            If file = "" Then Throw New PADObjectException(DatabasePath & " names no database file.")
             file = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(DatabasePath)), file)
             If Not System.IO.File.Exists(file) Then Throw New FileNotFoundException("The database file does not exist.", file)
 
             Dim conn As String = SqlFile.ConnectionStringFor(file)
             Dim users As DataTable = SqlFile.Query(conn, "SELECT * FROM TBL_USER WHERE LOGONNAME = @p0 AND COALESCE(PASSWORD, '') = @p1 AND STATUS = 'Active'", UserName, If(Password, ""))
-            If users.Rows.Count = 0 Then Throw New UnauthorizedAccessException("The user name or password is incorrect for the database " & name & ".")
+            If users.Rows.Count = 0 Then Throw New InvalidLogonException("The user name or password is incorrect for the database " & name & ".")
             SqlFile.Execute(conn, "UPDATE TBL_USER SET LASTLOGONDATE = datetime('now') WHERE USERID = @p0", users.Rows(0)("USERID"))
 
             ConnectionString = conn
             _CurrentDatabase = name
-            _CurrentUser = New User(users.Rows(0))
+            _CurrentUser = User.FromRow(Me, users.Rows(0))
             _SessionManager = New SessionManager(New CommandLoader(conn))
             _Contacts = New ContactManager(Me)
             _Companies = New CompanyManager(Me)

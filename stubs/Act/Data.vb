@@ -60,6 +60,7 @@ Namespace Act.Data
             Using cn As New SqliteConnection(ConnectionString), cmd As SqliteCommand = Command(cn, SQL, Values), da As New SqliteDataAdapter(cmd)
                 Try
                     da.Fill(table)
+                    table.ExtendedProperties("ConnectionString") = ConnectionString
                 Catch ex As SqliteException
                     Throw Translated(ex)
                 End Try
@@ -98,6 +99,7 @@ Namespace Act.Data
     ''' <summary>The T-SQL idioms callers send, written for SQLite.</summary>
     Friend Module TSql
         Public Function Translate(ByVal SQL As String) As String
+            SQL = Regex.Replace(SQL, "^\s*EXEC(UTE)?\s+(\w+)\s*;?\s*$", "SELECT * FROM $2", RegexOptions.IgnoreCase)
             SQL = Regex.Replace(SQL, "\bDATEPART\s*\(\s*(\w+)\s*,\s*([^()]*)\)", AddressOf DatePart, RegexOptions.IgnoreCase)
             SQL = Regex.Replace(SQL, "\bGETUTCDATE\(\)\s*([-+])\s*(\d+(\.\d+)?)", "datetime('now', '$1$2 days')", RegexOptions.IgnoreCase)
             SQL = Regex.Replace(SQL, "\bGETDATE\(\)\s*([-+])\s*(\d+(\.\d+)?)", "datetime('now', 'localtime', '$1$2 days')", RegexOptions.IgnoreCase)
@@ -162,6 +164,8 @@ Namespace Act.Data
                     ' These keep column rights, reporting functions, sync views, key indexes and CLR
                     ' objects, none of which this database has: there is nothing to rebuild.
                 Case Else
+                    ' A procedure that returns rows is a view of its name: the query reads it.
+                    If SqlFile.Query(ConnectionString, "SELECT name FROM sqlite_master WHERE type = 'view' AND name = @p0 COLLATE NOCASE", m.Groups(2).Value).Rows.Count > 0 Then Return False
                     Throw New ProcessorException("Could not find stored procedure '" & m.Groups(2).Value & "'.", Nothing)
             End Select
             Return True

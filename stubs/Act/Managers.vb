@@ -18,9 +18,14 @@ Namespace Act.Framework.MutableEntities
         Public Function GetFieldDescriptors() As DBFieldDescriptor()
             Dim result As New List(Of DBFieldDescriptor)
             For Each row As DataRow In Framework.Query("SELECT * FROM TBL_SYSFIELD WHERE ENTITYNAME = @p0 ORDER BY FIELDID", EntityName).Rows
-                result.Add(New DBFieldDescriptor(row))
+                result.Add(NewFieldDescriptor(row))
             Next
             Return result.ToArray
+        End Function
+
+        ''' <summary>The entity's own kind of descriptor of a field (ContactFieldDescriptor...), as ACT! hands out.</summary>
+        Friend Overridable Function NewFieldDescriptor(ByVal row As DataRow) As DBFieldDescriptor
+            Return New DBFieldDescriptor(row)
         End Function
     End Class
 
@@ -32,8 +37,8 @@ Namespace Act.Framework.ComponentModel
     Public Class DBFieldDescriptor
         Inherits PropertyDescriptor
 
-        Friend ReadOnly TableName As String
-        Friend ReadOnly ColumnName As String
+        Public ReadOnly TableName As String
+        Public ReadOnly ColumnName As String
         Friend ReadOnly ActDataType As String
         Friend ReadOnly PhysicalDataType As String
         Friend ReadOnly PickListID As String
@@ -82,10 +87,12 @@ Namespace Act.Framework.ComponentModel
         End Property
 
         Public Overrides Function GetValue(ByVal component As Object) As Object
+            If TypeOf component Is EntityRecord Then Return CType(component, EntityRecord).GetValue(Me)
             Throw New NotSupportedException("No entity type of this stand-in holds " & Name & " yet.")
         End Function
 
         Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
+            If TypeOf component Is EntityRecord Then CType(component, EntityRecord).SetValue(Me, value) : Return
             Throw New NotSupportedException("No entity type of this stand-in holds " & Name & " yet.")
         End Sub
 
@@ -158,7 +165,7 @@ Namespace Act.Framework.Activities
         Public Function GetActivityTypes() As ActivityType()
             Dim result As New List(Of ActivityType)
             For Each row As DataRow In Framework.Query("SELECT * FROM TBL_ACTIVITYTYPE ORDER BY ACTIVITYTYPEID").Rows
-                result.Add(New ActivityType With {.Name = CStr(row("NAME"))})
+                result.Add(New ActivityType With {.Name = CStr(row("NAME")), .ActivityTypeId = CInt(row("ACTIVITYTYPEID")), .IsActive = CBool(row("ISACTIVE"))})
             Next
             Return result.ToArray
         End Function
@@ -210,7 +217,7 @@ Namespace Act.Framework.PickLists
     End Class
 
     Public Class PickList
-        Public ReadOnly Property Items As New List(Of PickListItem)
+        Public ReadOnly Property Items As New PickListItemCollection
     End Class
 
     Public Class PickListItem
@@ -235,7 +242,7 @@ Namespace Act.Framework.CustomEntities
     End Class
 
     Public Class CustomSubEntityManager(Of T As CustomSubEntity)
-        Inherits MutableEntities.MutableEntityManager
+        Inherits CustomEntityManager(Of T)
         Friend Sub New(ByVal Framework As ActFramework, ByVal EntityName As String)
             MyBase.New(Framework, EntityName)
         End Sub

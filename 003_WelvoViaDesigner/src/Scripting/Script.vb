@@ -180,7 +180,7 @@ Public Class Script : Implements ILockableItem
         End Set
     End Property
 
-    Public Property IsLocked() As Boolean
+    Public Property IsLocked() As Boolean Implements ILockableItem.IsLocked
         Get
             If Not Me.LockInfo Is Nothing AndAlso Me.LockInfo.IsManuallyUnlocked Then Return False
             Return _IsLocked

@@ -84,7 +84,7 @@ Namespace Scripting
         ''' Scripts are matched by reference. The list is a new copy, so changing it does not change
         ''' the managed scripts.
         ''' </summary>
-        Default Public ReadOnly Property Scripts(ByVal Screen As Layout.Screen) As List(Of Scripting.Script)
+        Public ReadOnly Property Scripts(ByVal Screen As Layout.Screen) As List(Of Scripting.Script)
             Get
                 Dim S As New List(Of Script)
                 For Each Script As Script In _Scripts
@@ -105,7 +105,7 @@ Namespace Scripting
                 Return S
             End Get
         End Property
-        Default Public ReadOnly Property Scripts(ByVal TriggerEvent As Events) As List(Of Scripting.Script)
+        Public ReadOnly Property Scripts(ByVal TriggerEvent As Events) As List(Of Scripting.Script)
             Get
                 Dim S As New List(Of Script)
                 For Each Script As Script In _Scripts
@@ -164,7 +164,7 @@ Namespace Scripting
             End Get
         End Property
 
-        Public ReadOnly Property GetIScript(ByVal SubEntityForm As SubEntityForm) As Scripting.IScript
+        Public ReadOnly Property GetIScript(ByVal SubEntityForm As SubEntityForm) As IScript
             Get
                 ' Without the Scripting feature, or before a successful compile, no screen script
                 ' is created.
@@ -193,7 +193,7 @@ Namespace Scripting
 
             End Get
         End Property
-        Public ReadOnly Property GetIACTScript(ByVal Script As Scripting.Script) As Scripting.IACTScript
+        Public ReadOnly Property GetIACTScript(ByVal Script As Scripting.Script) As IACTScript
             Get
                 If Assembly IsNot Nothing Then
 
@@ -234,7 +234,7 @@ Namespace Scripting
             End Get
         End Property
 
-        Public ReadOnly Property GetIExitFieldScript(ByVal Script As Scripting.Script) As Scripting.IExitFieldScript
+        Public ReadOnly Property GetIExitFieldScript(ByVal Script As Scripting.Script) As IExitFieldScript
             Get
                 ' Unlike GetIACTScript, this checks the Scripting feature. Creation and cast
                 ' errors are not caught here and reach the caller.
@@ -450,7 +450,7 @@ Namespace Scripting
                 If Not Script Is Nothing Then
                     ' Instances come from the ScriptManager held by MetadataManager, so that
                     ' manager's cache decides whether a script object is reused.
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         ' A failing script is logged and the remaining ACT scripts still run.
                         Try
@@ -467,7 +467,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_BeforeLogOff(New ScriptRunEventArgs)
@@ -483,7 +483,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.ViewLoaded, New ScriptRunEventArgs)
@@ -499,7 +499,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ' Changing events go through ACT_OtherEventOccured with an event type,
@@ -516,7 +516,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_CurrentContactChanged(New ScriptRunEventArgs)
@@ -532,7 +532,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.CompanyChanging, New ScriptRunEventArgs)
@@ -547,7 +547,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_CurrentCompanyChanged(New ScriptRunEventArgs)
@@ -562,7 +562,7 @@ Namespace Scripting
         Private Sub ACTUI_CurrentGroupChanging(ByVal sender As Object, ByVal e As EventArgs)
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.GroupChanging, New ScriptRunEventArgs)
@@ -577,7 +577,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_CurrentGroupChanged(New ScriptRunEventArgs)
@@ -593,7 +593,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.OpportunityChanging, New ScriptRunEventArgs)
@@ -608,7 +608,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_CurrentOpportunityChanged(New ScriptRunEventArgs)
@@ -624,7 +624,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ' The created history reaches the script through the event arguments.
@@ -640,7 +640,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ' The deleted history is not passed on; scripts get empty event
@@ -658,7 +658,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         ' The opportunity is looked up once per script and outside the Try. An
                         ' exception from the lookup ends the handler, and the remaining scripts
@@ -677,7 +677,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.OpportunityDeleted, New ScriptRunEventArgs)
@@ -693,7 +693,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.ActivityCreated, New ScriptRunEventArgs(Activity))
@@ -708,7 +708,7 @@ Namespace Scripting
             For Each Script As Scripting.Script In Scripts(Events.ACT)
                 If Not Script Is Nothing AndAlso Script.TriggerEvent <> Events.Screen Then
 
-                    Dim ACTS As Scripting.IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
+                    Dim ACTS As IACTScript = MetadataManager.ScriptManager.GetIACTScript(Script)
                     If ACTS IsNot Nothing Then
                         Try
                             ACTS.ACT_OtherEventOccured(IACTScript.EventTypes.ActivityCleared, New ScriptRunEventArgs(Activity))

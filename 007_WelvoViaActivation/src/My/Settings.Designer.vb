@@ -46,7 +46,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://service.example/activation/activation.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8731/activation/activation.asmx")>  _
         Public ReadOnly Property WelvoVia_Activation_wsActivation_Activation() As String
             Get
                 Return CType(Me("WelvoVia_Activation_wsActivation_Activation"),String)

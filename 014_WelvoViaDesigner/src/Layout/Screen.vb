@@ -223,7 +223,7 @@ Public Class Screen
             C.Serialize(xw)
         Next
         ' Scripts follow the controls. Deserialize accepts both in any order.
-        For Each S As Scripting.Script In Me.MetadataManager.ScriptManager.Item(Me)
+        For Each S As Scripting.Script In Me.MetadataManager.ScriptManager.Scripts(Me)
             S.Serialize(xw)
         Next
         xw.WriteEndElement()
@@ -273,7 +273,7 @@ Public Class Screen
                                     Me.AddControl(C)
                                     C.Deserialize(reader)
                                 Case "Script"
-                                    Dim S As New Scripting.Script()
+                                    Dim S As New Scripting.Script(_MetadataManager)
                                     S.Screen = Me
                                     S.Deserialize(reader)
                                     Me.MetadataManager.ScriptManager.AddScript(S)

@@ -23,6 +23,7 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Listbar
         OutlookNavigationPane
         VisualStudio2005Toolbox
+        Toolbox
     End Enum
 
     Public Enum UltraExplorerBarViewStyle

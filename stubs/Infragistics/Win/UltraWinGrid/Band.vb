@@ -213,7 +213,7 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class UltraGridColumn
-        Private ReadOnly _key As String
+        Private _key As String
         Private _width As Integer = 100
         Private _hidden As Boolean
         Private _sortIndicator As SortIndicator
@@ -228,10 +228,13 @@ Namespace Infragistics.Win.UltraWinGrid
             Me.New(key)
         End Sub
 
-        Public ReadOnly Property Key As String
+        Public Property Key As String
             Get
                 Return _key
             End Get
+            Set(ByVal value As String)
+                _key = value
+            End Set
         End Property
 
         Public Property Index As Integer
@@ -409,7 +412,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Band.Changed(True)
         End Sub
 
-        Friend Sub Remove(ByVal column As UltraGridColumn)
+        Public Sub Remove(ByVal column As UltraGridColumn)
             column.SetSort(SortIndicator.None, False)
             Members.Remove(column)
             Band.Changed(True)

@@ -46,6 +46,8 @@ Namespace Infragistics.Win.UltraWinGrid
         Currency
         CheckBox
         Button
+        TextBox
+        HTMLUIElement
     End Enum
 
     Public Enum FilterLogicalOperator
@@ -163,6 +165,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Bottom = 2
         BottomFixed = 4
         RootRowsFootersOnly = 8
+        GroupByRowsFooter = 16
     End Enum
 
     Public Enum ButtonDisplayStyle

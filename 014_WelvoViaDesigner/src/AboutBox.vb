@@ -1,0 +1,18 @@
+''' <summary>The product's name and version (of the entry assembly when one is given).</summary>
+Public Class AboutBox
+    Private ReadOnly MetadataManager As MetaDataManager
+
+    Public Sub New(ByVal MetadataManager As MetaDataManager)
+        InitializeComponent()
+        Me.MetadataManager = MetadataManager
+    End Sub
+
+    Public Property AppEntryAssembly As Reflection.Assembly
+    Public Property AppTitle As String = "WelvoVia Designer"
+
+    Private Sub AboutBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim a As Reflection.Assembly = If(AppEntryAssembly, GetType(AboutBox).Assembly)
+        Me.Title = "About " & AppTitle
+        lblInfo.Text = AppTitle & vbCrLf & "Version " & a.GetName.Version.ToString & vbCrLf & Constants.COMPANYNAME
+    End Sub
+End Class

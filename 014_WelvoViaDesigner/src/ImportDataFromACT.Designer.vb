@@ -1,0 +1,46 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ImportDataFromACT
+    Inherits BaseDialog
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblInfo = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        '
+        'lblInfo
+        '
+        Me.lblInfo.Location = New System.Drawing.Point(12, 52)
+        Me.lblInfo.Size = New System.Drawing.Size(396, 60)
+        Me.lblInfo.Text = "Moves the data of ACT! fields into the fields of a custom table."
+        Me.lblInfo.Name = "lblInfo"
+        '
+        'ImportDataFromACT
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(420, 200)
+        Me.Controls.Add(Me.lblInfo)
+        Me.Name = "ImportDataFromACT"
+        Me.Text = "WelvoVia Designer Migrate Data"
+        Me.Title = "WelvoVia Designer Migrate Data"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblInfo As System.Windows.Forms.Label
+End Class
