@@ -25,6 +25,7 @@ Partial Class Dashboard
         Me.btnPrint = New System.Windows.Forms.ToolStripButton
         Me.btnPreferences = New System.Windows.Forms.ToolStripButton
         Me.btnColors = New System.Windows.Forms.ToolStripButton
+        Me.btnHelp = New System.Windows.Forms.ToolStripButton
         Me.btnAbout = New System.Windows.Forms.ToolStripButton
         Me.stsMain = New System.Windows.Forms.StatusStrip
         Me.lblStatus = New System.Windows.Forms.ToolStripStatusLabel
@@ -36,7 +37,7 @@ Partial Class Dashboard
         '
         'tlbMain
         '
-        Me.tlbMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnNew, Me.btnOpen, Me.btnSave, Me.btnRefresh, Me.btnPrint, Me.btnPreferences, Me.btnColors, Me.btnAbout})
+        Me.tlbMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnNew, Me.btnOpen, Me.btnSave, Me.btnRefresh, Me.btnPrint, Me.btnPreferences, Me.btnColors, Me.btnHelp, Me.btnAbout})
         Me.tlbMain.Name = "tlbMain"
         '
         'btnNew
@@ -87,6 +88,13 @@ Partial Class Dashboard
         Me.btnColors.Text = "Colors"
         Me.btnColors.ToolTipText = "Dashboard colors"
         '
+        'btnHelp
+        '
+        Me.btnHelp.Image = My.Resources.tlbrHelp
+        Me.btnHelp.Name = "btnHelp"
+        Me.btnHelp.Text = "Help"
+        Me.btnHelp.ToolTipText = "Getting started"
+        '
         'btnAbout
         '
         Me.btnAbout.Image = My.Resources.tlbrAbout
@@ -132,6 +140,7 @@ Partial Class Dashboard
     Friend WithEvents btnPrint As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnPreferences As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnColors As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnHelp As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnAbout As System.Windows.Forms.ToolStripButton
     Friend WithEvents stsMain As System.Windows.Forms.StatusStrip
     Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel

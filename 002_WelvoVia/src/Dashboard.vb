@@ -309,6 +309,14 @@ Public Class Dashboard
         grdDashboard.Visible = True
     End Sub
 
+    ''' <summary>
+    ''' The grid hides itself while it resizes and then restores what Visible said before, which
+    ''' is False while the window is not shown yet; so it is shown again with the dashboard.
+    ''' </summary>
+    Private Sub Dashboard_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then MakeDashboardGridVisible()
+    End Sub
+
 #End Region
 
 #Region " Output "
@@ -433,6 +441,11 @@ Public Class Dashboard
             grdDashboard.TextColor = dlg.TextColor
             grdDashboard.Refresh()
         End If
+    End Sub
+
+    Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+        Dim dlg As New GettingStartedWizard(Me)
+        dlg.ShowDialog(Me.ParentForm)
     End Sub
 
     Private Sub btnAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAbout.Click

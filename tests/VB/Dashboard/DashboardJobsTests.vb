@@ -1,0 +1,232 @@
+Imports System.IO
+Imports System.Reflection
+Imports WelvoVia
+Imports Infragistics.Win.UltraWinExplorerBar
+
+''' <summary>
+''' D2, D4, D5 and D7: the dashboard's own jobs in its window, with ACT! panels on the demo database.
+''' </summary>
+Public Class DashboardJobsTests
+    Implements IDisposable
+
+    Private ReadOnly Demo As New DemoDashboard
+    Private ReadOnly Window As New Form With {.Width = 900, .Height = 700}
+    Private ReadOnly Dash As New Dashboard With {.Dock = DockStyle.Fill}
+    Private ReadOnly OldSettings As String
+
+    ''' <summary>The dashboard shown in a window: the activation wizard is closed unactivated, then
+    ''' the test sets the edition by its own call.</summary>
+    Public Sub New()
+        Globals.Args.Clear()
+        If File.Exists(Globals.GlobalSettingsPath) Then
+            OldSettings = File.ReadAllText(Globals.GlobalSettingsPath)
+            File.Delete(Globals.GlobalSettingsPath)
+        End If
+        Window.Controls.Add(Dash)
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is Activate Then f.DialogResult = DialogResult.Cancel)
+            Window.Show()
+            Assert.True(DialogDriver.WaitFor(Function() Globals.Edition = "None"))
+        End Using
+        DemoDashboard.SetEdition("Manager")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Window.Close()
+        Demo.Dispose()
+        Globals.SavesFolder = Nothing
+        If OldSettings Is Nothing Then File.Delete(Globals.GlobalSettingsPath) Else File.WriteAllText(Globals.GlobalSettingsPath, OldSettings)
+    End Sub
+
+    Private ReadOnly Property Grid() As DashboardGrid
+        Get
+            Return Dash.Controls.OfType(Of DashboardGrid).Single()
+        End Get
+    End Property
+
+    Private Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
+        Return CType(Parent.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>Raises a control's own Click (or DoubleClick, DragDrop...) as a user's action would.</summary>
+    Private Shared Sub Raise(ByVal Target As Control, ByVal OnEvent As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(OnEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, New Object() {e})
+    End Sub
+
+    ''' <summary>Answers the Panel Wizard: picks the component and the style, accepts the
+    ''' component's preferences as they are, and finishes.</summary>
+    Private Shared Function WizardAnswers(ByVal ComponentName As String, ByVal StyleType As String) As Action(Of Form)
+        Return Sub(f)
+                   If TypeOf f Is PanelWizard Then
+                       f.BeginInvoke(Sub()
+                                         Dim Next1 As Button = Find(Of Button)(f, "btnNext")
+                                         Dim Tabs As TabControl = Find(Of TabControl)(f, "TabControl")
+                                         If Tabs.SelectedTab.Text = "Welcome" Then Next1.PerformClick()
+                                         Dim List As UltraExplorerBar = Find(Of UltraExplorerBar)(f, "lstComponents")
+                                         List.ActiveItem = List.Groups.Cast(Of UltraExplorerBarGroup).SelectMany(Function(g) g.Items.Cast(Of UltraExplorerBarItem)).First(Function(i) i.Text = ComponentName)
+                                         Next1.PerformClick()
+                                         Find(Of FlowLayoutPanel)(f, "pnlDisplayTypes").Controls.OfType(Of RadioButton).First(Function(r) r.Text = StyleType).Checked = True
+                                         Next1.PerformClick()
+                                         Find(Of Button)(f, "btnOK").PerformClick()
+                                     End Sub)
+                   ElseIf TypeOf f Is BaseDialog Then
+                       ' The component's preferences dialog.
+                       f.BeginInvoke(Sub() f.DialogResult = DialogResult.OK)
+                   End If
+               End Sub
+    End Function
+
+    Private Sub AddRow(ByVal ComponentName As String, ByVal StyleType As String)
+        Using d As New DialogDriver(WizardAnswers(ComponentName, StyleType))
+            Raise(Find(Of PictureBox)(Grid, "picAddStrip"), "OnClick", EventArgs.Empty)
+            Assert.Empty(d.Messages)
+        End Using
+        Dim Added As BasePanel = Grid.CellPanel(Grid.NumStrips - 1, 0)
+        Assert.True(DialogDriver.WaitFor(Function() Not Added.Refreshing AndAlso Added.DisplayStyle IsNot Nothing AndAlso Added.DisplayStyle.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub TheLayoutIsBuiltThroughThePanelWizardAndEditedOnThePanels()
+        AddRow("Company", "List")
+        Dim Companies As BasePanel = Grid.CellPanel(1, 0)
+        Assert.Equal("Company", Companies.Component.Name)
+        Assert.Equal("Company List", Companies.Title)
+        Assert.NotEmpty(DemoDashboard.Column(Companies.DisplayStyle, "Company"))
+
+        ' Ctrl-drop of its title on the first (blank) panel's title puts a copy there.
+        Dim Blank As BasePanel = Grid.CellPanel(0, 0)
+        Raise(Find(Of Label)(Blank, "lblName"), "OnDragDrop", New DragEventArgs(New DataObject(Companies), 8, 0, 0, DragDropEffects.All, DragDropEffects.Move))
+        Dim Copy As BasePanel = Grid.CellPanel(0, 0)
+        Assert.NotSame(Blank, Copy)
+        Assert.NotSame(Companies.Component, Copy.Component)
+        Assert.Equal("Company", Copy.Component.Name)
+
+        ' A plain drop swaps the two panels.
+        Raise(Find(Of Label)(Copy, "lblName"), "OnDragDrop", New DragEventArgs(New DataObject(Companies), 0, 0, 0, DragDropEffects.All, DragDropEffects.Move))
+        Assert.Same(Companies, Grid.CellPanel(0, 0))
+        Assert.Same(Copy, Grid.CellPanel(1, 0))
+
+        ' Double-click on the title renames the panel.
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is ChangePanelName Then f.BeginInvoke(Sub()
+                                                                                                   CType(f, ChangePanelName).PanelTitle = "Customers"
+                                                                                                   f.DialogResult = DialogResult.OK
+                                                                                               End Sub))
+            Raise(Find(Of Label)(Companies, "lblName"), "OnDoubleClick", EventArgs.Empty)
+        End Using
+        Assert.Equal("Customers", Companies.Title)
+
+        ' Closing removes the panel and its emptied row; the last panel cannot be closed.
+        Raise(Find(Of PictureBox)(Copy, "picClose"), "OnClick", EventArgs.Empty)
+        Assert.Equal(1, Grid.NumStrips)
+        Raise(Find(Of PictureBox)(Companies, "picClose"), "OnClick", EventArgs.Empty)
+        Assert.Same(Companies, Grid.CellPanel(0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub TheWizardRefusesToGoOnWithoutAComponent()
+        Dim Driver As DialogDriver = Nothing
+        Driver = New DialogDriver(Sub(f)
+                                      If TypeOf f Is PanelWizard Then f.BeginInvoke(Sub()
+                                                                                        Dim Next1 As Button = Find(Of Button)(f, "btnNext")
+                                                                                        If Find(Of TabControl)(f, "TabControl").SelectedTab.Text = "Welcome" Then Next1.PerformClick()
+                                                                                        Next1.PerformClick()
+                                                                                        f.DialogResult = DialogResult.Cancel
+                                                                                    End Sub)
+                                  End Sub)
+        Using Driver
+            Raise(Find(Of PictureBox)(Grid, "picAddStrip"), "OnClick", EventArgs.Empty)
+        End Using
+        Assert.Equal({"You must select a component!"}, Driver.Messages)
+        Assert.IsType(Of BlankPanel)(Grid.CellPanel(1, 0))
+    End Sub
+
+    <Fact>
+    Public Sub PrintingWritesThePanelsRecordsToPdfAndExcel()
+        AddRow("Company", "List")
+        Dim Companies As String() = DemoDashboard.Column(Grid.CellPanel(1, 0).DisplayStyle, "Company")
+
+        ' The print setup keeps the chosen panels and page breaks in the dashboard's print options.
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is PrintSetup Then f.BeginInvoke(Sub()
+                                                                                             Dim Panels As ListView = Find(Of ListView)(f, "lstControls")
+                                                                                             Panels.Items(1).Selected = True
+                                                                                             Raise(Find(Of Button)(f, "btnAdd"), "OnClick", EventArgs.Empty)
+                                                                                             Raise(Find(Of Button)(f, "btnInsertPageBreak"), "OnClick", EventArgs.Empty)
+                                                                                             f.Close()
+                                                                                         End Sub))
+            CType(Dash.Controls.OfType(Of ToolStrip).First(Function(t) t.Name = "tlbMain").Items("btnPrint"), ToolStripButton).PerformClick()
+        End Using
+        Assert.Equal(New Object() {Grid.CellPanel(1, 0).ID, "-PageBreak-"}, Dash.PrintOptions.PrintItems.ToArray())
+
+        Dim Folder As String = Path.Combine(Demo.Folder, "out")
+        Directory.CreateDirectory(Folder)
+        Dim Pdf As New InfragisticsPDFPrintProvider(Grid)
+        Pdf.PDFFilename = Path.Combine(Folder, "dash.pdf")
+        Dash.PrintProvider = Pdf
+        Pdf.Print()
+        Dim Excel As New ExcelPrintProvider(Grid)
+        Excel.Filename = Path.Combine(Folder, "dash.xls")
+        Dash.PrintProvider = Excel
+        Excel.Print()
+
+        Dim PdfText As String = File.ReadAllText(Pdf.PDFFilename, Text.Encoding.GetEncoding(28591))
+        Dim Workbook As String = File.ReadAllText(Path.Combine(Folder, "dash.xls"))
+        For Each Company As String In Companies
+            Assert.Contains(Company, PdfText)
+            Assert.Contains(Company, Workbook)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AScheduledRunWritesTheNamedDashboardAndExits()
+        ' New asks whether to save the current dashboard, then starts the Panel Wizard on its one panel.
+        Using d As New DialogDriver(WizardAnswers("Company", "List"))
+            CType(Dash.Controls.OfType(Of ToolStrip).First(Function(t) t.Name = "tlbMain").Items("btnNew"), ToolStripButton).PerformClick()
+            Assert.Equal({"Do you want to save the current dashboard first?"}, d.Messages)
+        End Using
+        Assert.Equal(1, Grid.NumStrips)
+        Assert.Equal("Company List", Grid.CellPanel(0, 0).Title)
+        Dim Saved As String = Path.Combine(Demo.Folder, "Companies.xml")
+        Dash.SaveDashboard(Saved)
+        Window.Close()
+        Dim Pdf As String = Path.Combine(Demo.Folder, "Companies.pdf")
+
+        Driver.Main(New String() {"/f" & Demo.Pad, "/uAdmin", "/padmin", "/d" & Saved, "/o" & Pdf})
+        Globals.Args.Clear()
+
+        ' The run checks the activation itself, so its panels stay empty while it is locked.
+        Assert.Equal("None", Globals.Edition)
+        Assert.Contains("Company List", File.ReadAllText(Pdf, Text.Encoding.GetEncoding(28591)))
+    End Sub
+
+    <Fact>
+    Public Sub PreferencesAndColoursAreKept()
+        Dim Toolbar As ToolStrip = Dash.Controls.OfType(Of ToolStrip).First(Function(t) t.Name = "tlbMain")
+        Dim Saves As String = Path.Combine(Demo.Folder, "saves")
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is Preferences Then f.BeginInvoke(Sub()
+                                                                                              Dim p As Preferences = CType(f, Preferences)
+                                                                                              Find(Of CheckBox)(f, "chkDisableRefresh").Checked = False
+                                                                                              Find(Of NumericUpDown)(f, "txtRefreshInterval").Value = 45
+                                                                                              p.DashSavesPath = Saves
+                                                                                              p.StartupDash = "/tmp/Named.xml"
+                                                                                              f.DialogResult = DialogResult.OK
+                                                                                          End Sub))
+            CType(Toolbar.Items("btnPreferences"), ToolStripButton).PerformClick()
+        End Using
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is SelectDashColors Then f.BeginInvoke(Sub()
+                                                                                                   CType(f, SelectDashColors).Color1 = Color.Navy
+                                                                                                   CType(f, SelectDashColors).TextColor = Color.White
+                                                                                                   f.DialogResult = DialogResult.OK
+                                                                                               End Sub))
+            CType(Toolbar.Items("btnColors"), ToolStripButton).PerformClick()
+        End Using
+
+        Assert.Equal(45, Dash.RefreshInterval)
+        Assert.Equal(Saves, Globals.SavesFolder)
+        Assert.Equal(Color.Navy.ToArgb, Grid.Color1.ToArgb)
+        Assert.Equal(Color.White.ToArgb, Grid.TextColor.ToArgb)
+        Dim Settings As New Xml.XmlDocument
+        Settings.Load(Globals.GlobalSettingsPath)
+        Assert.Equal("45", Settings.DocumentElement.GetAttribute("RefreshInterval"))
+        Assert.Equal("/tmp/Named.xml", Settings.DocumentElement.GetAttribute("StartupDash"))
+    End Sub
+
+End Class
