@@ -197,6 +197,37 @@ Public Class DashboardJobsTests
         Assert.Contains("Company List", File.ReadAllText(Pdf, Text.Encoding.GetEncoding(28591)))
     End Sub
 
+    ''' <summary>Shows a second dashboard as the program starts one, and returns the messages it showed.</summary>
+    Private Shared Function StartAnother(ByRef Started As Dashboard) As List(Of String)
+        Dim Other As New Form
+        Started = New Dashboard With {.Dock = DockStyle.Fill}
+        Other.Controls.Add(Started)
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is Activate Then f.DialogResult = DialogResult.Cancel)
+            Other.Show()
+            DialogDriver.WaitFor(Function() False, 2)
+            Return d.Messages
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheLastDashboardOpensAtStartAndAMissingNamedOneIsReported()
+        AddRow("Company", "List")
+        Dim Saved As String = Path.Combine(Demo.Folder, "Last.xml")
+        Dash.SaveDashboard(Saved)
+
+        Dim Started As Dashboard = Nothing
+        Assert.Empty(StartAnother(Started))
+        Assert.Equal(Saved, Started.LastOpenedDash)
+        Assert.Equal("Company List", Started.Controls.OfType(Of DashboardGrid).Single().CellPanel(1, 0).Title)
+        Started.ParentForm.Close()
+
+        Dim Missing As String = Path.Combine(Demo.Folder, "Gone.xml")
+        Dash.StartupDash = Missing
+        Dash.SaveGlobalSettings()
+        Assert.Equal({"The startup dashboard " & Missing & " could not be found."}, StartAnother(Started))
+        Started.ParentForm.Close()
+    End Sub
+
     <Fact>
     Public Sub PreferencesAndColoursAreKept()
         Dim Toolbar As ToolStrip = Dash.Controls.OfType(Of ToolStrip).First(Function(t) t.Name = "tlbMain")
