@@ -142,6 +142,11 @@ Public Class ACTDriver : Implements IPluginDriver
   Private Sub MenuButton_Click(ByVal CommandID As String)
     Try
       DashForm.Dashboard1.Dock = DockStyle.Fill
+      ' The side panel (tips, trial days) stands beside the dashboard in its view.
+      If LeftPanel Is Nothing OrElse LeftPanel.IsDisposed Then
+        LeftPanel = New LeftNavControl With {.Dock = DockStyle.Left}
+        DashForm.Controls.Add(LeftPanel)
+      End If
       Dim ViewPacket As Object = Nothing
       ' ViewAgent and ViewPacket are built from non-public constructors in the ActApplication
       ' assembly. The argument arrays must match those constructors in count and order.
@@ -171,6 +176,8 @@ Public Class ACTDriver : Implements IPluginDriver
       If ViewPacket IsNot Nothing Then
         Dim nmi As MethodInfo = Globals.ACTUI.GetType().GetMethod("LoadView", flags)
         nmi.Invoke(Globals.ACTUI, New Object() {ViewPacket})
+        ' Once the dashboard has been shown, logoff saves it.
+        IsFirstRun = False
       End If
       DashForm.Dashboard1.MakeDashboardGridVisible()
 

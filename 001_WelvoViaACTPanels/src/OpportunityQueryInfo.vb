@@ -300,7 +300,7 @@ Public Class OpportunityQueryInfo
         End If
     End Sub
 
-    Protected Overridable Function GetSelectedComponents(ByVal SelectedObjects As ListView.SelectedListViewItemCollection) As ArrayList
+    Protected Overrides Function GetSelectedComponents(ByVal SelectedObjects As System.Collections.ICollection) As ArrayList
         Dim arr As New ArrayList
         For Each lvi As ListViewItem In SelectedObjects
             If lvi.Tag IsNot Nothing Then _

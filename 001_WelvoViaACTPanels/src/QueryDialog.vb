@@ -143,9 +143,9 @@ Public Class QueryDialog
         Else
             Dim Components As Framework.MetaData.Entity() = ACTApp.Lookups.GetEntities()
             Me.cboComponents.Items.AddRange(Components)
-            ' Selects by the enum's numeric value (Contact 0, Opportunity 1, Company 2, Group 3),
-            ' so the order of the combo's items must line up with LookupComponents.
-            Me.cboComponents.SelectedIndex = StartupComponent
+            ' Selects by the enum's numeric value (Contact 0, Opportunity 1, Company 2, Group 3)
+            ' in the order Lookups hands the entities; the combo itself sorts them by name.
+            Me.cboComponents.SelectedItem = Components(StartupComponent)
         End If
     End Sub
 
@@ -578,7 +578,7 @@ Public Class QueryDialog
             ' Value and 6 And/Or.
             Me.cboComponents.SelectedItem = GetComponent(Me.lstSelected.SelectedItems(0).SubItems(1).Text)
             Me.cboFields.SelectedItem = DirectCast(Me.lstSelected.SelectedItems(0).Tag, Criteria).Column
-            Me.cboOperators.SelectedItem = Me.lstSelected.SelectedItems(0).SubItems(3).Text
+            Me.cboOperators.SelectedItem = Me.cboOperators.Items.Cast(Of Framework.Lookups.Operator).FirstOrDefault(Function(o) o.OperatorEnum = DirectCast(Me.lstSelected.SelectedItems(0).Tag, Criteria).Operator)
             Me.cboValues.Text = Me.lstSelected.SelectedItems(0).SubItems(4).Text
             Me.cboAndOr.SelectedItem = Me.lstSelected.SelectedItems(0).SubItems(6).Text
         End If

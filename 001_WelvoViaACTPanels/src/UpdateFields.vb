@@ -399,9 +399,6 @@ Public Class UpdateFields
                                 Select Case GetSelectedField.DisplayName
                                     Case "Record Manager"
                                         CType(Obj, History).ManageUserID = CType(Me.lstUsers.SelectedItem, User).ID
-                                        ' Histories have no save step in the block below, so this
-                                        ' call is what stores the manager.
-                                        CType(Obj, History).Update()
                                 End Select
                         End Select
                     End If
@@ -429,6 +426,8 @@ Public Class UpdateFields
                                 If Not mi Is Nothing Then
                                     mi.Invoke(Obj, New Object() {})
                                 End If
+                            Case Globals.ComponentTypes.History
+                                CType(Obj, History).Update()
                         End Select
                     Catch ex As Exception
                         If Not DontShowErrorMessages Then

@@ -33,8 +33,9 @@ Public Class DesignerUserController
         Return GetContactField("Designer Metadata")
     End Function
 
+    ''' <summary>Keeps the metadata XML encrypted the way MetaDataManager's loader reads it back (Decrypt with its key "").</summary>
     Public Sub SaveDesignerMetadata(ByVal Metadata As String)
-        SetContactField("Designer Metadata", Metadata)
+        SetContactField("Designer Metadata", Encryption.Encrypt(Metadata, ""))
     End Sub
 
     ''' <summary>The purchases (Purchase[] XML) kept on the Designer user's contact, or "".</summary>

@@ -27,6 +27,9 @@ Partial Class TableWizard
         Me.chkContact = New System.Windows.Forms.CheckBox
         Me.chkCompany = New System.Windows.Forms.CheckBox
         Me.chkGroup = New System.Windows.Forms.CheckBox
+        Me.chkOpportunity = New System.Windows.Forms.CheckBox
+        Me.chkShowInLookupMenu = New System.Windows.Forms.CheckBox
+        Me.chkShowListView = New System.Windows.Forms.CheckBox
         Me.SuspendLayout()
         '
         'lblName
@@ -77,11 +80,35 @@ Partial Class TableWizard
         Me.chkGroup.Text = "Group"
         Me.chkGroup.Name = "chkGroup"
         '
+        'chkOpportunity
+        '
+        Me.chkOpportunity.Location = New System.Drawing.Point(116, 134)
+        Me.chkOpportunity.Size = New System.Drawing.Size(100, 24)
+        Me.chkOpportunity.Text = "Opportunity"
+        Me.chkOpportunity.Name = "chkOpportunity"
+        '
+        'chkShowInLookupMenu
+        '
+        Me.chkShowInLookupMenu.Location = New System.Drawing.Point(116, 164)
+        Me.chkShowInLookupMenu.Size = New System.Drawing.Size(252, 24)
+        Me.chkShowInLookupMenu.Text = "Show in the Lookup menu"
+        Me.chkShowInLookupMenu.Name = "chkShowInLookupMenu"
+        '
+        'chkShowListView
+        '
+        Me.chkShowListView.Location = New System.Drawing.Point(116, 188)
+        Me.chkShowListView.Size = New System.Drawing.Size(252, 24)
+        Me.chkShowListView.Text = "Show a list view in the View menu"
+        Me.chkShowListView.Name = "chkShowListView"
+        '
         'TableWizard
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(380, 220)
+        Me.ClientSize = New System.Drawing.Size(380, 270)
+        Me.Controls.Add(Me.chkShowListView)
+        Me.Controls.Add(Me.chkShowInLookupMenu)
+        Me.Controls.Add(Me.chkOpportunity)
         Me.Controls.Add(Me.chkGroup)
         Me.Controls.Add(Me.chkCompany)
         Me.Controls.Add(Me.chkContact)
@@ -102,4 +129,7 @@ Partial Class TableWizard
     Friend WithEvents chkContact As System.Windows.Forms.CheckBox
     Friend WithEvents chkCompany As System.Windows.Forms.CheckBox
     Friend WithEvents chkGroup As System.Windows.Forms.CheckBox
+    Friend WithEvents chkOpportunity As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowInLookupMenu As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowListView As System.Windows.Forms.CheckBox
 End Class

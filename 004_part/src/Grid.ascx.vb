@@ -1,4 +1,4 @@
-Imports DRARAVAN
+Imports WelvoVia.Designer
 Imports System.Data
 Imports System.Text
 Imports Act.Framework
@@ -229,19 +229,19 @@ Public Class Designer_Grid
             ' These GetRows overloads take the parent record, while CustomTable mode loads every
             ' row with GetRows() below.
             If ShowType = ShowTypes.ContactChildRecords Then
-                CEL = Table.GetRows(parentContact)
+                CEL = Table.GetRows(parentContact, Nothing)
             End If
             If ShowType = ShowTypes.CompanyChildRecords Then
-                CEL = Table.GetRows(parentCompany)
+                CEL = Table.GetRows(parentCompany, Nothing)
             End If
             If ShowType = ShowTypes.GroupChildRecords Then
-                CEL = Table.GetRows(parentGroup)
+                CEL = Table.GetRows(parentGroup, Nothing)
             End If
             If ShowType = ShowTypes.CSEChildRecords Then
                 CEL = Relationship.GetChildRecords(ParentID)
             End If
             If ShowType = ShowTypes.CustomTable Then
-                CEL = Table.GetRows()
+                CEL = Table.GetRows(Nothing)
             End If
             If ShowType = ShowTypes.Contacts Then
 
@@ -253,7 +253,7 @@ Public Class Designer_Grid
 
                 ' Contacts test the search text stored in session, so the search survives
                 ' postbacks. An empty filter hides the grid and shows lblSearchEmpty.
-                If Session("DesignerGridFilter").Length > 0 Then
+                If CStr(Session("DesignerGridFilter")) <> "" Then
                     ' Note: We cannot use the look-by string on Contact Manager here!
                     Dim cfd As ContactFieldDescriptor = Globals.ACTApp.Contacts.GetContactFieldDescriptor("TBL_CONTACT.FULLNAME", FieldNameType.Unqualified)
                     ' The filter is passed to the Like operator unchanged, and no wildcards are
@@ -380,7 +380,7 @@ Public Class Designer_Grid
                             ' Each column's descriptor must be a DRARAVAN.Field, or the cast throws and
                             ' the whole load ends in the Catch below. The raw value is turned into
                             ' a string first, and FormatValue then formats it by field type.
-                            dr(c) = FormatValue(CType(c.ExtendedProperties("FD"), Field), CStr(CType(c.ExtendedProperties("FD"), PropertyDescriptor).GetValue(cse)))
+                            dr(c) = FormatValue(CType(c.ExtendedProperties("FD"), Field), Convert.ToString(CType(c.ExtendedProperties("FD"), PropertyDescriptor).GetValue(cse)))
                         End If
                     Next
 
@@ -533,9 +533,9 @@ Public Class Designer_Grid
 
     Protected Sub imgAdd_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgAdd.Click
 
-        ' The row is created from the relationship's child table, so this handler needs
-        ' Relationship to be set in every mode.
-        Dim New_Row As CustomSubEntity = Relationship.ChildTable.CreateRow
+        ' The row is created in the relationship's child table, or in the table itself when the
+        ' grid lists a whole table (the same order as the delete and ShowSEF).
+        Dim New_Row As CustomSubEntity = If(Relationship Is Nothing, Table, Relationship.ChildTable).CreateRow
 
         'creates a new row and opens a screen for the current relationship
         Dim Contact As ContactList = Nothing
@@ -553,7 +553,7 @@ Public Class Designer_Grid
         End If
 
         If ShowType = ShowTypes.CSEChildRecords Then
-            Dim ParentRecord As CustomSubEntity = Relationship.ParentTable.Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(ParentID)})(0)
+            Dim ParentRecord As CustomSubEntity = CType(Relationship.ParentTable, CustomTable).Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(ParentID)})(0)
             Contact = ParentRecord.GetContacts()
             Company = ParentRecord.GetCompanies()
             Group = ParentRecord.GetGroups()

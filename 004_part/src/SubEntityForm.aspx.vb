@@ -1,9 +1,9 @@
-Imports DRARAVAN
+Imports WelvoVia.Designer
 Imports System.Drawing
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Partial Class Designer_SubEntityForm
+Partial Public Class Designer_SubEntityForm
 Inherits Act.Web.Framework.Page
     Dim _Table As CustomTable
     Dim _Screen As Layout.Screen
@@ -59,7 +59,7 @@ Inherits Act.Web.Framework.Page
         Dim screenId As String = Request.QueryString("Screen")
         Dim sceRecId As String = Request.QueryString("Record")
         Dim cont As String
-        _Table = Globals.CTM.CustomTables(tableId)
+        _Table = Globals.CTM.CustomTable(tableId)
         _Screen = Globals.LayoutManager.Screens.Item(screenId)
         ' Throws if the Record query value is missing or not a GUID, and takes only the first
         ' record returned.
@@ -297,7 +297,8 @@ Inherits Act.Web.Framework.Page
                             ' fields. Renaming any of them in grid.ascx breaks only at run time.
                             Dim ctrl As Control = Page.LoadControl("../designer/grid.ascx")
                             ctrl.GetType.GetProperty("Rel", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.SetProperty).SetValue(ctrl, ctlItem.Relationship, New Object() {})
-                            ctrl.GetType.GetProperty("SetShowType", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.SetProperty).SetValue(ctrl, ShowTypes.CSEChildRecords, New Object() {})
+                            Dim st As System.Reflection.PropertyInfo = ctrl.GetType.GetProperty("SetShowType", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.SetProperty)
+                            st.SetValue(ctrl, [Enum].ToObject(st.PropertyType, ShowTypes.CSEChildRecords), New Object() {})
                             ' The grid is scoped to this record, so it lists only its child
                             ' records.
                             ctrl.GetType.GetField("ParentID", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.SetField).SetValue(ctrl, Me.Record.ID.ToString)
@@ -445,7 +446,7 @@ Inherits Act.Web.Framework.Page
                         End If
                 End Select
 
-                If ctlItem.Field.Field IsNot Nothing AndAlso Not CType(ctlItem.Field.Field, Act.Framework.Fields.Field).AllowEmpty AndAlso fldData = "" Then
+                If ctlItem.Field.Field IsNot Nothing AndAlso Not ctlItem.Field.Field.AllowEmpty AndAlso fldData = "" Then
                     ShowMessage("A required field is not filled in: " & ctlItem.Field.DisplayName, Color.Black, Color.White)
                     needsdata = True
                     Exit For

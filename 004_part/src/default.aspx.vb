@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports System.Web.UI
-Imports DRARAVAN
+Imports WelvoVia.Designer
 
 Partial Class _Default
     Inherits Act.Web.Framework.Page
@@ -53,7 +53,7 @@ Partial Class _Default
             ' A missing Table value is Nothing, which VB compares equal to "", so ct stays
             ' Nothing.
             If sTable <> "" Then
-                ct = Globals.CTM.CustomTables(sTable)
+                ct = Globals.CTM.CustomTable(sTable)
             End If
 
             rel = Globals.MetaDataManager.GetRelationship(sEntity)
@@ -108,10 +108,12 @@ Partial Class _Default
                 grid.GetType.GetField("CurrentCompanyID", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.SetField).SetValue(grid, CurrentCompanyID)
                 grid.GetType.GetField("CurrentGroupID", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.SetField).SetValue(grid, CurrentGroupID)
 
-                grid.GetType.GetProperty("SetShowType", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.SetProperty).SetValue(grid, theST, New Object() {})
+                ' The grid has its own ShowTypes enum (same order), so the value goes over by number.
+                Dim st As PropertyInfo = grid.GetType.GetProperty("SetShowType", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.SetProperty)
+                st.SetValue(grid, [Enum].ToObject(st.PropertyType, theST), New Object() {})
 
             Catch ex As Exception
-                System.Windows.Forms.MessageBox.Show("Error loading table: " & ex.ToString, "", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.None, System.Windows.Forms.MessageBoxDefaultButton.Button1, System.Windows.Forms.MessageBoxOptions.ServiceNotification, False)
+                Me.Response.Write(Server.HtmlEncode("Error loading table: " & ex.ToString))
             End Try
 
             ' The grid is added even when setting its members failed.

@@ -1,4 +1,4 @@
-Imports DRARAVAN
+Imports WelvoVia.Designer
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
@@ -21,7 +21,7 @@ Partial Public Class ChangeColumns
          Dim strRelationShipName As String = Request.QueryString("RelationshipName")
 
          ' Get the table based on the table name
-         Table = DRARAVAN.Globals.CTM.CustomTables(strTableName)
+         Table = DRARAVAN.Globals.CTM.CustomTable(strTableName)
          ' Resolved on every request, postbacks included, because btnOK_Click needs it and page
          ' fields do not survive between requests.
          Relationship = DRARAVAN.Globals.MetaDataManager.GetRelationship(strRelationShipName)

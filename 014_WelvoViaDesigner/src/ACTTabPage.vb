@@ -31,14 +31,21 @@ Public Class ACTTabPage
         Text = Relationship.ChildTable.DisplayName
         Name = Relationship.RelationshipName
         Grid.MetadataManager = MetadataManager
-        Grid.Relationship = Relationship
         Grid.ShowType = CSEDataGrid.ShowTypes.ChildRecords
+        Grid.Relationship = Relationship
         Grid.ShowAddButton = True
         Return True
     End Function
 
     ''' <summary>Shows the child records of the view's current record.</summary>
     Public Sub UpdateGrid()
+        Dim State As Act.UI.ApplicationState = MetadataManager.ActUI.ApplicationState
+        Select Case ParentEntity
+            Case EntityTypes.Contact : Grid.ParentRecord = State.CurrentContact
+            Case EntityTypes.Company : Grid.ParentRecord = State.CurrentCompany
+            Case EntityTypes.Group : Grid.ParentRecord = State.CurrentGroup
+            Case EntityTypes.Opportunity : Grid.ParentRecord = State.CurrentOpportunity
+        End Select
         Grid.UpdateGrid()
     End Sub
 End Class

@@ -21,6 +21,7 @@ Partial Class AboutBox
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lblInfo = New System.Windows.Forms.Label
+        Me.lnkErasePersonalSettings = New System.Windows.Forms.LinkLabel
         Me.SuspendLayout()
         '
         'lblInfo
@@ -29,11 +30,19 @@ Partial Class AboutBox
         Me.lblInfo.Size = New System.Drawing.Size(396, 90)
         Me.lblInfo.Name = "lblInfo"
         '
+        'lnkErasePersonalSettings
+        '
+        Me.lnkErasePersonalSettings.Location = New System.Drawing.Point(12, 146)
+        Me.lnkErasePersonalSettings.Size = New System.Drawing.Size(200, 20)
+        Me.lnkErasePersonalSettings.Text = "Erase Personal Settings"
+        Me.lnkErasePersonalSettings.Name = "lnkErasePersonalSettings"
+        '
         'AboutBox
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(420, 190)
+        Me.ClientSize = New System.Drawing.Size(420, 210)
+        Me.Controls.Add(Me.lnkErasePersonalSettings)
         Me.Controls.Add(Me.lblInfo)
         Me.ShowCancelButton = False
         Me.Name = "AboutBox"
@@ -43,4 +52,5 @@ Partial Class AboutBox
 
     End Sub
     Friend WithEvents lblInfo As System.Windows.Forms.Label
+    Friend WithEvents lnkErasePersonalSettings As System.Windows.Forms.LinkLabel
 End Class

@@ -246,7 +246,7 @@ Public Class Calculation
             ' keeps its earlier value.
             If Relationship IsNot Nothing Then
                 _ResultField = Relationship.ParentTable.GetField(reader("ResultField"))
-                _ChildField = Relationship.ChildTable.GetField(reader("ChildField"))
+                If reader("ChildField") IsNot Nothing Then _ChildField = Relationship.ChildTable.GetField(reader("ChildField"))
                 Operation = CInt(reader("Operation"))
             End If
         End If

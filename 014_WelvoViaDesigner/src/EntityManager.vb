@@ -90,6 +90,8 @@ Partial Public Class EntityManager
         nodeScreens.LeftImages.Add(My.Resources.TableSelectAll)
 
         For Each tbl As CustomTable In MetadataManager.CTM.CustomTables
+            node = nodeTables.Nodes.Add(tbl.DisplayName & "\TableOptions", tbl.DisplayName)
+            node.Tag = tbl
         Next
 
         node = nodeHome.Nodes.Add("Calculations")
@@ -126,7 +128,7 @@ Partial Public Class EntityManager
                     End If
 
                 End If
-            Case BaseEntityManagerPanel.ActionOccuredEventArgs.Actions.SelectEntity
+            Case BaseEntityManagerPanel.ActionOccuredEventArgs.Actions.SelectEntity, BaseEntityManagerPanel.ActionOccuredEventArgs.Actions.GoToTable
                 If e.Args.Length > 0 Then
                     Try
                         ' Args(0) is first tried as a key directly under Home, then under Tables.
@@ -314,6 +316,7 @@ Partial Public Class EntityManager
             ws.Cells(lRow, lCol).value = ct.DisplayName
             lRow = lRow + 1
         Next
+        excel.Visible = True
 
     End Sub
 

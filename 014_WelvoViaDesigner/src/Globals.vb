@@ -47,11 +47,31 @@ Public Class Globals
 
     Public Shared ACTPlugin As ACTPlugin
 
-    Private Shared ReadOnly Property MetadataManager() As MetaDataManager
+    Public Shared ReadOnly Property MetadataManager() As MetaDataManager
         Get
             MetadataManager = _MetadataManager
         End Get
     End Property
+
+    ' The members the web pages (004/006) reach through Globals, joined to the metadata manager's.
+    Public Shared ReadOnly Property ACTApp() As Act.Framework.ActFramework
+        Get
+            Return _MetadataManager.ActFwk
+        End Get
+    End Property
+    Public Shared ReadOnly Property CTM() As CustomTableManager
+        Get
+            Return _MetadataManager.CTM
+        End Get
+    End Property
+    Public Shared ReadOnly Property LayoutManager() As Layout.LayoutManager
+        Get
+            Return _MetadataManager.LayoutManager
+        End Get
+    End Property
+    Public Shared Sub SavePersonalSettings()
+        _MetadataManager.SavePersonalSettingsToFile()
+    End Sub
 
     Public Shared Sub Initialize(ByVal Plugin As ACTPlugin, ByVal MetadataManager As MetaDataManager)
         _MetadataManager = MetadataManager
@@ -156,6 +176,7 @@ Public Class Globals
             System.Threading.Thread.Sleep(100)
             Application.DoEvents()
         Loop While ShowUpdatingForm = True
+        Updating.Close()
     End Sub
     Public Shared Sub FeatureNotAvailable()
         Dim fnafrm As TaldaTroLiteFeatureNotAvailable = New TaldaTroLiteFeatureNotAvailable

@@ -46,6 +46,7 @@ Partial Class Home
         Me.Label1 = New System.Windows.Forms.Label
         Me.UltraExplorerBarContainerControl3 = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
         Me.lnkGettingStarted = New System.Windows.Forms.LinkLabel
+        Me.lnkExportSchema = New System.Windows.Forms.LinkLabel
         Me.Label2 = New System.Windows.Forms.Label
         Me.UltraExplorerBarContainerControl4 = New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
         Me.lnkGoToTables = New System.Windows.Forms.LinkLabel
@@ -103,6 +104,7 @@ Partial Class Home
         'UltraExplorerBarContainerControl3
         '
         Me.UltraExplorerBarContainerControl3.AutoSize = True
+        Me.UltraExplorerBarContainerControl3.Controls.Add(Me.lnkExportSchema)
         Me.UltraExplorerBarContainerControl3.Controls.Add(Me.lnkGettingStarted)
         Me.UltraExplorerBarContainerControl3.Controls.Add(Me.Label2)
         Me.UltraExplorerBarContainerControl3.Location = New System.Drawing.Point(28, 134)
@@ -120,6 +122,14 @@ Partial Class Home
         Me.lnkGettingStarted.TabIndex = 1
         Me.lnkGettingStarted.TabStop = True
         Me.lnkGettingStarted.Text = "Apply a Database Template"
+        '
+        'lnkExportSchema
+        '
+        Me.lnkExportSchema.AutoSize = True
+        Me.lnkExportSchema.Dock = System.Windows.Forms.DockStyle.Top
+        Me.lnkExportSchema.Name = "lnkExportSchema"
+        Me.lnkExportSchema.TabStop = True
+        Me.lnkExportSchema.Text = "Export Schema"
         '
         'Label2
         '
@@ -344,6 +354,7 @@ Partial Class Home
     Friend WithEvents UltraExplorerBarContainerControl2 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
     Friend WithEvents UltraExplorerBarContainerControl3 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
     Friend WithEvents lnkGettingStarted As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkExportSchema As System.Windows.Forms.LinkLabel
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents UltraExplorerBarContainerControl1 As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarContainerControl
     Friend WithEvents lblTitle As System.Windows.Forms.Label

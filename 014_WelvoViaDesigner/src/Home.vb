@@ -46,7 +46,7 @@ Public Class Home
     End Sub
 
     Private Sub lnkExportSchema_LinkClicked(ByVal sender As System.Object, _
-                                            ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
+                                            ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkExportSchema.LinkClicked
         Dim frmExport As New ExportSchema(MetadataManager)
         frmExport.ShowDialog(Me)
 

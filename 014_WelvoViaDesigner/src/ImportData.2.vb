@@ -359,7 +359,7 @@ Partial Public Class ImportData
         frmImportLog = New ImportLog
 
         frmImportLog.ProgressBar.Visible = True
-        AddHandler frmImportLog.Closing, AddressOf frmImportLog_Close
+        AddHandler frmImportLog.FormClosing, AddressOf frmImportLog_Close
 
         If optImportFirstXXRecords.Checked Then
             ' The bar cannot go past the rows that exist. For example, 500 requested from a
@@ -448,17 +448,17 @@ Partial Public Class ImportData
         grid.DataBind()
     End Sub
 
-    Private Sub btnAddContactMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAddContactMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddContactMatch.Click
         IH.ContactMatch.Add(New ImportHelper.DataMapItem)
         GridContactMatch.DataBind()
     End Sub
 
-    Private Sub btnAddCompanyMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAddCompanyMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddCompanyMatch.Click
         IH.CompanyMatch.Add(New ImportHelper.DataMapItem)
         gridCompanyMatch.DataBind()
     End Sub
 
-    Private Sub btnAddGroupMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAddGroupMatch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddGroupMatch.Click
         IH.GroupMatch.Add(New ImportHelper.DataMapItem)
         gridGroupMatch.DataBind()
     End Sub
@@ -473,7 +473,7 @@ Partial Public Class ImportData
         IH.Save()
     End Sub
 
-    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim ofd As New OpenFileDialog
         ofd.Filter = "(*.csv)|*.csv"
         If ofd.ShowDialog = DialogResult.OK Then
@@ -481,7 +481,7 @@ Partial Public Class ImportData
         End If
     End Sub
 
-    Private Sub btnChooseDataSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnChooseDataSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChooseDataSource.Click
         Dim ds As New Microsoft.Data.ConnectionUI.DataConnectionDialog
         Microsoft.Data.ConnectionUI.DataSource.AddStandardDataSources(ds)
 
@@ -492,11 +492,11 @@ Partial Public Class ImportData
         End If
     End Sub
 
-    Private Sub optImportFirstXXRecords_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optImportFirstXXRecords_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optImportFirstXXRecords.CheckedChanged
         txtNumRecordsToImport.Enabled = True
     End Sub
 
-    Private Sub optImportAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optImportAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optImportAll.CheckedChanged
         txtNumRecordsToImport.Enabled = False
     End Sub
 
@@ -555,7 +555,7 @@ Partial Public Class ImportData
         lblDatamapWarning.Visible = True
     End Sub
 
-    Private Sub cboEntity_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboEntity_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEntities.SelectedValueChanged
         ' The chosen table drives the parent relationships on the Match tab and the target
         ' fields on the DataMap tab.
         IH.CustomTable = CType(cboEntities.SelectedItem, CustomTable)
@@ -565,19 +565,19 @@ Partial Public Class ImportData
 
 #Region " MatchFields Tab "
 
-    Private Sub gridContactMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs)
+    Private Sub gridContactMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs) Handles GridContactMatch.CellDataError
         ' An invalid cell value is reverted silently instead of raising the grid's error
         ' dialog. The same applies to the other CellDataError handlers.
         e.RaiseErrorEvent = False
         e.RestoreOriginalValue = True
     End Sub
 
-    Private Sub gridCompanyMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs)
+    Private Sub gridCompanyMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs) Handles gridCompanyMatch.CellDataError
         e.RaiseErrorEvent = False
         e.RestoreOriginalValue = True
     End Sub
 
-    Private Sub gridGroupMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs)
+    Private Sub gridGroupMatch_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs) Handles gridGroupMatch.CellDataError
         e.RaiseErrorEvent = False
         e.RestoreOriginalValue = True
     End Sub
@@ -589,7 +589,7 @@ Partial Public Class ImportData
 
 #End Region
 
-    Private Sub gridMap_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs)
+    Private Sub gridMap_CellDataError(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.CellDataErrorEventArgs) Handles gridMap.CellDataError
         e.RaiseErrorEvent = False
         e.RestoreOriginalValue = True
     End Sub

@@ -121,7 +121,7 @@ Partial Public Class ImportData
         End Try
     End Sub
 
-    Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub
 

@@ -48,7 +48,7 @@ Partial Public Class ImportData
     End Property
 
 
-    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
 
         ' The button caption doubles as the mode switch. Any caption other than "Next >>" runs
         ' Import and closes the dialog, so the wording here must stay in step with wherever the
@@ -74,7 +74,7 @@ Partial Public Class ImportData
     ''' <summary>
     ''' Going back skips BeforeTabChange, so leaving a page backwards never validates it.
     ''' </summary>
-    Private Sub btnPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrevious.Click
 
         tabMain.SelectedTab = PreviousTab
         AfterTabChange(tabMain.SelectedTab.Text)

@@ -801,10 +801,10 @@ Public Class ImportHelper
         strConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" _
            & System.IO.Path.GetDirectoryName(strFileName) & "\;Extended Properties=""text;HDR=Yes;FMT=Delimited"""
 
-        ' Open a connection.
-        Dim objConn As New System.Data.OleDb.OleDbConnection(strConnString)
-
         Try
+            ' Open a connection.
+            Dim objConn As New System.Data.OleDb.OleDbConnection(strConnString)
+
             ' The SELECT statement is dependent on the name
             ' of the textfile.
             Dim objDataAdapter As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" & System.IO.Path.GetFileName(strFileName) & "]", objConn)
@@ -814,6 +814,31 @@ Public Class ImportHelper
             ' but Import only reads Tables(0).
             objDataAdapter.Fill(objDataSet, strFileName)
             Return objDataSet
+        Catch ex As Exception When System.IO.File.Exists(strFileName)
+            ' Without the Jet text driver (as on Mono) the file is read here instead, the first
+            ' line naming the columns and empty values read as nulls, as the driver reads them.
+            Try
+                Dim objDataSet As New DataSet("CSV")
+                Dim tbl As DataTable = objDataSet.Tables.Add(strFileName)
+                Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(strFileName)
+                    parser.SetDelimiters(",")
+                    parser.HasFieldsEnclosedInQuotes = True
+                    For Each col As String In parser.ReadFields
+                        tbl.Columns.Add(col)
+                    Next
+                    Do Until parser.EndOfData
+                        Dim row As DataRow = tbl.NewRow
+                        Dim values() As String = parser.ReadFields
+                        For c As Integer = 0 To Math.Min(values.Length, tbl.Columns.Count) - 1
+                            If values(c) <> "" Then row(c) = values(c)
+                        Next
+                        tbl.Rows.Add(row)
+                    Loop
+                End Using
+                Return objDataSet
+            Catch ex2 As Exception
+                Throw New Exception("Could not load CSV file.  " & ex2.Message)
+            End Try
         Catch ex As Exception
             ' Only the message is kept; the original exception's stack is not passed on.
             Throw New Exception("Could not load CSV file.  " & ex.Message)

@@ -71,7 +71,7 @@ Public Class Log
     End Sub
 
     <DebuggerStepThrough()> _
-    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Err As Exception, ByVal Level As DiagnosticLevel, Optional ByVal Severity As Integer = 0, Optional ByVal ShowMsgBox As Boolean = False)
+    Public Shared Sub WriteToLog(ByVal Message As String, ByVal Err As Exception, Optional ByVal Level As DiagnosticLevel = DiagnosticLevel.ErrorLog, Optional ByVal Severity As Integer = 0, Optional ByVal ShowMsgBox As Boolean = False)
         Dim DisplayMessage As String
         DisplayMessage = Message
 

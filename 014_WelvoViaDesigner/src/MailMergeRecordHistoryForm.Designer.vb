@@ -22,6 +22,8 @@ Partial Class MailMergeRecordHistoryForm
     Private Sub InitializeComponent()
         Me.chkRecordHistory = New System.Windows.Forms.CheckBox
         Me.txtRegarding = New System.Windows.Forms.TextBox
+        Me.lblFilename = New System.Windows.Forms.Label
+        Me.txtFilename = New System.Windows.Forms.TextBox
         Me.SuspendLayout()
         '
         'chkRecordHistory
@@ -39,11 +41,27 @@ Partial Class MailMergeRecordHistoryForm
         Me.txtRegarding.Text = "Letter Sent"
         Me.txtRegarding.Name = "txtRegarding"
         '
+        'lblFilename
+        '
+        Me.lblFilename.Location = New System.Drawing.Point(12, 112)
+        Me.lblFilename.Size = New System.Drawing.Size(120, 20)
+        Me.lblFilename.Text = "Attach document as:"
+        Me.lblFilename.Name = "lblFilename"
+        '
+        'txtFilename
+        '
+        Me.txtFilename.Location = New System.Drawing.Point(136, 110)
+        Me.txtFilename.Size = New System.Drawing.Size(232, 20)
+        Me.txtFilename.Text = "Letter"
+        Me.txtFilename.Name = "txtFilename"
+        '
         'MailMergeRecordHistoryForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(380, 190)
+        Me.Controls.Add(Me.txtFilename)
+        Me.Controls.Add(Me.lblFilename)
         Me.Controls.Add(Me.txtRegarding)
         Me.Controls.Add(Me.chkRecordHistory)
         Me.Name = "MailMergeRecordHistoryForm"
@@ -54,4 +72,6 @@ Partial Class MailMergeRecordHistoryForm
     End Sub
     Friend WithEvents chkRecordHistory As System.Windows.Forms.CheckBox
     Friend WithEvents txtRegarding As System.Windows.Forms.TextBox
+    Friend WithEvents lblFilename As System.Windows.Forms.Label
+    Friend WithEvents txtFilename As System.Windows.Forms.TextBox
 End Class

@@ -1,7 +1,12 @@
 ''' <summary>Asks whether to record a history of the merged document sent, and its regarding text.</summary>
 Public Class MailMergeRecordHistoryForm
 
-    Public Property Filename As String
+    ''' <summary>The name (without folder or extension) the merged document is attached under.</summary>
+    Public ReadOnly Property Filename As String
+        Get
+            Return txtFilename.Text
+        End Get
+    End Property
 
     Public ReadOnly Property RecordHistory As Boolean
         Get

@@ -6,12 +6,27 @@ Partial Public Class MergeToWord
 
     ''' <summary>
     ''' Opens a template in Word (a new one, or one chosen from the workgroup's Templates folder)
-    ''' with the toolbar that inserts the table's merge fields.
+    ''' with the toolbar that inserts the table's merge fields. Closing the toolbar with its save
+    ''' button (or closing the document in Word) saves the template, a new one under the name the
+    ''' user gives, and closes Word.
     ''' </summary>
     Public Sub EditTemplate(ByVal IsNew As Boolean, ByVal Entity As ACTEntity)
+        EditTemplate(IsNew, Function(doc) New MergeWordToolbar(Entity, doc))
+    End Sub
+
+    ''' <summary>EditTemplate with the toolbar that Toolbar makes for the document (LLMergeToWord's own).</summary>
+    Friend Sub EditTemplate(ByVal IsNew As Boolean, ByVal Toolbar As Func(Of Word.Document, Form))
         If Not MetadataManager.ContainsFeature(Globals.Features.MergeToWord) Then
             Globals.FeatureNotAvailable()
             Exit Sub
+        End If
+
+        Dim TemplateFolder As String = MetadataManager.ActFwk.SupplementalFileManager.Workgroup.Path & "\Templates"
+        Dim TemplateName As String = ""
+        If Not IsNew Then
+            Dim ofd As New OpenFileDialog With {.Filter = "{(*.adtd)}|*.adtd", .InitialDirectory = TemplateFolder}
+            If ofd.ShowDialog() <> DialogResult.OK Then Exit Sub
+            TemplateName = ofd.FileName
         End If
 
         Dim exc As New Word.Application
@@ -19,29 +34,44 @@ Partial Public Class MergeToWord
         If IsNew Then
             doc = exc.Documents.Add()
         Else
-            Dim ofd As New OpenFileDialog With {.Filter = "{(*.adtd)}|*.adtd", .InitialDirectory = MetadataManager.ActFwk.SupplementalFileManager.Workgroup.Path & "\Templates"}
-            If ofd.ShowDialog() <> DialogResult.OK Then Exit Sub
-            doc = exc.Documents.Open(ofd.FileName)
-            If Path.GetExtension(ofd.FileName) = ".adt" Then UpdateOldTemplate(doc, True)
+            doc = exc.Documents.Open(TemplateName)
+            If Path.GetExtension(TemplateName) = ".adt" Then UpdateOldTemplate(doc, True)
         End If
+        AddHandler exc.DocumentBeforeClose, AddressOf WordDocBeforeClose
         exc.Visible = True
 
-        Dim toolbar As New MergeWordToolbar(Entity, doc)
-        FieldList = toolbar
-        toolbar.TopMost = True
-        toolbar.Show()
+        FieldList = Toolbar(doc)
+        If FieldList.ShowDialog() = DialogResult.OK Then
+            If String.IsNullOrEmpty(TemplateName) Then
+                Dim sfd As New SaveFileDialog With {.Filter = "{(*.adtd)}|*.adtd", .DefaultExt = "adtd", .InitialDirectory = TemplateFolder}
+                If sfd.ShowDialog() = DialogResult.OK Then TemplateName = sfd.FileName
+            End If
+            If Not String.IsNullOrEmpty(TemplateName) Then doc.SaveAs(TemplateName)
+        End If
+
+        WordOkToClose = True
+        doc.Close(False)
+        exc.NormalTemplate.Saved = True
+        exc.Quit()
     End Sub
 
     ''' <summary>
-    ''' Runs the merge, saves the result under SavedDocFileName when one is given, shows Word and
-    ''' deletes the temporary data file.
+    ''' Runs the merge, saves the result under SavedDocFileName when one is given, shows Word
+    ''' (unless the merge went to e-mail or to a saved file, when Word quits) and deletes the
+    ''' temporary data file. Printing the shown result asks whether to record histories.
     ''' </summary>
-    Private Sub FinishMerge(ByVal exc As Word.Application, ByVal doc As Word.Document, ByVal DataFile As String, ByVal SavedDocFileName As String, ByVal IsEmailOrSave As Boolean)
+    Friend Sub FinishMerge(ByVal exc As Word.Application, ByVal doc As Word.Document, ByVal DataFile As String, ByVal SavedDocFileName As String, ByVal IsEmailOrSave As Boolean)
+        AddHandler exc.DocumentBeforePrint, AddressOf exc_DocumentBeforePrint
         doc.MailMerge.Execute()
         Dim result As Word.Document = exc.ActiveDocument
-        If Not String.IsNullOrEmpty(SavedDocFileName) AndAlso result IsNot Nothing Then result.SaveAs(SavedDocFileName)
+        If Not String.IsNullOrEmpty(SavedDocFileName) AndAlso result IsNot doc Then result.SaveAs(SavedDocFileName)
         doc.Close(False)
-        If Not IsEmailOrSave Then exc.Visible = True
+        If IsEmailOrSave Then
+            exc.NormalTemplate.Saved = True
+            exc.Quit()
+        Else
+            exc.Visible = True
+        End If
         Try
             File.Delete(DataFile)
         Catch ex As IOException

@@ -21,6 +21,8 @@ Partial Class Screens
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lstScreens = New System.Windows.Forms.ListBox
+        Me.pnlLinks = New System.Windows.Forms.FlowLayoutPanel
+        Me.lnkDefineScreens = New System.Windows.Forms.LinkLabel
         Me.SuspendLayout()
         '
         'lstScreens
@@ -30,15 +32,31 @@ Partial Class Screens
         Me.lstScreens.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lstScreens.Name = "lstScreens"
         '
+        'pnlLinks
+        '
+        Me.pnlLinks.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlLinks.Size = New System.Drawing.Size(400, 24)
+        Me.pnlLinks.Name = "pnlLinks"
+        Me.pnlLinks.Controls.Add(Me.lnkDefineScreens)
+        '
+        'lnkDefineScreens
+        '
+        Me.lnkDefineScreens.AutoSize = True
+        Me.lnkDefineScreens.Text = "Design Screens"
+        Me.lnkDefineScreens.Name = "lnkDefineScreens"
+        '
         'Screens
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(400, 300)
         Me.Controls.Add(Me.lstScreens)
+        Me.Controls.Add(Me.pnlLinks)
         Me.Name = "Screens"
         Me.ResumeLayout(False)
 
     End Sub
     Friend WithEvents lstScreens As System.Windows.Forms.ListBox
+    Friend WithEvents pnlLinks As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents lnkDefineScreens As System.Windows.Forms.LinkLabel
 End Class

@@ -88,16 +88,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Friend Sub Show()
-            If ShownPath Is Nothing Then
-                Dim folder As String = Path.Combine(Path.GetTempPath(), "Excel")
-                Directory.CreateDirectory(folder)
-                Dim n As Integer = 1
-                Do While File.Exists(Path.Combine(folder, "Book" & n & ".xls"))
-                    n += 1
-                Loop
-                ShownPath = Path.Combine(folder, "Book" & n & ".xls")
-                Console.WriteLine("Excel stand-in: the shown workbook is written to " & ShownPath)
-            End If
+            If ShownPath Is Nothing Then ShownPath = NextShownFile("Excel", "Book", ".xls")
             Write(ShownPath)
         End Sub
 
@@ -134,6 +125,7 @@ Namespace Microsoft.Office.Interop.Excel
                     xw.WriteEndElement()
                 Next
                 xw.WriteEndElement()
+                WriteNames(xw, ss)
                 For Each sheet As Worksheet In Sheets
                     xw.WriteStartElement("Worksheet", ss)
                     xw.WriteAttributeString("Name", ss, sheet.Name)
@@ -243,6 +235,8 @@ Namespace Microsoft.Office.Interop.Excel
                 Return _Value
             End Get
             Set(ByVal value As Object)
+                ' As in Excel, a leading apostrophe only marks the entry as text.
+                If TypeOf value Is String AndAlso CStr(value).StartsWith("'") Then value = CStr(value).Substring(1)
                 _Value = value
                 Changed()
             End Set

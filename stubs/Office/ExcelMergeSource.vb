@@ -1,7 +1,7 @@
 ' Stand-in for the Excel members the Designer's Word merge uses to write its data source: adding a
-' worksheet, a named range over cells, a cell's number format, and SaveAs with Excel's long
-' argument list; the workbook is written as SpreadsheetML as Worksheet.SaveAs does. Hwnd and
-' Version are fixed values (there is no Excel window).
+' worksheet, a named range over cells (written in the workbook's Names), a cell's number format,
+' and SaveAs with Excel's long argument list; the workbook is written as SpreadsheetML as
+' Worksheet.SaveAs does. Hwnd and Version are fixed values (there is no Excel window).
 Namespace Microsoft.Office.Interop.Excel
 
     Public Enum XlFileFormat
@@ -48,6 +48,21 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Partial Public Class Workbook
+        ''' <summary>The workbook's named ranges: name and the cells it refers to (=Sheet!R1C1:R2C2).</summary>
+        Friend ReadOnly Names As New Dictionary(Of String, String)
+
+        Friend Sub WriteNames(ByVal xw As Xml.XmlWriter, ByVal ss As String)
+            If Names.Count = 0 Then Return
+            xw.WriteStartElement("Names", ss)
+            For Each n As KeyValuePair(Of String, String) In Names
+                xw.WriteStartElement("NamedRange", ss)
+                xw.WriteAttributeString("Name", ss, n.Key)
+                xw.WriteAttributeString("RefersTo", ss, n.Value)
+                xw.WriteEndElement()
+            Next
+            xw.WriteEndElement()
+        End Sub
+
         Public ReadOnly Property Worksheets As WorksheetsCollection
             Get
                 Return New WorksheetsCollection(Me)
@@ -79,8 +94,17 @@ Namespace Microsoft.Office.Interop.Excel
 
     Partial Public Class Range
         Friend LastRow As Integer, LastColumn As Integer
-        ''' <summary>The range's name in the workbook (kept, not written).</summary>
+        Private _Name As Object
+        ''' <summary>The range's name in the workbook.</summary>
         Public Property Name As Object
+            Get
+                Return _Name
+            End Get
+            Set(ByVal value As Object)
+                _Name = value
+                Sheet.Workbook.Names(CStr(value)) = String.Format("={0}!R{1}C{2}:R{3}C{4}", Sheet.Name, Row, Column, Math.Max(Row, LastRow), Math.Max(Column, LastColumn))
+            End Set
+        End Property
         Public Property NumberFormat As Object
     End Class
 

@@ -1,7 +1,10 @@
 ' Stand-in for Microsoft Word driven through Microsoft.Office.Interop.Word: a document is its text
 ' with the fields, merge fields and tables placed in it; Documents.Open reads and SaveAs writes it
-' as a plain XML file a person can read (<Document><Text>, <Field>, <MergeField>, <Table>). Mail
-' merge keeps its data source, type and destination.
+' as a plain XML file a person can read (<Document><Text> a page, <Field>, <MergeField>, <Table>). When
+' Word is made visible its open documents are written to %TEMP%/Word/DocumentN.xml (named in a
+' console line). Mail merge reads its data source (a SpreadsheetML workbook, the named range or
+' sheet of its SELECT) and merges each record into a new document, or to e-mail through the
+' Outlook stand-in (one mail a record).
 Imports System.IO
 Imports System.Xml
 
@@ -27,13 +30,51 @@ Namespace Microsoft.Office.Interop.Word
     Public Class Application
         Public ReadOnly Property Documents As New Documents(Me)
         Public ReadOnly Property NormalTemplate As New Template
-        Public Property Visible As Boolean
         Public ReadOnly Property Version As String = "14.0"
+        ''' <summary>The Word programs running (Windows' running-object table), for the user's hand in tests.</summary>
+        Friend Shared ReadOnly Running As New List(Of Application)
         ''' <summary>The document made last (by Documents.Add or a merge) or opened.</summary>
         Public Property ActiveDocument As Document
+        Private _Visible As Boolean
+
+        Public Event DocumentBeforeClose(ByVal Doc As Document, ByRef Cancel As Boolean)
+        Public Event DocumentBeforePrint(ByVal Doc As Document, ByRef Cancel As Boolean)
+
+        ''' <summary>Showing Word writes its open documents where a person can read them.</summary>
+        Public Property Visible As Boolean
+            Get
+                Return _Visible
+            End Get
+            Set(ByVal value As Boolean)
+                _Visible = value
+                If value Then
+                    For Each doc As Document In Documents
+                        doc.Show()
+                    Next
+                End If
+            End Set
+        End Property
+
+        Public Sub New()
+            Running.Add(Me)
+        End Sub
+
+        Friend Function BeforeClose(ByVal Doc As Document) As Boolean
+            Dim cancel As Boolean
+            RaiseEvent DocumentBeforeClose(Doc, cancel)
+            Return cancel
+        End Function
+
+        Friend Function BeforePrint(ByVal Doc As Document) As Boolean
+            Dim cancel As Boolean
+            RaiseEvent DocumentBeforePrint(Doc, cancel)
+            Return cancel
+        End Function
 
         Public Sub Quit(Optional ByVal SaveChanges As Object = Nothing)
             Documents.Clear()
+            _Visible = False
+            Running.Remove(Me)
         End Sub
     End Class
 
@@ -53,6 +94,7 @@ Namespace Microsoft.Office.Interop.Word
             Dim doc As New Document(App)
             MyBase.Add(doc)
             App.ActiveDocument = doc
+            If App.Visible Then doc.Show()
             Return doc
         End Function
 
@@ -88,10 +130,32 @@ Namespace Microsoft.Office.Interop.Word
             Return New Range(Me, If(Start Is Nothing, 0, CInt(Start)), If([End] Is Nothing, Text.Length, CInt([End])))
         End Function
 
+        Private ShownPath As String
+
+        Friend Sub Show()
+            If ShownPath Is Nothing Then ShownPath = NextShownFile("Word", "Document", ".xml")
+            Write(ShownPath)
+        End Sub
+
+        ''' <summary>Saves the document; a name without an extension gets the stand-in's own, ".xml".</summary>
         Public Sub SaveAs(ByVal FileName As Object)
+            Dim name As String = CStr(FileName)
+            If Path.GetExtension(name) = "" Then name &= ".xml"
+            Write(name)
+        End Sub
+
+        ''' <summary>Prints the document: Word's DocumentBeforePrint runs first and may cancel it; the print is the shown file.</summary>
+        Public Sub PrintOut()
+            If Not Application.BeforePrint(Me) Then Show()
+        End Sub
+
+        Private Sub Write(ByVal FileName As String)
             Using w As XmlWriter = XmlWriter.Create(CStr(FileName), New XmlWriterSettings With {.Indent = True})
                 w.WriteStartElement("Document")
-                w.WriteElementString("Text", Text)
+                ' One <Text> a page (a page break is ChrW(12), which XML cannot hold).
+                For Each page As String In Text.Split(ChrW(12))
+                    w.WriteElementString("Text", page)
+                Next
                 For Each f As Field In Fields
                     w.WriteStartElement("Field")
                     w.WriteAttributeString("Type", CInt(f.Type).ToString)
@@ -123,7 +187,7 @@ Namespace Microsoft.Office.Interop.Word
         Friend Sub Load(ByVal FileName As String)
             Dim x As New XmlDocument
             x.Load(FileName)
-            Text = x.DocumentElement.SelectSingleNode("Text").InnerText
+            Text = String.Join(ChrW(12), x.DocumentElement.SelectNodes("Text").Cast(Of XmlNode).Select(Function(n) n.InnerText))
             For Each e As XmlElement In x.DocumentElement.SelectNodes("Field")
                 Fields.Add(New Field(Me, CType(CInt(e.GetAttribute("Type")), WdFieldType), e.GetAttribute("Code"), e.GetAttribute("Result")))
             Next
@@ -144,7 +208,9 @@ Namespace Microsoft.Office.Interop.Word
             Next
         End Sub
 
+        ''' <summary>Closes the document unless a DocumentBeforeClose handler cancels it.</summary>
         Public Sub Close(Optional ByVal SaveChanges As Object = Nothing)
+            If Application.BeforeClose(Me) Then Return
             Application.Documents.Remove(Me)
         End Sub
     End Class
@@ -157,13 +223,19 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
     End Class
 
+    ''' <summary>The insertion point; what is typed or inserted goes there and the point moves past it.</summary>
     Public Class Selection
         Public Property Range As Range
+
+        Public Sub TypeText(ByVal Text As String)
+            Range.Text = Text
+            Range = New Range(Range.Doc, Range.Start + Text.Length, Range.Start + Text.Length)
+        End Sub
     End Class
 
     ''' <summary>A span of a document's text (or of a table cell's own text).</summary>
     Public Class Range
-        Private ReadOnly Doc As Document
+        Friend ReadOnly Doc As Document
         Private OwnText As String
         Public ReadOnly Property Start As Integer
         Public ReadOnly Property [End] As Integer
@@ -228,22 +300,82 @@ Namespace Microsoft.Office.Interop.Word
             Fields = New MailMergeFields(Doc)
         End Sub
 
+        Private Records As List(Of Dictionary(Of String, String))
+
         ''' <summary>
-        ''' Merges to a new document, which becomes the application's active document. The
-        ''' stand-in does not read the data source: the new document is a copy of the main one.
+        ''' Merges each data record into the main document's text (each merge field «Name» gets the
+        ''' record's value): to a new document, one page a record, which becomes the application's
+        ''' active document; or to e-mail, one Outlook mail a record to the address field's value.
         ''' </summary>
         Public Sub Execute(Optional ByVal Pause As Object = Nothing)
+            If Records Is Nothing OrElse Records.Count = 0 Then Throw New Exception("Word could not merge the main document with the data source because the data records were empty or no data records matched your query options.")
+            Dim pages As New List(Of String)
+            For Each rec As Dictionary(Of String, String) In Records
+                Dim text As String = Doc.Text
+                For Each f As MailMergeField In Fields
+                    text = text.Replace("«" & f.Name & "»", If(rec.ContainsKey(f.Name), rec(f.Name), ""))
+                Next
+                pages.Add(text)
+            Next
+            If Destination = WdMailMergeDestination.wdSendToEmail Then
+                For i As Integer = 0 To Records.Count - 1
+                    Dim mail As New Outlook.MailItem With {.To = If(Records(i).ContainsKey(If(MailAddressFieldName, "")), Records(i)(MailAddressFieldName), ""), .Subject = MailSubject, .Body = pages(i)}
+                    mail.Display()
+                Next
+                Return
+            End If
             Dim result As Document = Doc.Application.Documents.Add()
-            result.Text = Doc.Text
+            result.Text = String.Join(ChrW(12), pages)
             result.Fields.AddRange(Doc.Fields)
             result.Tables.AddRange(Doc.Tables)
             Doc.Application.ActiveDocument = result
+            If Doc.Application.Visible Then result.Show()
         End Sub
 
+        ''' <summary>
+        ''' Reads the records of a SpreadsheetML workbook: the named range (or else the sheet) that
+        ''' SQLStatement's "SELECT * FROM [Name]" names, its first row the field names.
+        ''' </summary>
         Public Sub OpenDataSource(ByVal Name As String, Optional ByVal SQLStatement As Object = Nothing)
             If Not File.Exists(Name) Then Throw New FileNotFoundException("Word could not open the data source.", Name)
             DataSourceName = Name
             DataSourceQuery = CStr(SQLStatement)
+            Dim source As String = Text.RegularExpressions.Regex.Match(If(DataSourceQuery, ""), "\[(.+?)\]").Groups(1).Value
+            Dim x As New XmlDocument
+            x.Load(Name)
+            Dim ns As New XmlNamespaceManager(x.NameTable)
+            ns.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
+            Dim sheet As String = source, r1 As Integer = 1, c1 As Integer = 1, r2 As Integer = Integer.MaxValue, c2 As Integer = Integer.MaxValue
+            Dim named As XmlElement = CType(x.SelectSingleNode("//ss:NamedRange[@ss:Name='" & source & "']", ns), XmlElement)
+            If named IsNot Nothing Then
+                Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(named.GetAttribute("RefersTo", ns.LookupNamespace("ss")), "^=(.+)!R(\d+)C(\d+):R(\d+)C(\d+)$")
+                sheet = m.Groups(1).Value
+                r1 = CInt(m.Groups(2).Value) : c1 = CInt(m.Groups(3).Value) : r2 = CInt(m.Groups(4).Value) : c2 = CInt(m.Groups(5).Value)
+            End If
+            Dim ws As XmlNode = If(x.SelectSingleNode("//ss:Worksheet[@ss:Name='" & sheet & "']", ns), x.SelectSingleNode("//ss:Worksheet", ns))
+            Dim cells As New Dictionary(Of Integer, Dictionary(Of Integer, String))
+            Dim rowIndex As Integer = 0
+            For Each row As XmlElement In ws.SelectNodes("ss:Table/ss:Row", ns)
+                rowIndex = If(row.HasAttribute("Index", ns.LookupNamespace("ss")), CInt(row.GetAttribute("Index", ns.LookupNamespace("ss"))), rowIndex + 1)
+                Dim colIndex As Integer = 0
+                cells(rowIndex) = New Dictionary(Of Integer, String)
+                For Each cell As XmlElement In row.SelectNodes("ss:Cell", ns)
+                    colIndex = If(cell.HasAttribute("Index", ns.LookupNamespace("ss")), CInt(cell.GetAttribute("Index", ns.LookupNamespace("ss"))), colIndex + 1)
+                    cells(rowIndex)(colIndex) = cell.InnerText
+                Next
+            Next
+            Records = New List(Of Dictionary(Of String, String))
+            If Not cells.ContainsKey(r1) Then Return
+            Dim header As Dictionary(Of Integer, String) = cells(r1)
+            For Each r As Integer In cells.Keys.Where(Function(k) k > r1 AndAlso k <= r2).OrderBy(Function(k) k)
+                Dim rec As New Dictionary(Of String, String)
+                For Each c As Integer In header.Keys.Where(Function(k) k >= c1 AndAlso k <= c2)
+                    Dim value As String = Nothing
+                    cells(r).TryGetValue(c, value)
+                    rec(header(c)) = If(value, "")
+                Next
+                Records.Add(rec)
+            Next
         End Sub
     End Class
 
@@ -267,6 +399,8 @@ Namespace Microsoft.Office.Interop.Word
             Range.Text = "«" & Name & "»"
             Dim f As New MailMergeField(New Range(Doc, Range.Start, Range.Start), Name)
             Items.Add(f)
+            Dim sel As Selection = Doc.ActiveWindow.Selection
+            If sel.Range.Start = Range.Start Then sel.Range = New Range(Doc, Range.Start + Name.Length + 2, Range.Start + Name.Length + 2)
             Return f
         End Function
 

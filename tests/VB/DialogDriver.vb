@@ -13,6 +13,8 @@ Public Class DialogDriver
 
     ''' <summary>The texts of the message boxes shown, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The button message boxes are closed with (OK, or Yes for a test that confirms).</summary>
+    Public Answer As DialogResult = DialogResult.OK
 
     Public Sub New(Optional ByVal OnForm As Action(Of Form) = Nothing)
         Me.OnForm = OnForm
@@ -26,7 +28,7 @@ Public Class DialogDriver
             Dim text As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
             If text IsNot Nothing Then
                 Messages.Add(CStr(text.GetValue(f)))
-                f.DialogResult = DialogResult.OK
+                f.DialogResult = Answer
             ElseIf OnForm IsNot Nothing Then
                 OnForm(f)
             End If

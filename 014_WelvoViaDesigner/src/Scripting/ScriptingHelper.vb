@@ -48,7 +48,7 @@ Public Class ScriptingHelper
             .ReferencedAssemblies.Add("System.dll")
             .ReferencedAssemblies.Add("System.Drawing.dll")
             .ReferencedAssemblies.Add("System.Data.dll")
-            .ReferencedAssemblies.Add("System.XML.dll")
+            .ReferencedAssemblies.Add("System.Xml.dll")
             .ReferencedAssemblies.Add("System.Windows.Forms.dll")
             .ReferencedAssemblies.Add("Microsoft.VisualBasic.dll")
 
@@ -102,7 +102,9 @@ Public Class ScriptingHelper
     ''' </summary>
     Public Shared Function FindNextScriptName() As String
         Dim Highest As Integer = -1
-        For Each File As String In System.IO.Directory.GetFiles(Globals.ScriptsFolder)
+        ' The name of a script assembly already loaded stays taken: where its file is not locked (Mono)
+        ' CompileScripts deletes it, and a new file of that name would load as the old assembly.
+        For Each File As String In System.IO.Directory.GetFiles(Globals.ScriptsFolder).Concat(From a In AppDomain.CurrentDomain.GetAssemblies() Where Not a.IsDynamic Select a.GetName.Name & ".dll")
             If UCase(System.IO.Path.GetExtension(File)) = ".DLL" Then
                 Dim FileName As String = System.IO.Path.GetFileNameWithoutExtension(File.Replace("Designer.Script", ""))
                 ' The unnumbered file counts as 0, so the next name is Designer.Script1.dll.

@@ -71,7 +71,7 @@ Namespace Act.UI
         Private ReadOnly Property ViewManager As New ViewManager
         Private ReadOnly Property UINavigationManager As New UINavigationManager
 
-        ''' <summary>The view shown, Nothing for ACT!'s own views.</summary>
+        ''' <summary>The view shown: one of ACT!'s own views or a plug-in's.</summary>
         Public ReadOnly Property CurrentView As IView
 
         ''' <summary>The nav bar: ACT!'s groups of views, to which plug-ins add their own.</summary>
@@ -96,6 +96,7 @@ Namespace Act.UI
                 NavBar.Groups.Add(name, name)
             Next
             Controls.Add(NavBar)
+            BuildWindow()
         End Sub
 
         ''' <summary>Logs the framework on to the database the .pad file names and raises AfterLogon.</summary>
@@ -138,18 +139,12 @@ Namespace Act.UI
 
         ''' <summary>Shows one of ACT!'s own views by its interface name (Act.UI.IContactDetailView...).</summary>
         Public Sub ShowView(ByVal ViewName As String)
-            If CurrentView IsNot Nothing Then RaiseEvent ViewUnloaded(Me, New ViewEventArgs(_CurrentViewName))
-            _CurrentView = Nothing
-            _CurrentViewName = ViewName
-            RaiseEvent ViewLoaded(Me, New ViewEventArgs(ViewName))
+            Display(GetView(ViewName), ViewName)
         End Sub
 
         ''' <summary>Shows a plug-in's view packet (reached by reflection).</summary>
         Private Sub LoadView(ByVal Packet As ViewPacket)
-            _CurrentView = TryCast(Packet.View, IView)
-            _CurrentViewName = Packet.Name
-            If _CurrentView IsNot Nothing Then _CurrentView.OnViewActivate()
-            RaiseEvent ViewLoaded(Me, New ViewEventArgs(Packet.Name))
+            Display(Packet.View, Packet.Name)
         End Sub
 
         Friend Sub OnCurrentContactChanging()
@@ -374,18 +369,22 @@ Namespace Act.UI
         End Sub
     End Class
 
-    ''' <summary>ACT!'s activity dialogs; the stand-in has no dialog: editing accepts the activity as it is.</summary>
+    ''' <summary>ACT!'s activity dialogs: editing shows the activity's dialog and writes what OK confirms.</summary>
     Public Class UIActivityManager
         Public Function EditActivity(ByVal Activity As Activities.Activity, Optional ByVal ShowRecurring As Boolean = False) As DialogResult
-            Activity.Update()
-            Return DialogResult.OK
+            Dim Result As DialogResult
+            Using Dialog As New ActivityDialog(Activity)
+                Result = Dialog.ShowDialog()
+            End Using
+            If Result = DialogResult.OK Then Activity.Update()
+            Return Result
         End Function
         Public Sub DeleteActivity(ByVal Activity As Activities.Activity, Optional ByVal Prompt As Boolean = False)
             Activity.Framework.Activities.DeleteActivity(Activity, Nothing, False)
         End Sub
         Public Function ClearActivity(ByVal Activity As Activities.Activity) As DialogResult
-            Activity.Fields("IsCleared", True) = True
-            Activity.Update()
+            Activity.Framework.Execute("UPDATE TBL_ACTIVITY SET ISCLEARED = 1 WHERE ACTIVITYID = @p0", Activity.ID.ToString)
+            Activity.Framework.Activities.OnActivityCleared(Activity)
             Return DialogResult.OK
         End Function
     End Class
@@ -407,7 +406,7 @@ Namespace Act.UI.LayoutDesigner
     End Enum
 
     ''' <summary>A layout file and the record type whose detail view it lays out.</summary>
-    Public Class LayoutFileInfo
+    Public Structure LayoutFileInfo
         Public fileName As String
         Public layoutType As LayoutType
 
@@ -415,7 +414,7 @@ Namespace Act.UI.LayoutDesigner
             Me.fileName = fileName
             Me.layoutType = layoutType
         End Sub
-    End Class
+    End Structure
 
 End Namespace
 

@@ -77,6 +77,7 @@ Namespace Act.Framework.Activities
             For Each c As Contacts.Contact In ActivityContacts
                 Framework.Execute("INSERT INTO TBL_RECORDLINK VALUES ('ACTIVITY', @p0, 'CONTACT', @p1)", ActivityId.ToString, c.ID.ToString)
             Next
+            Framework.Activities.OnCreateActivityComplete(ActivityId)
         End Sub
     End Class
 

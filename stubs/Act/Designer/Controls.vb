@@ -18,7 +18,7 @@ Namespace Act.Shared.Windows.Forms
         Private ReadOnly pnlTitle As New Panel With {.Dock = DockStyle.Top, .Height = 40, .BackColor = Color.White}
         Private ReadOnly lblTitle As New Label With {.Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericSansSerif, 14), .TextAlign = ContentAlignment.MiddleLeft}
         Protected WithEvents pnlFooter As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-        Protected WithEvents btnOK As New Button With {.Text = "OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23)}
+        Protected WithEvents btnOK As New Button With {.Text = "OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23), .DialogResult = DialogResult.OK}
         Protected WithEvents btnCancel As New Button With {.Text = "Cancel", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23), .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
@@ -29,6 +29,8 @@ Namespace Act.Shared.Windows.Forms
             AcceptButton = btnOK
             CancelButton = btnCancel
             StartPosition = FormStartPosition.CenterParent
+            ' Each dialog has its own icon (dialogs dispose theirs when they close).
+            Icon = New Icon(SystemIcons.Application, SystemIcons.Application.Size)
             PlaceButtons()
         End Sub
 

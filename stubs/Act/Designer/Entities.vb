@@ -14,6 +14,7 @@ Namespace Act.Framework.MutableEntities
         [Alias] = 0
         Database = 1
         Display = 2
+        Unqualified = Database
     End Enum
 
     ''' <summary>A record's values by field name: TABLE.COLUMN, or the display name.</summary>

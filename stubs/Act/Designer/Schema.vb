@@ -3,7 +3,8 @@
 ' and a TBL_SYSFIELD row; creating a custom sub-entity creates a real table with a TBL_SYSENTITY row
 ' and its key and date fields; deleting either drops them. Each change rebuilds the reporting views
 ' (EXEC PRC_REPORT_MAKE_OLEDBVIEWS). A character field's length is kept in its PHYDATATYPE
-' (NVARCHAR(n)); its pick list in PICKLISTID.
+' (NVARCHAR(n)); its pick list in PICKLISTID; its access type (field security) in ACCESSTYPE; whether it
+' may be left empty (required) in ALLOWEMPTY.
 Imports System.ComponentModel
 Imports System.Text.RegularExpressions
 Imports Act.Framework.ComponentModel
@@ -140,7 +141,7 @@ Namespace Act.Framework.Database
         End Sub
 
         Private Sub New(ByVal Name As String, ByVal [Alias] As String, ByVal EntityName As String, ByVal DataType As FieldDataType)
-            If Name Is Nothing OrElse Regex.IsMatch(Name, "[\[\]""'.]") Then Throw New ArgumentException("The field name contains invalid characters.", "Name")
+            If String.IsNullOrWhiteSpace(Name) OrElse Regex.IsMatch(Name, "[\[\]""'.]") Then Throw New ArgumentException("The field name contains invalid characters.", "Name")
             Me.Name = Name
             Me.Alias = If([Alias], Name)
             Me.EntityName = EntityName
@@ -161,6 +162,8 @@ Namespace Act.Framework.Database
             If size.Success Then Properties(FieldProperty.Length) = New LengthAttribute(CInt(size.Groups(1).Value))
             PickListID = If(Row.IsNull("PICKLISTID"), Nothing, CStr(Row("PICKLISTID")))
             If PickListID IsNot Nothing Then Properties(FieldProperty.PickList) = New PickListAttribute With {.ListID = PickListID}
+            AllowEmpty = CBool(Row("ALLOWEMPTY"))
+            If Not Row.IsNull("ACCESSTYPE") Then AccessType = CType([Enum].Parse(GetType(MetaData.Column.AccessTypeNum), CStr(Row("ACCESSTYPE"))), MetaData.Column.AccessTypeNum)
             IsSaved = True
         End Sub
 
@@ -263,8 +266,8 @@ Namespace Act.Framework.Database
             Dim pickList As PickListAttribute = TryCast(Field.Attributes(FieldProperty.PickList), PickListAttribute)
             If pickList IsNot Nothing Then Field.PickListID = If(pickList.PickList Is Nothing, Nothing, pickList.PickList.ID)
             If Field.IsSaved Then
-                Framework.Execute("UPDATE TBL_SYSFIELD SET DISPLAYNAME = @p0, PHYDATATYPE = @p1, PICKLISTID = @p2 WHERE TABLENAME = @p3 AND COLUMNNAME = @p4",
-                                  Field.Name, Field.PhysicalType, Field.PickListID, Field.TableName, Field.ColumnName)
+                Framework.Execute("UPDATE TBL_SYSFIELD SET DISPLAYNAME = @p0, PHYDATATYPE = @p1, PICKLISTID = @p2, ACCESSTYPE = @p5, ALLOWEMPTY = @p6 WHERE TABLENAME = @p3 AND COLUMNNAME = @p4",
+                                  Field.Name, Field.PhysicalType, Field.PickListID, Field.TableName, Field.ColumnName, Field.AccessType.ToString, Field.AllowEmpty)
             Else
                 Dim entity As DataTable = Framework.Query("SELECT TABLENAME FROM TBL_SYSENTITY WHERE NAME = @p0", Field.EntityName)
                 If entity.Rows.Count = 0 Then Throw New ArgumentException("There is no entity named " & Field.EntityName & ".")
@@ -273,8 +276,8 @@ Namespace Act.Framework.Database
                     Throw New ArgumentException("The field " & Field.Name & " already exists.")
                 End If
                 Framework.Execute(String.Format("ALTER TABLE ""{0}"" ADD COLUMN ""{1}"" {2}", Field.TableName, Field.ColumnName, Field.PhysicalType))
-                Framework.Execute("INSERT INTO TBL_SYSFIELD (ENTITYNAME, TABLENAME, COLUMNNAME, FUNCTIONCOLUMN, DISPLAYNAME, ACTDATATYPE, PHYDATATYPE, PICKLISTID, ISCUSTOM) VALUES (@p0, @p1, @p2, @p2, @p3, @p4, @p5, @p6, 1)",
-                                  Field.EntityName, Field.TableName, Field.ColumnName, Field.Name, Field.TypeName, Field.PhysicalType, Field.PickListID)
+                Framework.Execute("INSERT INTO TBL_SYSFIELD (ENTITYNAME, TABLENAME, COLUMNNAME, FUNCTIONCOLUMN, DISPLAYNAME, ACTDATATYPE, PHYDATATYPE, PICKLISTID, ISCUSTOM, ALLOWEMPTY) VALUES (@p0, @p1, @p2, @p2, @p3, @p4, @p5, @p6, 1, @p7)",
+                                  Field.EntityName, Field.TableName, Field.ColumnName, Field.Name, Field.TypeName, Field.PhysicalType, Field.PickListID, Field.AllowEmpty)
                 Field.IsSaved = True
             End If
             RefreshSchema()
@@ -403,13 +406,14 @@ Namespace Act.Framework.CustomEntities
     Partial Public Class CustomEntityManager
         ''' <summary>Creates a custom table: its table, its entity row and its key and date fields.</summary>
         Public Sub CreateCustomSubEntity(ByVal Name As String, ByVal DisplayName As String, ByVal Parents As ParentEntity, ByVal RefreshSchema As Boolean)
+            If String.IsNullOrWhiteSpace(Name) Then Throw New ArgumentException("A table needs a name.", "Name")
             If GetCustomEntityDescriptor(Name) IsNot Nothing Then Throw New ArgumentException("A table named " & Name & " already exists.", "Name")
             Dim table As String = "TBL_CUST_" & Regex.Replace(Name, "\W", "_").ToUpper
             Framework.Execute(String.Format("CREATE TABLE ""{0}"" (ID TEXT PRIMARY KEY, CREATEDATE DATETIME, EDITDATE DATETIME)", table))
             Framework.Execute("INSERT INTO TBL_SYSENTITY (NAME, DISPLAYNAME, DESCRIPTION, TABLENAME, KEYCOLUMN, ISCUSTOM, PARENTENTITY) VALUES (@p0, @p1, @p1, @p2, 'ID', 1, @p3)",
                               Name, DisplayName, table, Parents.ToString)
             Framework.Execute("INSERT INTO TBL_SYSFIELD (ENTITYNAME, TABLENAME, COLUMNNAME, FUNCTIONCOLUMN, DISPLAYNAME, ACTDATATYPE, PHYDATATYPE) VALUES " &
-                              "(@p0, @p1, 'ID', 'ID', 'ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'CREATEDATE', 'CREATEDATE', 'Create Date', 'Date Time', 'DATETIME'), " &
+                              "(@p0, @p1, 'ID', 'ID', 'Record ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'CREATEDATE', 'CREATEDATE', 'Create Date', 'Date Time', 'DATETIME'), " &
                               "(@p0, @p1, 'EDITDATE', 'EDITDATE', 'Edit Date', 'Date Time', 'DATETIME')", Name, table)
             If RefreshSchema Then Framework.Fields.RefreshSchema()
         End Sub
@@ -432,7 +436,10 @@ Namespace Act.Framework.CustomEntities
 
         Public Function GetCustomEntities(ByVal Sort() As Act.Shared.Collections.SortCriteria, Optional ByVal Filter() As IFilterCriteria = Nothing) As CustomEntityList(Of T)
             Dim list As New CustomEntityList(Of T)
-            list.AddRange(Find(Of CustomSubEntity)(Nothing, Sort, Filter).Select(Function(r) CType(CObj(r), T)))
+            For Each r As CustomSubEntity In Find(Of CustomSubEntity)(Nothing, Sort, Filter)
+                r.EntityName = EntityName
+                list.Add(CType(CObj(r), T))
+            Next
             Return list
         End Function
 

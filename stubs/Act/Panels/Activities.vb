@@ -153,7 +153,7 @@ Namespace Act.Framework.Activities
             {"IsCleared", "Cleared", "Yes/No", "BIT", "A.ISCLEARED"},
             {"ListDisplayCompleted", "Completed", "Yes/No", "BIT", "A.ISCLEARED"},
             {"IsTimeless", "Timeless", "Yes/No", "BIT", "A.ISTIMELESS"},
-            {"Priority", "Priority ID", "Integer", "INT", "A.ACTIVITYPRIORITYID"},
+            {"Priority", "Priority", "Character", "INT", "A.ACTIVITYPRIORITYID"},
             {"PriorityName", "Priority", "Character", "NVARCHAR", "P.NAME"},
             {"ScheduledBy", "Scheduled By", "Character", "NVARCHAR", "A.MANAGERUSERNAME"},
             {"ScheduledFor", "Scheduled For", "Character", "NVARCHAR", "A.MANAGERUSERNAME"},
@@ -169,6 +169,13 @@ Namespace Act.Framework.Activities
         Public Sub New(ByVal Field As ActivityField)
             Me.New(Fields.Definition(Field.ToString))
         End Sub
+
+        ''' <summary>Only the fields an activity's Update saves can be written; the others come from other tables or are worked out.</summary>
+        Public Overrides ReadOnly Property IsReadOnly As Boolean
+            Get
+                Return Not {"Regarding", "OccurDate", "StartTime", "ActualStartTime", "EndTime", "Priority"}.Contains(Name)
+            End Get
+        End Property
     End Class
 
     Public Interface IActivityFilterCriteria
@@ -468,6 +475,13 @@ Namespace Act.Framework.Histories
         Public Sub New(ByVal Field As HistoryField)
             Me.New(Fields.Definition(Field.ToString))
         End Sub
+
+        ''' <summary>Only the fields a history's Update saves can be written.</summary>
+        Public Overrides ReadOnly Property IsReadOnly As Boolean
+            Get
+                Return Not {"Regarding", "StartTime", "EndDate", "StartDate", "ManageUserName"}.Contains(Name)
+            End Get
+        End Property
     End Class
 
     Public Class HistorySortCriteria
@@ -571,8 +585,8 @@ Namespace Act.Framework.Histories
 
         Public Sub Update()
             Dim d As DBFieldDescriptor = Framework.Histories.GetFieldDescriptor("StartTime")
-            Framework.Execute("UPDATE TBL_HISTORY SET STARTTIME = @p0, ENDTIME = @p1, MANAGERUSERNAME = @p2 WHERE HISTORYID = @p3",
-                              d.ToDatabase(StartTime), d.ToDatabase(EndTime), ManageUserName, ID.ToString)
+            Framework.Execute("UPDATE TBL_HISTORY SET STARTTIME = @p0, ENDTIME = @p1, MANAGERUSERNAME = @p2, REGARDING = @p3 WHERE HISTORYID = @p4",
+                              d.ToDatabase(StartTime), d.ToDatabase(EndTime), ManageUserName, Regarding, ID.ToString)
         End Sub
     End Class
 
@@ -610,6 +624,7 @@ Namespace Act.Framework.Histories
                 Framework.Execute("DELETE FROM TBL_RECORDLINK WHERE ENTITY = 'HISTORY' AND RECORDID = @p0", h.ID.ToString)
                 Framework.Execute("DELETE FROM TBL_HISTORY WHERE HISTORYID = @p0", h.ID.ToString)
             Next
+            RaiseEvent HistoryDeleted(Me, EventArgs.Empty)
         End Sub
     End Class
 

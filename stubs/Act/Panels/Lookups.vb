@@ -50,8 +50,9 @@ Namespace Act.Framework.Lookups
         YesNo
     End Enum
 
+    ''' <summary>Numbered so that the values the Designer's import passes (3, 101) are equal-to and does-not-contain-data.</summary>
     Public Enum OperatorEnum
-        EqualTo
+        EqualTo = 3
         NotEqualTo
         Contains
         DoesNotContain
@@ -62,7 +63,8 @@ Namespace Act.Framework.Lookups
         OnOrAfter
         OnOrBefore
         ContainsData
-        DoesNotContainData
+        DoesNotContainData = 101
+        Like_Operator
     End Enum
 
     ''' <summary>Relative dates; the words are the names with "_" as space.</summary>
@@ -115,6 +117,16 @@ Namespace Act.Framework.Lookups
 
         Public Overrides Function ToString() As String
             Return DisplayName
+        End Function
+
+        ''' <summary>Two columns are the same when they are the same field of the same entity.</summary>
+        Public Overrides Function Equals(ByVal obj As Object) As Boolean
+            Dim c As CriteriaColumn = TryCast(obj, CriteriaColumn)
+            Return c IsNot Nothing AndAlso c.Entity.Name = Entity.Name AndAlso c.Field.Name = Field.Name
+        End Function
+
+        Public Overrides Function GetHashCode() As Integer
+            Return Field.Name.GetHashCode
         End Function
     End Class
 
@@ -226,7 +238,7 @@ Namespace Act.Framework.Lookups
             If Criteria Is Nothing OrElse Criteria.Length = 0 Then Throw New CriteriaValidationException("The lookup has no criteria.")
             Dim depth As Integer = 0
             For Each c As Criteria In Criteria
-                depth += c.LeftParentheses - c.RightParentheses
+                depth += CInt(c.LeftParentheses) - c.RightParentheses
                 If depth < 0 Then Throw New CriteriaValidationException("A closing parenthesis has no opening one.")
                 If TypeOf c.Value Is ValueEnum Then Throw New CriteriaValidationException("The relative date " & c.Value.ToString.Replace("_", " ") & " has not been turned into a date.")
             Next
@@ -266,6 +278,7 @@ Namespace Act.Framework.Lookups
                 Case OperatorEnum.EqualTo : Return x & " = " & v & " COLLATE NOCASE"
                 Case OperatorEnum.NotEqualTo : Return "COALESCE(" & x & ", '') <> " & v & " COLLATE NOCASE"
                 Case OperatorEnum.Contains : Return x & " LIKE '%' || " & v & " || '%'"
+                Case OperatorEnum.Like_Operator : Return x & " LIKE " & v
                 Case OperatorEnum.DoesNotContain : Return "COALESCE(" & x & ", '') NOT LIKE '%' || " & v & " || '%'"
                 Case OperatorEnum.StartsWith : Return x & " LIKE " & v & " || '%'"
                 Case OperatorEnum.EndsWith : Return x & " LIKE '%' || " & v

@@ -117,7 +117,7 @@ Namespace Act.Framework.Opportunities
             Get
                 For Each p As Process In Framework.StageManager.Processes
                     For Each s As Stage In p
-                        If s.ID.ToString = CStr(Field("StageID")) Then Return s
+                        If s.ID.Equals(Field("StageID")) Then Return s
                     Next
                 Next
                 Return Nothing
@@ -141,9 +141,9 @@ Namespace Act.Framework.Opportunities
         ''' <summary>Saves the opportunity (not public: callers reach it by reflection).</summary>
         Private Sub Update()
             Dim d As DBFieldDescriptor = Framework.Opportunities.GetFieldDescriptor("EstimatedCloseDate")
-            Framework.Execute("UPDATE TBL_OPPORTUNITY SET STAGEID = @p0, STATUSNUM = @p1, ESTCLOSEDATE = @p2, ACTUALCLOSEDATE = @p3, MANAGERUSERNAME = @p4, CREATEDATE = @p5 WHERE OPPORTUNITYID = @p6",
+            Framework.Execute("UPDATE TBL_OPPORTUNITY SET STAGEID = @p0, STATUSNUM = @p1, ESTCLOSEDATE = @p2, ACTUALCLOSEDATE = @p3, MANAGERUSERNAME = @p4, CREATEDATE = @p5, NAME = @p6 WHERE OPPORTUNITYID = @p7",
                               Field("StageID").ToString, CInt(Status), d.ToDatabase(Field("EstimatedCloseDate")), d.ToDatabase(Field("ActualCloseDate")),
-                              ManagerName, d.ToDatabase(Field("CreateDate")), ID.ToString)
+                              ManagerName, d.ToDatabase(Field("CreateDate")), Field("Name"), ID.ToString)
         End Sub
     End Class
 
@@ -198,6 +198,15 @@ Namespace Act.Framework.Opportunities
         End Sub
     End Class
 
+    Partial Public Class OpportunityFieldDescriptor
+        ''' <summary>Only the fields an opportunity's Update saves can be written (its stage through the stage list).</summary>
+        Public Overrides ReadOnly Property IsReadOnly As Boolean
+            Get
+                Return Not {"Name", "Stage", "Status", "ActualCloseDate", "EstimatedCloseDate", "Manager", "CreateDate"}.Contains(Name)
+            End Get
+        End Property
+    End Class
+
     Partial Public Class OpportunityManager
         Private Const From As String = "TBL_OPPORTUNITY O LEFT JOIN TBL_STAGE S ON S.STAGEID = O.STAGEID LEFT JOIN TBL_PROCESS PR ON PR.PROCESSID = S.PROCESSID"
 
@@ -207,7 +216,7 @@ Namespace Act.Framework.Opportunities
             {"Process", "Process", "Character", "NVARCHAR", "PR.NAME"},
             {"Stage", "Stage", "Character", "NVARCHAR", "S.NAME"},
             {"StageID", "Stage ID", "KeyID", "UNIQUEIDENTIFIER", "O.STAGEID"},
-            {"Status", "Status", "Integer", "INT", "O.STATUSNUM"},
+            {"Status", "Status", "Character", "INT", "O.STATUSNUM"},
             {"Probability", "Probability", "Integer", "INT", "O.PROBABILITY"},
             {"ProductTotal", "Total", "Currency", "DECIMAL", "O.TOTAL"},
             {"WeightedTotal", "Weighted Total", "Currency", "DECIMAL", "O.TOTAL * O.PROBABILITY / 100.0"},
@@ -287,6 +296,7 @@ Namespace Act.Framework.Opportunities
             Framework.Execute("DELETE FROM TBL_RECORDLINK WHERE ENTITY = 'OPPORTUNITY' AND RECORDID = @p0", Opportunity.ID.ToString)
             Framework.Execute("DELETE FROM TBL_OPPORTUNITY_PRODUCT WHERE OPPORTUNITYID = @p0", Opportunity.ID.ToString)
             Framework.Execute("DELETE FROM TBL_OPPORTUNITY WHERE OPPORTUNITYID = @p0", Opportunity.ID.ToString)
+            RaiseEvent OpportunityDeleted(Me, EventArgs.Empty)
         End Sub
     End Class
 

@@ -34,9 +34,13 @@ Namespace Act.Framework
             Return Field.FromDatabase(Row(Field.Name))
         End Function
 
+        ''' <summary>Fields read from one column (an activity's Date and Start Time) are one value: setting one sets them all.</summary>
         Friend Sub SetValue(ByVal Field As DBFieldDescriptor, ByVal Value As Object)
             If Not Row.Table.Columns.Contains(Field.Name) Then Throw New ArgumentException(Field.Name & " is no field of this record.")
-            Row(Field.Name) = If(Field.ToDatabase(Value), DBNull.Value)
+            Dim Source As Object = Row.Table.Columns(Field.Name).ExtendedProperties("Expression")
+            For Each c As DataColumn In Row.Table.Columns
+                If c.ColumnName = Field.Name OrElse (Source IsNot Nothing AndAlso Source.Equals(c.ExtendedProperties("Expression"))) Then Row(c) = If(Field.ToDatabase(Value), DBNull.Value)
+            Next
         End Sub
 
         ''' <summary>A column of the row by descriptor name, converted by the descriptor.</summary>
@@ -50,7 +54,8 @@ Namespace Act.Framework
         Friend Sub Save(ByVal Query As EntityQuery)
             Dim sets As New List(Of String), values As New List(Of Object)
             For Each f As DBFieldDescriptor In Query.Fields
-                If f.TableName Is Nothing OrElse Not f.TableName.Equals(Query.Table, StringComparison.OrdinalIgnoreCase) Then Continue For
+                ' The key stays (a new record's key field is empty: its key is the row's ID).
+                If f.TableName Is Nothing OrElse Not f.TableName.Equals(Query.Table, StringComparison.OrdinalIgnoreCase) OrElse f.Name.Equals(Query.KeyColumn, StringComparison.OrdinalIgnoreCase) Then Continue For
                 values.Add(f.ToDatabase(GetValue(f)))
                 sets.Add("""" & f.ColumnName & """ = @p" & (values.Count - 1))
             Next
@@ -144,7 +149,11 @@ Namespace Act.Framework
             sql.Append(" FROM " & From)
             If Where.Count > 0 Then sql.Append(" WHERE " & String.Join(" AND ", Where))
             If OrderBy.Count > 0 Then sql.Append(" ORDER BY " & String.Join(", ", OrderBy))
-            Return Framework.Query(sql.ToString, Values.ToArray)
+            Dim Table As DataTable = Framework.Query(sql.ToString, Values.ToArray)
+            For Each f As DBFieldDescriptor In Fields
+                If Table.Columns.Contains(f.Name) Then Table.Columns(f.Name).ExtendedProperties("Expression") = f.SqlExpression
+            Next
+            Return Table
         End Function
 
         Friend Function Records(Of T As {EntityRecord, New})() As List(Of T)
@@ -408,6 +417,7 @@ Namespace Act.Framework.Database
         Lowercase = 3
         Uppercase = 4
         Memo = 5
+        LongText = Memo
         HTML = Memo
         URL = 6
         Int = 7
@@ -418,16 +428,21 @@ Namespace Act.Framework.Database
         Currency = 8
         Money = Currency
         Decimals = 9
+        [Decimal] = Decimals
         Real = Decimals
         Numeric = Decimals
         [Double] = Decimals
         [Date] = 10
+        ShortDate = [Date]
+        Timeless_Date = [Date]
         DateField = [Date]
         DateOnly = [Date]
         cDateOnly = [Date]
         Time = 11
         TimeOnly = Time
         DateTime = 12
+        ShortDateTime = DateTime
+        LongDateTime = DateTime
         cDateTime = DateTime
         SmallDateTime = DateTime
         AnnualEvent = 13

@@ -1,7 +1,10 @@
 ' Stand-in for the members of ACT!'s main window (Act.UI) that the dashboard's ACT! panels (001)
 ' call: the view-changed event, revoking a command, layouts by type, the toolbar button's large
 ' image, finding and removing a bar's items, and scheduling an activity (the stand-in has no
-' scheduling dialog: the activity is written as given, for the user logged on).
+' scheduling dialog: the activity is written as given, for the user logged on). A record type's
+' layouts are the one in use and the type's layout files in the database's Layouts folder
+' (Contact*.lay...): a layout file names the fields its detail view shows, one display name a line.
+Imports System.IO
 Imports Act.Framework
 Imports Act.UI.LayoutDesigner
 
@@ -37,23 +40,42 @@ Namespace Act.UI
     End Class
 
     Partial Public Class UILayoutDesignerManager
-        ''' <summary>The layouts of a record type's detail view: the one in use.</summary>
+        Friend App As ActApplication
+
+        ''' <summary>The layouts of a record type's detail view: the one in use and the type's layout files.</summary>
         Public Function GetAvailableLayouts(ByVal Type As LayoutType) As LayoutFileInfo()
-            Return {GetCurrentLayout(Type)}
+            Dim Result As New List(Of LayoutFileInfo) From {GetCurrentLayout(Type)}
+            For Each f As String In Directory.GetFiles(LayoutsFolder, Type.ToString & "*.lay")
+                If Not Result.Exists(Function(l) l.fileName = Path.GetFileName(f)) Then Result.Add(New LayoutFileInfo(Path.GetFileName(f), Type))
+            Next
+            Return Result.ToArray
         End Function
+
+        ''' <summary>The display names of the fields the layout's file names; Nothing (every field) without a file.</summary>
+        Friend Function LayoutFields(ByVal Layout As LayoutFileInfo) As String()
+            Dim f As String = Path.Combine(LayoutsFolder, Layout.fileName)
+            If Not File.Exists(f) Then Return Nothing
+            Return File.ReadAllLines(f).Select(Function(l) l.Trim).Where(Function(l) l <> "").ToArray
+        End Function
+
+        Private ReadOnly Property LayoutsFolder As String
+            Get
+                Return Path.Combine(App.ActFramework.SupplementalFileManager.Workgroup.Path, "Layouts")
+            End Get
+        End Property
     End Class
 
 End Namespace
 
 Namespace Act.UI.LayoutDesigner
 
-    Partial Public Class LayoutFileInfo
+    Partial Public Structure LayoutFileInfo
         Public ReadOnly Property layoutName As String
             Get
                 Return IO.Path.GetFileNameWithoutExtension(fileName)
             End Get
         End Property
-    End Class
+    End Structure
 
 End Namespace
 

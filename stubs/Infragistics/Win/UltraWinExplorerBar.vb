@@ -145,13 +145,14 @@ Namespace Infragistics.Win.UltraWinExplorerBar
 
         Friend Overrides Sub Attach(ByVal group As UltraExplorerBarGroup, ByVal index As Integer)
             group.Bar = _bar
-            _bar.Nodes.Insert(index, group.Node)
+            ' Hidden groups have no node on the bar, so the index is capped at the nodes shown.
+            If group.Visible Then _bar.Nodes.Insert(Math.Min(index, _bar.Nodes.Count), group.Node)
             group.Expanded = group.Expanded
         End Sub
 
         Friend Overrides Sub Detach(ByVal group As UltraExplorerBarGroup, ByVal index As Integer)
             group.Bar = Nothing
-            _bar.Nodes.RemoveAt(index)
+            _bar.Nodes.Remove(group.Node)
         End Sub
     End Class
 

@@ -68,11 +68,16 @@ Public Class DesignerSession
         If failure IsNot Nothing Then Throw New Exception("Driving the activation dialog failed", failure)
     End Sub
 
-    ''' <summary>Runs a step of the Designer's own with its error windows recorded in Errors and closed.</summary>
-    Public Sub Run(ByVal Action As Action)
+    ''' <summary>
+    ''' Runs a step of the Designer's own with its error windows recorded in Errors and closed, its
+    ''' message boxes in Messages (closed with Answer) and its other windows handed to OnForm.
+    ''' </summary>
+    Public Sub Run(ByVal Action As Action, Optional ByVal OnForm As Action(Of Form) = Nothing, Optional ByVal Answer As DialogResult = DialogResult.OK)
         Errors.Clear()
-        Using d As New DialogDriver(Sub(f) CloseError(f))
+        Using d As New DialogDriver(Sub(f) If Not CloseError(f) AndAlso OnForm IsNot Nothing Then OnForm(f))
+            d.Answer = Answer
             Action()
+            Messages = d.Messages.ToList
         End Using
     End Sub
 

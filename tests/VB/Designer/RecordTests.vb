@@ -1,0 +1,146 @@
+Imports Infragistics.Win.UltraWinGrid
+Imports WelvoVia.Designer
+
+''' <summary>
+''' G4-G7, G12 on the "Projects" table (RecordProjects) behind the licence check: the tab of a
+''' contact's projects, the list view and lookup, the record grid's jobs, the record form with its
+''' field controls, and the count calculation into the contact's field.
+''' </summary>
+Public Class RecordTests
+
+    Private Shared Function Rows(ByVal Grid As CSEDataGrid) As List(Of String)
+        Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Project Name")
+        Return Grid.Grid.Rows.Cast(Of UltraGridRow).Select(Function(r) CStr(r.Cells(column).Value)).OrderBy(Function(n) n).ToList
+    End Function
+
+    Private Shared Function TabGrid(ByVal p As RecordProjects) As CSEDataGrid
+        Dim tab As ACTTabPage = p.Session.App.UILayoutDesignerManager.Tabs.OfType(Of ACTTabPage).Single(Function(t) Not t.IsDisposed)
+        Assert.Equal("Projects", tab.Text)
+        Return tab.Controls.OfType(Of CSEDataGrid).Single
+    End Function
+
+    ''' <summary>Clicks a button or menu item of the grid's tool bar or right-click menu.</summary>
+    Private Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Item As String)
+        CType(Grid.GetType.GetProperty(Item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>Types Text into the record form's field of this label and leaves the field.</summary>
+    Private Shared Sub Type(ByVal Form As Form, ByVal Label As String, ByVal Text As String)
+        Dim cell As ACTFieldControl = Form.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = Label)
+        Dim box As NuPicklistControl = CType(cell.InputControl, NuPicklistControl)
+        Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box.TextBox, New Object() {EventArgs.Empty})
+        raise("OnEnter")
+        box.TextBox.Text = Text
+        raise("OnLostFocus")
+    End Sub
+
+    <Fact>
+    Public Sub TheListViewListsTheRecordsAndTheRecordFormRefusesAnEmptyRequiredField()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            Dim s As DesignerSession = p.Session
+            p.AddProject("Roof", 100, brown)
+            p.Projects.ShowListView = True
+            s.App.ApplicationState.CurrentContact = brown
+            s.Run(Sub() s.App.ExecuteCommand("act-ui://com.act/application/menu/View/Projects"))
+            Dim list As TableList = Assert.IsType(Of TableList)(s.App.CurrentView)
+            Dim grid As CSEDataGrid = list.Controls.OfType(Of CSEDataGrid).Single
+            Assert.Equal({"Roof"}, Rows(grid))
+
+            ' A new record of the contact in the table's record form, as the grid's Add opens it.
+            Dim record = p.Projects.CreateRow
+            record.SetContacts(p.Manager.ActFwk.Contacts.GetContactAsContactList(brown))
+            record.Update()
+            Dim form As SubEntityForm = p.Screen.EntityForm
+            form.SubEntityList = p.Projects.Manager.GetCustomEntitiesByID(Nothing, New Guid() {record.ID})
+            form.SubEntity = form.SubEntityList(0)
+            form.Show()
+            Try
+                ' OK with the required name left empty: the form stays with the code's message.
+                Type(form, "Budget", "250")
+                s.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
+                Assert.Equal("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", s.Messages.First)
+                Assert.Equal("", String.Join(vbLf, s.Messages.Skip(1)))
+                Assert.True(form.Visible)
+                Type(form, "Project Name", "Bridge")
+                s.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
+                Assert.Empty(s.Messages)
+                Assert.Empty(s.Errors)
+            Finally
+                If form.Visible Then form.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Shows the contact's detail view (and so its tabs) and hands back the Projects tab's grid.</summary>
+    Private Shared Function ShowContact(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact) As CSEDataGrid
+        p.Session.Run(Sub()
+                          p.Session.App.ApplicationState.CurrentContact = Contact
+                          p.Session.App.ShowView("Act.UI.IContactDetailView")
+                      End Sub)
+        Assert.Empty(p.Session.Errors)
+        Return TabGrid(p)
+    End Function
+
+    ''' <summary>The filter a user sets on a column through the grid's filter dialog.</summary>
+    Private Shared Sub Filter(ByVal Grid As CSEDataGrid, ByVal Caption As String, ByVal Value As String)
+        Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = Caption)
+        GetType(UltraGrid).GetMethod("SetFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid.Grid, New Object() {column, New FilterCondition(FilterComparisionOperator.Equals, Value)})
+    End Sub
+
+    <Fact>
+    Public Sub TheGridFiltersAndExportsAndItsColumnLayoutSurvivesANewLogon()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            p.AddProject("Roof", 100, brown)
+            p.AddProject("Garden", 50, brown)
+            Dim grid As CSEDataGrid = ShowContact(p, brown)
+            Assert.Equal({"Garden", "Roof"}, Rows(grid))
+
+            ' Filter: kept as XML on the relationship, told in the footer.
+            Filter(grid, "Project Name", "Roof")
+            Assert.Equal(1, grid.Grid.Rows.Cast(Of UltraGridRow).Count(Function(r) Not r.Hidden))
+            Assert.Contains("<ColumnFilter Column=""Project Name""", p.ContactLink.GridFilter)
+            Assert.NotEqual("", grid.Controls.Find("lblFooterText", True)(0).Text)
+
+            ' Export to Excel: the file chosen in the save dialog holds the rows.
+            Dim file As String = IO.Path.Combine(p.Session.Folder, "Projects Export.xls")
+            p.Session.Run(Sub() Click(grid, "btnExportToExcel"), Sub(f)
+                                                                      If f.GetType.Name <> "DialogForm" Then Return
+                                                                      ' Mono's save dialog: the file name typed, then Save.
+                                                                      f.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).ElementAt(1).Text = file
+                                                                      f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                                                                  End Sub)
+            Assert.Contains("Roof", IO.File.ReadAllText(file))
+            Assert.DoesNotContain("Garden", IO.File.ReadAllText(file))
+            ' Column width: the width dragged is kept for the relationship's grid.
+            Dim dragged As New DataGridViewTextBoxColumn With {.Tag = grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Budget"), .Width = 222}
+            GetType(UltraGrid).GetMethod("View_ColumnWidthChanged", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid.Grid, New Object() {grid.Grid, New DataGridViewColumnEventArgs(dragged)})
+            Assert.Equal(222, p.ContactLink.ChildGridColumns.Single(Function(c) c.Field.DisplayName = "Budget").Width)
+
+            p.LogOnAgain()
+            grid = ShowContact(p, p.Contact("Brown"))
+            Dim budget As UltraGridColumn = grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Budget")
+            Assert.Equal(222, budget.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AContactsTabListsItsProjectsAndFollowsTheCurrentContact()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown"), chen = p.Contact("Chen")
+            p.AddProject("Roof", 100, brown)
+            p.AddProject("Garden", 50, chen)
+            p.Session.Run(Sub()
+                              p.Session.App.ApplicationState.CurrentContact = brown
+                              p.Session.App.ShowView("Act.UI.IContactDetailView")
+                          End Sub)
+            Assert.Empty(p.Session.Errors)
+            Dim grid As CSEDataGrid = TabGrid(p)
+            Assert.Equal({"Roof"}, Rows(grid))
+            p.Session.App.ApplicationState.CurrentContact = chen
+            Assert.Equal({"Garden"}, Rows(grid))
+        End Using
+    End Sub
+
+End Class
