@@ -150,8 +150,14 @@ Namespace Act.Shared.Windows.Forms
 
         Public Sub New()
             Controls.Add(DropButton)
-            TextBox = New ActTextBox With {.Name = "textBox1", .BorderStyle = BorderStyle.None}
+            _TextBox = New ActTextBox With {.Name = "textBox1", .BorderStyle = BorderStyle.None, .Dock = DockStyle.Fill}
             AddHandler DropButton.Click, Sub() ShowDropDown()
+        End Sub
+
+        ''' <summary>The first editor joins the box when the box is placed, so a derived box sees it added.</summary>
+        Protected Overrides Sub OnParentChanged(ByVal e As EventArgs)
+            If _TextBox.Parent IsNot Me Then TextBox = _TextBox
+            MyBase.OnParentChanged(e)
         End Sub
 
         ''' <summary>The box's editor (replaceable, e.g. by a masked box); it keeps the name textBox1.</summary>

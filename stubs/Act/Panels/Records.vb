@@ -178,7 +178,8 @@ Namespace Act.Framework
         Company
         Group
         Opportunity
-        Individual
+        ' A person's record, as the contact is also called.
+        Individual = Contact
     End Enum
 
     ''' <summary>A condition on the records a manager returns.</summary>

@@ -255,6 +255,8 @@ Namespace Infragistics.Win.UltraWinGrid
         End Property
 
         Friend Sub SelectRow(ByVal Row As UltraGridRow, ByVal Selected As Boolean)
+            ' A grid not yet drawn (e.g. on a tab not shown) builds its lines first.
+            If _viewDirty AndAlso Not _refreshing Then RefreshView()
             For i As Integer = 0 To _lines.Count - 1
                 If _lines(i).Kind = LineKind.Data AndAlso _lines(i).Row Is Row AndAlso i < _view.Rows.Count Then _view.Rows(i).Selected = Selected
             Next

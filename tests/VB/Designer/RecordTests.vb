@@ -47,14 +47,7 @@ Public Class RecordTests
             Dim grid As CSEDataGrid = list.Controls.OfType(Of CSEDataGrid).Single
             Assert.Equal({"Roof"}, Rows(grid))
 
-            ' A new record of the contact in the table's record form, as the grid's Add opens it.
-            Dim record = p.Projects.CreateRow
-            record.SetContacts(p.Manager.ActFwk.Contacts.GetContactAsContactList(brown))
-            record.Update()
-            Dim form As SubEntityForm = p.Screen.EntityForm
-            form.SubEntityList = p.Projects.Manager.GetCustomEntitiesByID(Nothing, New Guid() {record.ID})
-            form.SubEntity = form.SubEntityList(0)
-            form.Show()
+            Dim form As SubEntityForm = RecordForm(p, brown, Nothing)
             Try
                 ' OK with the required name left empty: the form stays with the code's message.
                 Type(form, "Budget", "250")
@@ -62,13 +55,40 @@ Public Class RecordTests
                 Assert.Equal("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", s.Messages.First)
                 Assert.Equal("", String.Join(vbLf, s.Messages.Skip(1)))
                 Assert.True(form.Visible)
-                Type(form, "Project Name", "Bridge")
-                s.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
-                Assert.Empty(s.Messages)
-                Assert.Empty(s.Errors)
             Finally
                 If form.Visible Then form.Close()
             End Try
+        End Using
+    End Sub
+
+    ''' <summary>A new record of the contact in the table's record form, as the grid's Add opens it.</summary>
+    Private Shared Function RecordForm(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact, ByRef Record As Act.Framework.CustomEntities.CustomSubEntity) As SubEntityForm
+        Record = p.Projects.CreateRow
+        Record.SetContacts(p.Manager.ActFwk.Contacts.GetContactAsContactList(Contact))
+        Record.Update()
+        Dim form As SubEntityForm = p.Screen.EntityForm
+        form.SubEntityList = p.Projects.Manager.GetCustomEntitiesByID(Nothing, New Guid() {Record.ID})
+        form.SubEntity = form.SubEntityList(0)
+        form.Show()
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub TheRecordFormStoresWhatIsTypedAndTheCountCalculationFillsTheContactsField()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            p.AddProject("Roof", 100, brown)
+            ShowContact(p, brown)
+            Dim record As Act.Framework.CustomEntities.CustomSubEntity = Nothing
+            Dim form As SubEntityForm = RecordForm(p, brown, record)
+            Type(form, "Project Name", "Bridge")
+            Type(form, "Budget", "250")
+            p.Session.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
+            Assert.Equal("", String.Join(vbLf, p.Session.Messages.Concat(p.Session.Errors)))
+            Assert.False(form.Visible)
+            Dim saved = p.Projects.Manager.GetCustomEntitiesByID(Nothing, New Guid() {record.ID})(0)
+            Assert.Equal("Bridge|250", p.Field("Project Name").GetValue(saved) & "|" & p.Field("Budget").GetValue(saved))
+            Assert.Equal("2", CStr(p.Manager.ATM(MetaDataManager.EntityTypes.Contact).GetField("Project Count").GetValue(p.Contact("Brown"))))
         End Using
     End Sub
 
@@ -122,6 +142,27 @@ Public Class RecordTests
             grid = ShowContact(p, p.Contact("Brown"))
             Dim budget As UltraGridColumn = grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Budget")
             Assert.Equal(222, budget.Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADoubleClickedRowOpensItsRecordAndDeleteRemovesTheSelectedRows()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            Dim roof = p.AddProject("Roof", 100, brown)
+            p.AddProject("Garden", 50, brown)
+            Dim grid As CSEDataGrid = ShowContact(p, brown)
+            Dim row As UltraGridRow = grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID = roof.ID)
+            row.Selected = True
+            Dim view As DataGridView = grid.Grid.Controls.OfType(Of DataGridView).Single
+            p.Session.Run(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, New Object() {New DataGridViewCellEventArgs(0, view.SelectedRows(0).Index)}))
+            Dim opened As SubEntityForm = Application.OpenForms.OfType(Of SubEntityForm).Single
+            Assert.Equal(roof.ID, opened.SubEntity.ID)
+            opened.Close()
+
+            p.Session.Run(Sub() Click(grid, "btnDelete"), Answer:=DialogResult.Yes)
+            Assert.Equal({"Are you sure you want to delete the selected item(s)?"}, p.Session.Messages)
+            Assert.Equal({"Garden"}, Rows(grid))
         End Using
     End Sub
 
