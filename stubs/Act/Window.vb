@@ -241,18 +241,36 @@ Namespace Act.UI
             Filling = False
         End Sub
 
-        ''' <summary>Shows the record's fields that the layout names (all of them when it names none).</summary>
+        ''' <summary>
+        ''' Shows the record's fields that the layout names (all of them when it names none); a text
+        ''' field in ACT!'s field control, which stays while the record changes (what is hooked on it stays).
+        ''' </summary>
         Protected Overridable Sub ShowRecord()
-            PanelDetail.Controls.Clear()
-            If Record Is Nothing Then Return
-            Dim Shown As String() = App.UILayoutDesignerManager.LayoutFields(_Layout)
-            Dim y As Integer = 4
-            For Each c As KeyValuePair(Of String, DBFieldDescriptor) In Columns(Record)
-                If Shown IsNot Nothing AndAlso Not Shown.Contains(Caption(c)) Then Continue For
-                PanelDetail.Controls.Add(New Label With {.Text = Caption(c), .Location = New Point(4, y + 3), .Width = 140})
-                PanelDetail.Controls.Add(New TextBox With {.Name = c.Key, .Text = Convert.ToString(Record.Row(c.Key)), .Tag = c.Value, .Location = New Point(150, y), .Width = 300,
-                                                           .ReadOnly = c.Value Is Nothing OrElse c.Value.PropertyType IsNot GetType(String)})
-                y += 24
+            Dim Kept As New List(Of Control)
+            If Record IsNot Nothing Then
+                Dim Shown As String() = App.UILayoutDesignerManager.LayoutFields(_Layout)
+                Dim y As Integer = 4
+                For Each c As KeyValuePair(Of String, DBFieldDescriptor) In Columns(Record)
+                    If Shown IsNot Nothing AndAlso Not Shown.Contains(Caption(c)) Then Continue For
+                    Kept.Add(New Label With {.Text = Caption(c), .Location = New Point(4, y + 3), .Width = 140})
+                    If c.Value Is Nothing OrElse c.Value.PropertyType IsNot GetType(String) Then
+                        Kept.Add(New TextBox With {.Name = c.Key, .Text = Convert.ToString(Record.Row(c.Key)), .Location = New Point(150, y), .Width = 300, .ReadOnly = True})
+                    Else
+                        Dim Field As PickList.NuPicklistControl = PanelDetail.Controls.OfType(Of PickList.NuPicklistControl).FirstOrDefault(Function(f) f.Name = c.Key)
+                        If Field Is Nothing Then Field = New PickList.NuPicklistControl(c.Value, Record) With {.Tag = c.Value, .Width = 300, .Height = 21}
+                        Field.TextBox.Text = Convert.ToString(Record.Row(c.Key))
+                        Field.Location = New Point(150, y)
+                        Kept.Add(Field)
+                    End If
+                    y += 24
+                Next
+            End If
+            For Each Old As Control In PanelDetail.Controls.Cast(Of Control).Except(Kept).ToArray
+                PanelDetail.Controls.Remove(Old)
+            Next
+            For i As Integer = 0 To Kept.Count - 1
+                If Kept(i).Parent IsNot PanelDetail Then PanelDetail.Controls.Add(Kept(i))
+                PanelDetail.Controls.SetChildIndex(Kept(i), i)
             Next
         End Sub
 
@@ -260,9 +278,9 @@ Namespace Act.UI
         Public Sub Save()
             If Record Is Nothing Then Return
             Dim Changed As Boolean = False
-            For Each Box As TextBox In PanelDetail.Controls.OfType(Of TextBox)
-                If Box.ReadOnly OrElse Box.Text = Convert.ToString(Record.Row(Box.Name)) Then Continue For
-                CType(Box.Tag, DBFieldDescriptor).SetValue(Record, If(Box.Text = "", Nothing, Box.Text))
+            For Each Field As PickList.NuPicklistControl In PanelDetail.Controls.OfType(Of PickList.NuPicklistControl)
+                If Field.TextBox.Text = Convert.ToString(Record.Row(Field.Name)) Then Continue For
+                CType(Field.Tag, DBFieldDescriptor).SetValue(Record, If(Field.TextBox.Text = "", Nothing, Field.TextBox.Text))
                 Changed = True
             Next
             If Changed Then Record.Update()

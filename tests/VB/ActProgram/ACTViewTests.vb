@@ -64,7 +64,7 @@ Public Class ACTViewTests
 
             Dim Rows As DataGridView = List.Controls.OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).Single.Controls.OfType(Of DataGridView).Single
             Rows.Rows(Array.IndexOf(DemoDashboard.Column(List, "Contact"), "Priya Patel")).Selected = True
-            Dim Fields As TextBox() = Details.Controls.Find("PanelDetail", True).Single.Controls.OfType(Of TextBox).ToArray
+            Dim Fields As TextBox() = Details.Controls.Find("PanelDetail", True).Single.Controls.OfType(Of Act.UI.PickList.NuPicklistControl).Select(Function(f) f.TextBox).ToArray
             Assert.Equal({"Priya Patel", "Director"}, Fields.Select(Function(t) t.Text))
             Assert.False(Details.Controls.Find("Tabs", True).Cast(Of TabControl).Single.TabPages.ContainsKey("activitiesTab"))
 

@@ -90,7 +90,8 @@ Public Class ActProgramRun
 
     ''' <summary>The text of a field (its column, TABLE.COLUMN) in the detail view ACT! shows.</summary>
     Public Function Field(ByVal Column As String) As String
-        Return CType(App.CurrentView, Control).Controls.Find(Column, True).OfType(Of TextBox).Single.Text
+        Dim Shown As Control = CType(App.CurrentView, Control).Controls.Find(Column, True).Single
+        Return If(TypeOf Shown Is Act.UI.PickList.NuPicklistControl, CType(Shown, Act.UI.PickList.NuPicklistControl).TextBox.Text, Shown.Text)
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -16,6 +16,15 @@ Public Class DefineTablesTests
         tables.SelectedItem = tables.Items.Cast(Of ACTEntity).Single(Function(t) t.DisplayName = "Projects")
     End Sub
 
+    ''' <summary>Logs Maria on as the ACT! program does, with a custom table Projects made by the Designer's code.</summary>
+    Friend Shared Function LogOnWithProjects(ByVal s As DesignerSession) As MetaDataManager
+        s.LogOn("Maria", "manager", "Standard")
+        s.App.UIContactManager.ShowDetailView()
+        Dim mm As MetaDataManager = CType(s.MetadataManager, MetaDataManager)
+        s.Run(Sub() mm.CTM.CreateNewTable("Projects", "Projects", Act.Framework.CustomEntities.ParentEntity.Contact))
+        Return mm
+    End Function
+
     ''' <summary>Adds a field through the field wizard as the user fills it.</summary>
     Private Shared Sub AddField(ByVal Dialogs As DesignerDialogs, ByVal DefineFields As Form, ByVal Name As String, ByVal Type As FieldType, Optional ByVal Length As Integer = 0, Optional ByVal PickList As String = "", Optional ByVal Items As String = "")
         Dialogs.Add("FieldWizard", Sub(w)
@@ -137,10 +146,7 @@ Public Class DefineTablesTests
     <Fact>
     Public Sub QuickViewTurnsAFlagOfEveryTableOnByItsHeaderAndSavesOnClose()
         Using s As New DesignerSession
-            s.LogOn("Maria", "manager", "Standard")
-            s.App.UIContactManager.ShowDetailView()
-            Dim mm As MetaDataManager = CType(s.MetadataManager, MetaDataManager)
-            s.Run(Sub() mm.CTM.CreateNewTable("Projects", "Projects", Act.Framework.CustomEntities.ParentEntity.Contact))
+            Dim mm As MetaDataManager = LogOnWithProjects(s)
             Assert.False(mm.CTM.CustomTable("Projects").ShowListView)
             Dim d As New DesignerDialogs
             d.Add("QuickView", Sub(q)
@@ -163,6 +169,36 @@ Public Class DefineTablesTests
             Assert.Empty(s.Errors)
             Assert.True(mm.CTM.CustomTable("Projects").ShowListView)
             Assert.Matches("<Table Name=""Projects""[^>]* ShowListViewInMenu=""True""", File.ReadAllText(CStr(mm.MetadataFile).Replace("\", "/")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FieldSecurityOfACustomFieldIsSetFromDefineFieldsAndReadAgainAtTheNextLogon()
+        Using s As New DesignerSession
+            LogOnWithProjects(s)
+            Dim d As New DesignerDialogs
+            d.Add("DefineFields", Sub(f)
+                                      OnProjects(d, f)
+                                      AddField(d, f, "Budget", FieldType.Number)
+                                      Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = DesignerDialogs.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdFields")
+                                      grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CType(r.ListObject, Designer.Field).DisplayName = "Budget").Selected = True
+                                      d.Add("FieldSecurity", Sub(w)
+                                                                 Dim access As ComboBox = w.Controls.OfType(Of UserControl).Single.Controls.OfType(Of ComboBox).Single
+                                                                 access.SelectedItem = "ReadOnly"
+                                                                 DesignerDialogs.OK(w)
+                                                             End Sub)
+                                      DesignerDialogs.Click(f, "lnkFieldSecurity")
+                                      f.Close()
+                                  End Sub)
+            d.RunMenu(s, "Tools/DefineCustomTables")
+            Assert.Empty(s.Errors)
+            Assert.Equal({"DefineFields", "FieldWizard", "FieldSecurity"}, d.Shown.Where(Function(n) n <> "Updating" AndAlso n <> "WelcomeWindow"))
+            Assert.Equal("ReadOnly", DesignerDialogs.Sql(s, "SELECT ACCESSTYPE FROM TBL_SYSFIELD WHERE COLUMNNAME = 'CUST_BUDGET'").Rows(0)(0))
+            s.LogOff()
+
+            s.LogOn("Maria", "manager", "Standard")
+            Dim budget As Designer.Field = CType(s.MetadataManager, MetaDataManager).CTM.CustomTable("Projects").FieldDescriptors.Single(Function(x) x.DisplayName = "Budget")
+            Assert.Equal(Act.Framework.MetaData.Column.AccessTypeNum.ReadOnly, budget.Field.AccessType)
         End Using
     End Sub
 

@@ -70,10 +70,7 @@ Public Class EntityManagerTests
     <Fact>
     Public Sub DeleteTableInTheTreeDropsTheTableAfterTwoConfirmations()
         Using s As New DesignerSession
-            s.LogOn("Maria", "manager", "Standard")
-            s.App.UIContactManager.ShowDetailView()
-            Dim mm As MetaDataManager = CType(s.MetadataManager, MetaDataManager)
-            s.Run(Sub() mm.CTM.CreateNewTable("Projects", "Projects", Act.Framework.CustomEntities.ParentEntity.Contact))
+            Dim mm As MetaDataManager = DefineTablesTests.LogOnWithProjects(s)
             Dim nodes As List(Of String) = Nothing
             Dim d As New DesignerDialogs
             d.Add("EntityManager", Sub(f)

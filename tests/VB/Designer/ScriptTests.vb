@@ -151,14 +151,16 @@ Public Class ScriptTests
                      End Sub)
             Compiled(errors)
 
-            ' ACT!'s contact detail view with the Title field in its field control; a layout change
-            ' makes the Designer hook the view's fields again.
-            Dim brown As Act.Framework.Contacts.Contact = Contact(s, "10000000-0000-0000-0000-000000000002")
-            s.App.ApplicationState.CurrentContact = brown
+            ' ACT!'s contact detail view shows the Title field in its field control; a layout change
+            ' makes the Designer hook the view's fields again, and the control stays when the contact changes.
+            s.App.ApplicationState.CurrentContact = Contact(s, "10000000-0000-0000-0000-000000000001")
             s.Run(Sub() s.App.ShowView("Act.UI.IContactDetailView"))
-            Dim box As New Act.UI.PickList.NuPicklistControl(CType(title.FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor), brown)
-            s.App.Controls.Find("PanelDetail", True)(0).Controls.Add(box)
             s.App.ApplicationState.ChangeLayout(New Act.UI.LayoutDesigner.LayoutFileInfo("Contact.lay", Act.UI.LayoutDesigner.LayoutType.Contact))
+            s.Run(Sub()
+                      s.App.ApplicationState.CurrentContact = Contact(s, "10000000-0000-0000-0000-000000000002")
+                      s.App.RefreshView()
+                  End Sub)
+            Dim box As Control = s.App.Controls.Find("PanelDetail", True)(0).Controls.Find(CType(title.FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).Name, False).Single
             Dim combo As Control = box.Controls.OfType(Of Act.Shared.Windows.Forms.GenericComboBox).Single
             combo.Text = "Chief Tester"
             s.Run(Sub() GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(combo, New Object() {EventArgs.Empty}))
