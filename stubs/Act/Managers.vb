@@ -80,9 +80,10 @@ Namespace Act.Framework.ComponentModel
             End Get
         End Property
 
+        ''' <summary>A record's key (and the keys it refers to) is the database's own; every other field may be written.</summary>
         Public Overrides ReadOnly Property IsReadOnly As Boolean
             Get
-                Return False
+                Return ActDataType = "KeyID"
             End Get
         End Property
 

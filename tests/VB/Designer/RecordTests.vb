@@ -19,6 +19,11 @@ Public Class RecordTests
         Return tab.Controls.OfType(Of CSEDataGrid).Single
     End Function
 
+    ''' <summary>The grid's row of this record.</summary>
+    Private Shared Function RowOf(ByVal Grid As CSEDataGrid, ByVal Record As Act.Framework.CustomEntities.CustomSubEntity) As UltraGridRow
+        Return Grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID = Record.ID)
+    End Function
+
     ''' <summary>Clicks a button or menu item of the grid's tool bar or right-click menu.</summary>
     Private Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Item As String)
         CType(Grid.GetType.GetProperty(Item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem).PerformClick()
@@ -152,7 +157,7 @@ Public Class RecordTests
             Dim roof = p.AddProject("Roof", 100, brown)
             p.AddProject("Garden", 50, brown)
             Dim grid As CSEDataGrid = ShowContact(p, brown)
-            Dim row As UltraGridRow = grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID = roof.ID)
+            Dim row As UltraGridRow = RowOf(grid, roof)
             row.Selected = True
             Dim view As DataGridView = grid.Grid.Controls.OfType(Of DataGridView).Single
             p.Session.Run(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, New Object() {New DataGridViewCellEventArgs(0, view.SelectedRows(0).Index)}))
@@ -181,6 +186,85 @@ Public Class RecordTests
             Assert.Equal({"Roof"}, Rows(grid))
             p.Session.App.ApplicationState.CurrentContact = chen
             Assert.Equal({"Garden"}, Rows(grid))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheLookupMenuListsTheRecordsWhoseFieldHoldsTheValue()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            p.AddProject("Roof", 100, brown)
+            p.AddProject("Garden", 50, brown)
+            p.Projects.ShowInLookupMenu = True
+            Dim found As List(Of String) = Nothing
+            p.Session.Run(Sub() p.Session.App.ExecuteCommand("act-ui://com.act/application/menu/Lookup/Projects"),
+                          Sub(f)
+                              If TypeOf f IsNot Lookup Then Return
+                              CType(f.Controls.Find("cboField", True)(0), ComboBox).SelectedItem = p.Field("Project Name")
+                              f.Controls.Find("txtValue", True)(0).Text = "Roof"
+                              GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.Controls.Find("lnkFind", True)(0), New Object() {New LinkLabelLinkClickedEventArgs(Nothing)})
+                              found = Rows(f.Controls.OfType(Of CSEDataGrid).Single)
+                              f.Close()
+                          End Sub)
+            Assert.Empty(p.Session.Errors)
+            Assert.Equal({"Roof"}, found)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceFieldValuesWritesTheValueIntoTheSelectedRecords()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            Dim roof = p.AddProject("Roof", 100, brown)
+            Dim garden = p.AddProject("Garden", 50, brown)
+            Dim grid As CSEDataGrid = ShowContact(p, brown)
+            RowOf(grid, roof).Selected = True
+            p.Session.Run(Sub() Click(grid, "mnuReplaceFieldValues"),
+                          Sub(f)
+                              If TypeOf f IsNot ReplaceField Then Return
+                              CType(f.Controls.Find("cboField", True)(0), ComboBox).SelectedItem = p.Field("Budget")
+                              f.Controls.Find("txtValue", True)(0).Text = "999"
+                              CType(f.AcceptButton, Button).PerformClick()
+                          End Sub)
+            Assert.Empty(p.Session.Errors)
+            Dim budget = Function(r As Act.Framework.CustomEntities.CustomSubEntity) CStr(p.Field("Budget").GetValue(p.Projects.Manager.GetCustomEntitiesByID(Nothing, New Guid() {r.ID})(0)))
+            Assert.Equal("999|50", budget(roof) & "|" & budget(garden))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GoToContactShowsTheContactOfTheSelectedRecord()
+        Using p As New RecordProjects
+            Dim s As DesignerSession = p.Session
+            Dim brown = p.Contact("Brown")
+            Dim roof = p.AddProject("Roof", 100, brown)
+            p.Projects.ShowListView = True
+            s.App.ApplicationState.CurrentContact = p.Contact("Chen")
+            s.Run(Sub() s.App.ExecuteCommand("act-ui://com.act/application/menu/View/Projects"))
+            Dim grid As CSEDataGrid = CType(s.App.CurrentView, TableList).Controls.OfType(Of CSEDataGrid).Single
+            RowOf(grid, roof).Selected = True
+            s.Run(Sub() Click(grid, "mnuGoToContact"))
+            Assert.Empty(s.Errors)
+            Assert.Equal(brown.ID, s.App.ApplicationState.CurrentContact.ID)
+            Assert.Equal("Act.UI.IContactDetailView", s.App.CurrentViewName)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndPasteMakeACopyOfTheSelectedRecord()
+        Using p As New RecordProjects
+            Dim brown = p.Contact("Brown")
+            Dim roof = p.AddProject("Roof", 100, brown)
+            Dim grid As CSEDataGrid = ShowContact(p, brown)
+            RowOf(grid, roof).Selected = True
+            p.Session.Run(Sub()
+                              Click(grid, "mnuCopy")
+                              Click(grid, "mnuPaste")
+                          End Sub)
+            Assert.Equal("", String.Join(vbLf, p.Session.Errors))
+            Assert.Equal({"Roof", "Roof"}, Rows(grid))
+            Dim copy = CType(grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID <> roof.ID).ListObject, Act.Framework.CustomEntities.CustomSubEntity)
+            Assert.Equal("100", CStr(p.Field("Budget").GetValue(copy)))
         End Using
     End Sub
 
