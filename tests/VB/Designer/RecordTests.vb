@@ -8,29 +8,29 @@ Imports WelvoVia.Designer
 ''' </summary>
 Public Class RecordTests
 
-    Private Shared Function Rows(ByVal Grid As CSEDataGrid) As List(Of String)
+    Friend Shared Function Rows(ByVal Grid As CSEDataGrid) As List(Of String)
         Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Project Name")
         Return Grid.Grid.Rows.Cast(Of UltraGridRow).Select(Function(r) CStr(r.Cells(column).Value)).OrderBy(Function(n) n).ToList
     End Function
 
-    Private Shared Function TabGrid(ByVal p As RecordProjects) As CSEDataGrid
+    Friend Shared Function TabGrid(ByVal p As RecordProjects) As CSEDataGrid
         Dim tab As ACTTabPage = p.Session.App.UILayoutDesignerManager.Tabs.OfType(Of ACTTabPage).Single(Function(t) Not t.IsDisposed)
         Assert.Equal("Projects", tab.Text)
         Return tab.Controls.OfType(Of CSEDataGrid).Single
     End Function
 
     ''' <summary>The grid's row of this record.</summary>
-    Private Shared Function RowOf(ByVal Grid As CSEDataGrid, ByVal Record As Act.Framework.CustomEntities.CustomSubEntity) As UltraGridRow
+    Friend Shared Function RowOf(ByVal Grid As CSEDataGrid, ByVal Record As Act.Framework.CustomEntities.CustomSubEntity) As UltraGridRow
         Return Grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID = Record.ID)
     End Function
 
     ''' <summary>Clicks a button or menu item of the grid's tool bar or right-click menu.</summary>
-    Private Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Item As String)
+    Friend Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Item As String)
         CType(Grid.GetType.GetProperty(Item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem).PerformClick()
     End Sub
 
     ''' <summary>Types Text into the record form's field of this label and leaves the field.</summary>
-    Private Shared Sub Type(ByVal Form As Form, ByVal Label As String, ByVal Text As String)
+    Friend Shared Sub Type(ByVal Form As Form, ByVal Label As String, ByVal Text As String)
         Dim cell As ACTFieldControl = Form.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = Label)
         Dim box As NuPicklistControl = CType(cell.InputControl, NuPicklistControl)
         Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box.TextBox, New Object() {EventArgs.Empty})
@@ -67,7 +67,7 @@ Public Class RecordTests
     End Sub
 
     ''' <summary>A new record of the contact in the table's record form, as the grid's Add opens it.</summary>
-    Private Shared Function RecordForm(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact, ByRef Record As Act.Framework.CustomEntities.CustomSubEntity) As SubEntityForm
+    Friend Shared Function RecordForm(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact, ByRef Record As Act.Framework.CustomEntities.CustomSubEntity) As SubEntityForm
         Record = p.Projects.CreateRow
         Record.SetContacts(p.Manager.ActFwk.Contacts.GetContactAsContactList(Contact))
         Record.Update()
@@ -98,7 +98,7 @@ Public Class RecordTests
     End Sub
 
     ''' <summary>Shows the contact's detail view (and so its tabs) and hands back the Projects tab's grid.</summary>
-    Private Shared Function ShowContact(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact) As CSEDataGrid
+    Friend Shared Function ShowContact(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact) As CSEDataGrid
         p.Session.Run(Sub()
                           p.Session.App.ApplicationState.CurrentContact = Contact
                           p.Session.App.ShowView("Act.UI.IContactDetailView")
@@ -108,7 +108,7 @@ Public Class RecordTests
     End Function
 
     ''' <summary>The filter a user sets on a column through the grid's filter dialog.</summary>
-    Private Shared Sub Filter(ByVal Grid As CSEDataGrid, ByVal Caption As String, ByVal Value As String)
+    Friend Shared Sub Filter(ByVal Grid As CSEDataGrid, ByVal Caption As String, ByVal Value As String)
         Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = Caption)
         GetType(UltraGrid).GetMethod("SetFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid.Grid, New Object() {column, New FilterCondition(FilterComparisionOperator.Equals, Value)})
     End Sub
