@@ -181,12 +181,27 @@ Public Class ACTFieldControl
     Private Sub SetFieldControl(ByVal Control As BaseFieldControl)
         If FieldControl IsNot Nothing Then
             RemoveHandler FieldControl.ExitField, AddressOf FieldControl_ExitField
+            RemoveHandler FieldControl.Clicked, AddressOf FieldControl_Clicked
+            RemoveHandler FieldControl.MouseMoved, AddressOf FieldControl_MouseMoved
             Controls.Remove(FieldControl)
         End If
         _FieldControl = Control
+        ' The text and picture controls are made without their item, which they read.
+        If Control.ControlItem Is Nothing Then Control.ControlItem = ControlItem
         Control.Dock = DockStyle.Fill
         AddHandler Control.ExitField, AddressOf FieldControl_ExitField
+        AddHandler Control.Clicked, AddressOf FieldControl_Clicked
+        AddHandler Control.MouseMoved, AddressOf FieldControl_MouseMoved
         Controls.Add(Control)
+    End Sub
+
+    ''' <summary>The field control fills the cell, so its click and drag are the cell's (the screen designer selects and drags cells).</summary>
+    Private Sub FieldControl_Clicked(ByVal sender As Object, ByVal e As EventArgs)
+        OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    Private Sub FieldControl_MouseMoved(ByVal sender As Object, ByVal e As MouseEventArgs)
+        OnMouseMove(e)
     End Sub
 
     Private Sub FieldControl_ExitField(ByVal sender As Object, ByVal e As EventArgs)

@@ -1789,7 +1789,7 @@ Public Class SubEntityForm
             fieldControl.EntityList = Me.SubEntityList
             fieldControl.Entity = SubEntity
             fieldControl.Width = 200
-            fieldControl.LabelText = Me.Text
+            fieldControl.LabelText = ControlItem.LabelText
 
             Return fieldControl
 

@@ -135,14 +135,25 @@ Namespace Infragistics.Win.UltraWinGrid
     End Enum
 
     Public Class BandHeader
+        Private _caption As String
+        Friend Band As UltraGridBand
+
+        ''' <summary>The set caption, else the band's key.</summary>
         Public Property Caption As String
+            Get
+                Return If(_caption, Band.Key)
+            End Get
+            Set(ByVal value As String)
+                _caption = value
+            End Set
+        End Property
         Public Property Appearance As New Appearance
     End Class
 
     Partial Public Class UltraGridBand
         Private _hidden As Boolean
 
-        Public ReadOnly Property Header As New BandHeader
+        Public ReadOnly Property Header As New BandHeader With {.Band = Me}
         Public Property HeaderVisible As Boolean
         Public ReadOnly Property Override As New UltraGridOverride
 

@@ -60,8 +60,10 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim typed = TryCast(ListBindingHelper.GetList(_dataSource), ITypedList)
             If typed Is Nothing Then typed = TryCast(_dataSource, ITypedList)
             If typed IsNot Nothing Then Return typed.GetItemProperties(accessors)
-            If accessors IsNot Nothing Then Return Nothing
-            Return ListBindingHelper.GetListItemProperties(_list)
+            If accessors Is Nothing Then Return ListBindingHelper.GetListItemProperties(_list)
+            ' A child band: the properties of the child list's items (its indexer's type).
+            Dim indexer = accessors.Last.PropertyType.GetProperty("Item", New Type() {GetType(Integer)})
+            Return If(indexer Is Nothing, Nothing, TypeDescriptor.GetProperties(indexer.PropertyType))
         End Function
 
         ''' <summary>Band 0 from the list's properties; a child band from each child-list property.</summary>
