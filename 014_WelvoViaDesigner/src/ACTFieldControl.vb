@@ -37,6 +37,8 @@ Public Class ACTFieldControl
                 SetFieldControl(New RelatedEntityFieldControl(value, ControlItem, Entity, EntityList))
             ElseIf value.IsLookupField OrElse value.IsContactField OrElse value.IsCompanyField OrElse value.IsGroupField OrElse value.IsOpportunityField OrElse value.IsActivityField Then
                 SetFieldControl(New LookupFieldControl(value, ControlItem, Entity, EntityList))
+            ElseIf value.ACTFieldType = MetaDataManager.FieldDataTypes.Url Then
+                SetFieldControl(New FileLinkFieldControl(value, ControlItem, Entity, EntityList))
             ElseIf value.Name.EndsWith("MANAGERUSERNAME", StringComparison.OrdinalIgnoreCase) Then
                 SetFieldControl(New RecordManagerFieldControl(value, ControlItem, Entity, EntityList))
             Else
@@ -51,7 +53,10 @@ Public Class ACTFieldControl
         End Get
         Set(ByVal value As Relationship)
             _Relationship = value
-            If value IsNot Nothing Then SetFieldControl(New GridFieldControl(value, ControlItem, Entity, EntityList))
+            If value Is Nothing Then Return
+            SetFieldControl(New GridFieldControl(value, ControlItem, Entity, EntityList))
+            ' The grid fills itself when handed its control item.
+            FieldControl.ControlItem = ControlItem
         End Set
     End Property
 

@@ -57,10 +57,10 @@ Public Class BaseFieldControl
         End Set
     End Property
 
-    ''' <summary>The metadata manager of the field's table.</summary>
+    ''' <summary>The metadata manager of the field's (or the relationship's) table.</summary>
     Public ReadOnly Property MetadataManager As MetaDataManager
         Get
-            If Field Is Nothing Then Return Nothing
+            If Field Is Nothing Then Return If(Relationship Is Nothing, Nothing, Relationship.MetadataManager)
             If Field.CustomTable IsNot Nothing Then Return Field.CustomTable.ATM.MetadataManager
             Return Field.Entity.ATM.MetadataManager
         End Get

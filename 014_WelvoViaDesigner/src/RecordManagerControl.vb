@@ -5,6 +5,7 @@ Public Class RecordManagerControl
     Inherits ComboBox
 
     Private _MetadataManager As MetaDataManager
+    Private Record As CustomSubEntity
 
     Public Sub New(ByVal MetadataManager As MetaDataManager)
         Me.MetadataManager = MetadataManager
@@ -26,9 +27,15 @@ Public Class RecordManagerControl
         End Set
     End Property
 
-    ''' <summary>Shows the record manager of the record.</summary>
+    ''' <summary>Shows the record manager of the record, which the user chosen then becomes.</summary>
     Public Sub SetPosition(ByVal Record As CustomSubEntity)
         If Record Is Nothing Then Return
         SelectedItem = Record.Fields("MANAGERUSERNAME", True)
+        Me.Record = Record
+    End Sub
+
+    Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+        If Record IsNot Nothing Then Record.Fields("MANAGERUSERNAME", True) = SelectedItem
+        MyBase.OnSelectedIndexChanged(e)
     End Sub
 End Class

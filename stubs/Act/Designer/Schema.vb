@@ -223,6 +223,7 @@ Namespace Act.Framework.Database
                     Case FieldDataType.Int : Return "Integer"
                     Case FieldDataType.Decimals : Return "Decimal"
                     Case FieldDataType.DateTime : Return "Date Time"
+                    Case FieldDataType.Memo : Return "Memo"
                     Case Else : Return ACTFieldType.ToString
                 End Select
             End Get
@@ -413,7 +414,7 @@ Namespace Act.Framework.CustomEntities
             Framework.Execute("INSERT INTO TBL_SYSENTITY (NAME, DISPLAYNAME, DESCRIPTION, TABLENAME, KEYCOLUMN, ISCUSTOM, PARENTENTITY) VALUES (@p0, @p1, @p1, @p2, 'ID', 1, @p3)",
                               Name, DisplayName, table, Parents.ToString)
             Framework.Execute("INSERT INTO TBL_SYSFIELD (ENTITYNAME, TABLENAME, COLUMNNAME, FUNCTIONCOLUMN, DISPLAYNAME, ACTDATATYPE, PHYDATATYPE) VALUES " &
-                              "(@p0, @p1, 'ID', 'ID', 'Record ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'CREATEDATE', 'CREATEDATE', 'Create Date', 'Date Time', 'DATETIME'), " &
+                              "(@p0, @p1, 'ID', 'ID', 'Record ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'CREATEDATE', 'CREATE_DATE', 'Create Date', 'Date Time', 'DATETIME'), " &
                               "(@p0, @p1, 'EDITDATE', 'EDITDATE', 'Edit Date', 'Date Time', 'DATETIME')", Name, table)
             If RefreshSchema Then Framework.Fields.RefreshSchema()
         End Sub

@@ -363,6 +363,7 @@ Namespace Act.Framework.ComponentModel
                     Case "Decimal" : Return FieldDataType.Real
                     Case "Yes/No" : Return FieldDataType.Boolean
                     Case "Memo" : Return FieldDataType.Memo
+                    Case "URL" : Return FieldDataType.URL
                     Case Else : Return FieldDataType.Character
                 End Select
             End Get
