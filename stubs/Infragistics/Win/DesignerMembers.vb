@@ -64,6 +64,16 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Public Property Key As String
     End Class
 
+    Partial Public Class UltraExplorerBarItemsCollection
+        Default Public Overloads ReadOnly Property Item(ByVal key As String) As UltraExplorerBarItem
+            Get
+                Dim found = Me.FirstOrDefault(Function(i) i.Key = key)
+                If found Is Nothing Then Throw New ArgumentException("Key not found: " & key, "key")
+                Return found
+            End Get
+        End Property
+    End Class
+
     Partial Public Class UltraExplorerBar
         Public Property GroupSpacing As Integer
         Public Property UseOsThemes As DefaultableBoolean
@@ -368,9 +378,26 @@ End Namespace
 
 Namespace Infragistics.Win.Printing
 
-    ''' <summary>The print preview: a PrintPreviewDialog.</summary>
+    ''' <summary>The print preview: a PrintPreviewDialog whose Print button (the first of its tool bar,
+    ''' left without work by Mono's dialog) prints the document on the default printer.</summary>
     Public Class UltraPrintPreviewDialog
         Inherits PrintPreviewDialog
+
+        Public Sub New()
+            For Each bar In Controls.OfType(Of ToolBar)()
+                AddHandler bar.ButtonClick, Sub(s, e) If e.Button Is bar.Buttons(0) Then PrintDocument()
+            Next
+        End Sub
+
+        Private Sub PrintDocument()
+            Dim preview = Document.PrintController
+            Document.PrintController = New System.Drawing.Printing.StandardPrintController
+            Try
+                Document.Print()
+            Finally
+                Document.PrintController = preview
+            End Try
+        End Sub
     End Class
 
 End Namespace

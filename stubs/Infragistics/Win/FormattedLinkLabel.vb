@@ -43,6 +43,12 @@ Namespace Infragistics.Win.FormattedLinkLabel
             MyBase.OnLinkClicked(e)
             RaiseEvent LinkClicked(Me, New LinkClickedEventArgs(Text, Context))
         End Sub
+
+        ''' <summary>A click on the link this editor shows in a grid cell.</summary>
+        Friend Sub ClickLink(ByVal Cell As Infragistics.Win.UltraWinGrid.UltraGridCell)
+            Context = Cell
+            RaiseEvent LinkClicked(Me, New LinkClickedEventArgs(Cell.Text, Context))
+        End Sub
     End Class
 
 End Namespace

@@ -232,21 +232,31 @@ Public Class RecordTests
         End Using
     End Sub
 
+    ''' <summary>The list view's grid (View/Projects, Chen the current contact) with this record's row selected.</summary>
+    Friend Shared Function ListViewRow(ByVal p As RecordProjects, ByVal Record As Act.Framework.CustomEntities.CustomSubEntity) As CSEDataGrid
+        Dim s As DesignerSession = p.Session
+        p.Projects.ShowListView = True
+        s.App.ApplicationState.CurrentContact = p.Contact("Chen")
+        s.Run(Sub() s.App.ExecuteCommand("act-ui://com.act/application/menu/View/Projects"))
+        Dim grid As CSEDataGrid = CType(s.App.CurrentView, TableList).Controls.OfType(Of CSEDataGrid).Single
+        RowOf(grid, Record).Selected = True
+        Return grid
+    End Function
+
+    ''' <summary>Asserts that the last step showed the contact's detail view without error.</summary>
+    Friend Shared Sub AssertShows(ByVal p As RecordProjects, ByVal Contact As Act.Framework.Contacts.Contact)
+        Assert.Empty(p.Session.Errors)
+        Assert.Equal(Contact.ID, p.Session.App.ApplicationState.CurrentContact.ID)
+        Assert.Equal("Act.UI.IContactDetailView", p.Session.App.CurrentViewName)
+    End Sub
+
     <Fact>
     Public Sub GoToContactShowsTheContactOfTheSelectedRecord()
         Using p As New RecordProjects
-            Dim s As DesignerSession = p.Session
             Dim brown = p.Contact("Brown")
-            Dim roof = p.AddProject("Roof", 100, brown)
-            p.Projects.ShowListView = True
-            s.App.ApplicationState.CurrentContact = p.Contact("Chen")
-            s.Run(Sub() s.App.ExecuteCommand("act-ui://com.act/application/menu/View/Projects"))
-            Dim grid As CSEDataGrid = CType(s.App.CurrentView, TableList).Controls.OfType(Of CSEDataGrid).Single
-            RowOf(grid, roof).Selected = True
-            s.Run(Sub() Click(grid, "mnuGoToContact"))
-            Assert.Empty(s.Errors)
-            Assert.Equal(brown.ID, s.App.ApplicationState.CurrentContact.ID)
-            Assert.Equal("Act.UI.IContactDetailView", s.App.CurrentViewName)
+            Dim grid As CSEDataGrid = ListViewRow(p, p.AddProject("Roof", 100, brown))
+            p.Session.Run(Sub() Click(grid, "mnuGoToContact"))
+            AssertShows(p, brown)
         End Using
     End Sub
 

@@ -1,7 +1,8 @@
 ' Stand-in for Infragistics.Win.UltraWinGrid.UltraGrid: the grid control, shown through a DataGridView
 ' built from the arranged rows (group-by rows, child band rows and the totals row as plain lines).
 ' Header clicks sort; the header's right-click menu groups, filters and sets totals; cells edit
-' through the column's EditorControl or as text; the grid raises the events of those actions.
+' through the column's EditorControl or as text (a link editor's cells are links that raise its
+' LinkClicked); the grid raises the events of those actions and passes on keys.
 Imports System.ComponentModel
 
 Namespace Infragistics.Win.UltraWinGrid
@@ -234,6 +235,8 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim column = If(line.Kind = LineKind.Data, ColumnAt(line, i), Nothing)
                 If column IsNot Nothing AndAlso column.Style = ColumnStyle.Button Then
                     r.Cells.Add(New DataGridViewButtonCell With {.Value = text})
+                ElseIf column IsNot Nothing AndAlso TypeOf column.EditorControl Is Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor Then
+                    r.Cells.Add(New DataGridViewLinkCell With {.Value = text})
                 ElseIf column IsNot Nothing AndAlso column.IsCheckBox Then
                     Dim ticked As Boolean
                     Boolean.TryParse(Convert.ToString(line.Row.Cells(column).Value), ticked)
@@ -320,6 +323,8 @@ Namespace Infragistics.Win.UltraWinGrid
         Private Sub View_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _view.CellContentClick
             Dim cell = CellAt(e.RowIndex, e.ColumnIndex)
             If cell IsNot Nothing AndAlso cell.Column.Style = ColumnStyle.Button Then RaiseEvent ClickCellButton(Me, New CellEventArgs(cell))
+            Dim link = If(cell Is Nothing, Nothing, TryCast(cell.Column.EditorControl, Infragistics.Win.FormattedLinkLabel.UltraFormattedTextEditor))
+            If link IsNot Nothing Then link.ClickLink(cell)
         End Sub
 
         ''' <summary>Writes an edited value; a refused value raises Error (and a message unless cancelled).</summary>
@@ -527,6 +532,10 @@ Namespace Infragistics.Win.UltraWinGrid
                 e.Handled = True
             End If
             OnKeyDown(e)
+        End Sub
+
+        Private Sub View_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles _view.KeyPress
+            OnKeyPress(e)
         End Sub
 
         Private Sub View_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles _view.MouseClick
