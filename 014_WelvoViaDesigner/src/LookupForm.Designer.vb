@@ -25,6 +25,7 @@ Partial Class LookupForm
         '
         'lstRecords
         '
+        Me.lstRecords.FormattingEnabled = True
         Me.lstRecords.Location = New System.Drawing.Point(12, 52)
         Me.lstRecords.Size = New System.Drawing.Size(396, 190)
         Me.lstRecords.Name = "lstRecords"

@@ -1,7 +1,7 @@
 Imports Act.Framework.CustomEntities
 
 ''' <summary>
-''' Picks one record: a contact (of the parent record's companies, else any), an opportunity, or
+''' Picks one record: a contact (of the parent record's companies, else any), an opportunity, an activity, or
 ''' a parent record of a relationship (shown by the relationship's display field).
 ''' </summary>
 Public Class LookupForm
@@ -39,18 +39,22 @@ Public Class LookupForm
                 End If
             Case CSEDataGrid.ShowTypes.Opportunities
                 lstRecords.Items.AddRange(fwk.Opportunities.GetOpportunities(CType(Nothing, Act.Shared.Collections.SortCriteria())).Cast(Of Object).ToArray)
+            Case CSEDataGrid.ShowTypes.Activities
+                lstRecords.Items.AddRange(fwk.Activities.GetActivityList(Nothing, Nothing, Date.MinValue, Date.MaxValue).Cast(Of Object).ToArray)
             Case CSEDataGrid.ShowTypes.ParentRecords
                 Dim parentTable As CustomTable = TryCast(Relationship.ParentTable, CustomTable)
                 If parentTable IsNot Nothing Then lstRecords.Items.AddRange(parentTable.GetRows(Nothing).Cast(Of Object).ToArray)
         End Select
     End Sub
 
-    ''' <summary>A contact by its name, an opportunity by its name, a parent record by the relationship's display field.</summary>
+    ''' <summary>A contact by its name, an opportunity by its name, an activity by its regarding, a parent record by the relationship's display field.</summary>
     Private Sub lstRecords_Format(ByVal sender As Object, ByVal e As ListControlConvertEventArgs) Handles lstRecords.Format
         If TypeOf e.ListItem Is Act.Framework.Contacts.Contact Then
             e.Value = CType(e.ListItem, Act.Framework.Contacts.Contact).FullName
         ElseIf TypeOf e.ListItem Is Act.Framework.Opportunities.Opportunity Then
             e.Value = Convert.ToString(CType(e.ListItem, Act.Framework.Opportunities.Opportunity).Fields("TBL_OPPORTUNITY.NAME", True))
+        ElseIf TypeOf e.ListItem Is Act.Framework.Activities.Activity Then
+            e.Value = CType(e.ListItem, Act.Framework.Activities.Activity).Regarding
         ElseIf Relationship IsNot Nothing AndAlso Relationship.ParentTableDisplayField IsNot Nothing Then
             e.Value = Convert.ToString(Relationship.ParentTableDisplayField.GetValue(e.ListItem))
         End If

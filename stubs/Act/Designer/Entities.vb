@@ -74,7 +74,7 @@ Namespace Act.Framework.MutableEntities
 
     Partial Public Class MutableEntityManager
         ''' <summary>A field found by its name (TABLE.COLUMN), display name or column.</summary>
-        Friend Function FindField(ByVal Name As String) As DBFieldDescriptor
+        Friend Overridable Function FindField(ByVal Name As String) As DBFieldDescriptor
             Return GetFieldDescriptors.FirstOrDefault(Function(f) String.Equals(f.Name, Name, StringComparison.OrdinalIgnoreCase) OrElse
                                                           String.Equals(f.DisplayName, Name, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(f.ColumnName, Name, StringComparison.OrdinalIgnoreCase))
         End Function

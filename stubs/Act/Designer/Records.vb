@@ -85,6 +85,11 @@ Namespace Act.Framework.Activities
                 Return ID
             End Get
         End Property
+        Public ReadOnly Property Regarding As String
+            Get
+                Return Convert.ToString(Item("Regarding"))
+            End Get
+        End Property
     End Class
 
     Partial Public Class ActivityFieldDescriptor
@@ -175,6 +180,12 @@ Namespace Act.Framework.Opportunities
     Partial Public Class OpportunityManager
         Public Event AddOpportunity As OpportunityAddedEventHandler
         Public Event OpportunityDeleted As EventHandler
+
+        ''' <summary>A field found as for any entity (TBL_OPPORTUNITY.NAME...), as the opportunities' own field of that display name if there is one.</summary>
+        Friend Overrides Function FindField(ByVal Name As String) As DBFieldDescriptor
+            Dim fd As DBFieldDescriptor = MyBase.FindField(Name)
+            Return If(fd Is Nothing, Nothing, If(GetFieldDescriptors.FirstOrDefault(Function(f) f.DisplayName = fd.DisplayName), fd))
+        End Function
 
         ''' <summary>A new opportunity of the contacts at the stage, written at once (the private flag is not kept).</summary>
         Public Function CreateOpportunity(ByVal Name As String, ByVal Contacts As Contacts.ContactList, ByVal Status As OpportunityStatus, ByVal Stage As Stage,

@@ -119,9 +119,9 @@ Namespace Act.Framework.Activities
     End Enum
 
     Public Enum StandardActivityType
-        PhoneCall = 1
-        Meeting = 2
-        ToDo = 3
+        PhoneCall = 0
+        Meeting = 1
+        ToDo = 2
     End Enum
 
     Public Enum FirstInstanceRestriction
@@ -376,7 +376,8 @@ Namespace Act.Framework.Activities
         End Function
 
         Public Function GetActivityType(ByVal Type As StandardActivityType) As ActivityType
-            Return GetActivityTypes.FirstOrDefault(Function(t) t.ActivityTypeId = CInt(Type))
+            ' The standard types count from 0 (callers create type 0), the demo's type IDs from 1.
+            Return GetActivityTypes.FirstOrDefault(Function(t) t.ActivityTypeId = CInt(Type) + 1)
         End Function
 
         Friend Overrides Function NewQuery() As EntityQuery

@@ -16,7 +16,7 @@ Public Class FieldControlTests
     End Function
 
     ''' <summary>The record form's cell of this name (the field's or relationship's name).</summary>
-    Private Shared Function Cell(ByVal Form As Form, ByVal Name As String) As ACTFieldControl
+    Friend Shared Function Cell(ByVal Form As Form, ByVal Name As String) As ACTFieldControl
         Return Cells(Form).Single(Function(c) c.Name = Name)
     End Function
 
@@ -26,7 +26,7 @@ Public Class FieldControlTests
     End Function
 
     ''' <summary>A new project of Brown's in the record form (RecordTests.RecordForm), with its name typed.</summary>
-    Private Shared Function NewProject(ByVal p As RecordProjects) As SubEntityForm
+    Friend Shared Function NewProject(ByVal p As RecordProjects) As SubEntityForm
         Dim form As SubEntityForm = Nothing
         RecordTests.ShowContact(p, p.Contact("Brown"))
         p.Session.Run(Sub() form = RecordTests.RecordForm(p, p.Contact("Brown"), Nothing))
@@ -49,7 +49,7 @@ Public Class FieldControlTests
     End Function
 
     ''' <summary>OKs the record form and hands back its record as stored.</summary>
-    Private Shared Function Save(ByVal p As RecordProjects, ByVal Form As SubEntityForm) As Record
+    Friend Shared Function Save(ByVal p As RecordProjects, ByVal Form As SubEntityForm) As Record
         p.Session.Run(Sub() CType(Form.AcceptButton, Button).PerformClick())
         Dim shown As String = String.Join(vbLf, p.Session.Messages.Concat(p.Session.Errors))
         Assert.True(shown = "", shown)
