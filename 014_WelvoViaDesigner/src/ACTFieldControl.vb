@@ -53,10 +53,7 @@ Public Class ACTFieldControl
         End Get
         Set(ByVal value As Relationship)
             _Relationship = value
-            If value Is Nothing Then Return
-            SetFieldControl(New GridFieldControl(value, ControlItem, Entity, EntityList))
-            ' The grid fills itself when handed its control item.
-            FieldControl.ControlItem = ControlItem
+            If value IsNot Nothing Then SetFieldControl(New GridFieldControl(value, ControlItem, Entity, EntityList))
         End Set
     End Property
 
@@ -191,8 +188,9 @@ Public Class ACTFieldControl
             Controls.Remove(FieldControl)
         End If
         _FieldControl = Control
-        ' The text and picture controls are made without their item, which they read.
-        If Control.ControlItem Is Nothing Then Control.ControlItem = ControlItem
+        ' Each control is handed its item through the property: the text and picture controls are
+        ' made without it, and the grid fills itself when handed it.
+        Control.ControlItem = ControlItem
         Control.Dock = DockStyle.Fill
         AddHandler Control.ExitField, AddressOf FieldControl_ExitField
         AddHandler Control.Clicked, AddressOf FieldControl_Clicked
