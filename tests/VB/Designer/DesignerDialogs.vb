@@ -53,7 +53,12 @@ Public Class DesignerDialogs
     Public Shared Sub Click(ByVal f As Control, ByVal Name As String)
         Dim link As LinkLabel = Find(Of LinkLabel)(f, Name)
         Assert.True(link.Enabled, Name & " is disabled")
-        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+        Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
+    End Sub
+
+    ''' <summary>Raises a control's event by its On... method, as a user's click, key or move does.</summary>
+    Public Shared Sub Raise(ByVal Control As Control, ByVal Method As String, ByVal e As EventArgs)
+        Control.GetType.GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, New Type() {e.GetType}, Nothing).Invoke(Control, New Object() {e})
     End Sub
 
     ''' <summary>Clicks the dialog's OK button.</summary>

@@ -10,14 +10,9 @@ Imports Record = Act.Framework.CustomEntities.CustomSubEntity
 ''' </summary>
 Public Class FieldControlTests
 
-    ''' <summary>The record form's cells.</summary>
-    Private Shared Function Cells(ByVal Form As Form) As IEnumerable(Of ACTFieldControl)
-        Return Form.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl)
-    End Function
-
     ''' <summary>The record form's cell of this name (the field's or relationship's name).</summary>
     Friend Shared Function Cell(ByVal Form As Form, ByVal Name As String) As ACTFieldControl
-        Return Cells(Form).Single(Function(c) c.Name = Name)
+        Return RecordTests.Cells(Form).Single(Function(c) c.Name = Name)
     End Function
 
     ''' <summary>The records a grid lists.</summary>
@@ -99,8 +94,8 @@ Public Class FieldControlTests
             p.Screen.AddControl(New Layout.ControlItem("Site visit due", New Layout.TableLayoutPosition(3, 0, 1, 1), p.Screen))
             p.Screen.AddControl(New Layout.ControlItem(New Bitmap(20, 10), New Layout.TableLayoutPosition(4, 0, 1, 1), p.Screen))
             Dim form As SubEntityForm = NewProject(p)
-            Assert.Equal("Site visit due", Cells(form).Single(Function(c) TypeOf c.FieldControl Is StaticTextFieldControl).FieldControl.Label.Text)
-            Assert.Equal(New Size(20, 10), CType(Cells(form).Single(Function(c) TypeOf c.FieldControl Is StaticPictureFieldControl).FieldControl.Controls.Find("picPicture", True)(0), PictureBox).Image.Size)
+            Assert.Equal("Site visit due", RecordTests.Cells(form).Single(Function(c) TypeOf c.FieldControl Is StaticTextFieldControl).FieldControl.Label.Text)
+            Assert.Equal(New Size(20, 10), CType(RecordTests.Cells(form).Single(Function(c) TypeOf c.FieldControl Is StaticPictureFieldControl).FieldControl.Controls.Find("picPicture", True)(0), PictureBox).Image.Size)
             CType(Cell(form, "Notes").InputControl, RichTextBox).Text = "Two lanes" & vbLf & "steel"
             Assert.Equal("Two lanes" & vbLf & "steel", CStr(notes.GetValue(Save(p, form))))
         End Using
@@ -161,7 +156,7 @@ Public Class FieldControlTests
             Assert.Equal({task.ID}, Ids(Cell(form, "Project tasks").FieldControl.Controls.OfType(Of CSEDataGrid).Single))
             form.Close()
             form = Open(p, taskScreen, task)
-            Assert.Equal("100", Cells(form).Single(Function(c) TypeOf c.FieldControl Is RelatedEntityFieldControl).InputControl.Text)
+            Assert.Equal("100", RecordTests.Cells(form).Single(Function(c) TypeOf c.FieldControl Is RelatedEntityFieldControl).InputControl.Text)
             form.Close()
         End Using
     End Sub
@@ -192,7 +187,7 @@ Public Class FieldControlTests
             screen.Table = calls
             screen.AddControl(New Layout.ControlItem(calls.GetField("Record Manager"), New Layout.TableLayoutPosition(0, 0, 1, 1), screen))
             Dim form As SubEntityForm = Open(p, screen, calls.Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid("d0000000-0000-0000-0000-000000000001")})(0))
-            Dim manager As ComboBox = CType(Cells(form).Single.InputControl, ComboBox)
+            Dim manager As ComboBox = CType(RecordTests.Cells(form).Single.InputControl, ComboBox)
             Assert.Equal("Maria Lopez", manager.SelectedItem)
             manager.SelectedItem = "Sam Carter"
             Assert.Equal("Sam Carter", Save(p, form).Fields("MANAGERUSERNAME", True))

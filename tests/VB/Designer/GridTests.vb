@@ -8,13 +8,9 @@ Imports WelvoVia.Designer
 ''' </summary>
 Public Class GridTests
 
-    Private Shared Function Column(ByVal Grid As CSEDataGrid, ByVal Caption As String) As UltraGridColumn
-        Return Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = Caption)
-    End Function
-
     ''' <summary>Raises the grid's LostFocus, as leaving the grid does.</summary>
     Private Shared Sub Leave(ByVal Grid As CSEDataGrid)
-        GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid.Grid, New Object() {EventArgs.Empty})
+        DesignerDialogs.Raise(Grid.Grid, "OnLostFocus", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -28,14 +24,14 @@ Public Class GridTests
             RecordTests.Click(grid, "btnGroup")
             Assert.Equal(ViewStyleBand.OutlookGroupBy, grid.Grid.DisplayLayout.ViewStyleBand)
             ' The Budget column set in the group-by box, as its header's "Group By This Column" does.
-            grid.Grid.DisplayLayout.Bands(0).SortedColumns.Add(Column(grid, "Budget"), False, True)
+            grid.Grid.DisplayLayout.Bands(0).SortedColumns.Add(RecordTests.Column(grid, "Budget"), False, True)
             Leave(grid)
             Assert.Equal({2, 1}, grid.Grid.Rows.Cast(Of UltraGridGroupByRow).Select(Function(g) g.Rows.Count).OrderByDescending(Function(n) n))
 
             p.LogOnAgain()
             grid = RecordTests.ShowContact(p, p.Contact("Brown"))
             Assert.Equal(ViewStyleBand.OutlookGroupBy, grid.Grid.DisplayLayout.ViewStyleBand)
-            Assert.True(Column(grid, "Budget").IsGroupByColumn)
+            Assert.True(RecordTests.Column(grid, "Budget").IsGroupByColumn)
             Assert.Equal(2, grid.Grid.Rows.Cast(Of UltraGridRow).Count(Function(r) r.IsGroupByRow))
         End Using
     End Sub
@@ -47,7 +43,7 @@ Public Class GridTests
             p.AddProject("Roof", 100, brown)
             Dim grid As CSEDataGrid = RecordTests.ShowContact(p, brown)
             ' The Budget header dragged to the first place.
-            Dim dragged As New DataGridViewTextBoxColumn With {.Tag = Column(grid, "Budget"), .DisplayIndex = 0}
+            Dim dragged As New DataGridViewTextBoxColumn With {.Tag = RecordTests.Column(grid, "Budget"), .DisplayIndex = 0}
             GetType(UltraGrid).GetMethod("View_ColumnDisplayIndexChanged", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid.Grid, New Object() {grid.Grid, New DataGridViewColumnEventArgs(dragged)})
 
             p.LogOnAgain()
@@ -73,8 +69,8 @@ Public Class GridTests
                           End Sub)
             Assert.Empty(p.Session.Errors)
             ' The column chosen is added to those shown before.
-            Assert.False(Column(grid, "Create Date").Hidden)
-            Assert.False(Column(grid, "Project Name").Hidden)
+            Assert.False(RecordTests.Column(grid, "Create Date").Hidden)
+            Assert.False(RecordTests.Column(grid, "Project Name").Hidden)
         End Using
     End Sub
 
@@ -94,7 +90,7 @@ Public Class GridTests
                               ' The preview's Print button, then the preview closed.
                               Dim bar = preview.Controls.OfType(Of ToolBar).Single
                               preview.BeginInvoke(Sub()
-                                                      GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(bar, New Object() {New ToolBarButtonClickEventArgs(bar.Buttons(0))})
+                                                      DesignerDialogs.Raise(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(bar.Buttons(0)))
                                                       preview.Close()
                                                   End Sub)
                           End Sub)
@@ -130,8 +126,8 @@ Public Class GridTests
             Dim brown = p.Contact("Brown")
             Dim grid As CSEDataGrid = RecordTests.ListViewRow(p, p.AddProject("Roof", 100, brown))
             Dim view As DataGridView = grid.Grid.Controls.OfType(Of DataGridView).Single
-            Dim link As DataGridViewColumn = view.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.Tag Is Column(grid, "Contact"))
-            p.Session.Run(Sub() GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, New Object() {New DataGridViewCellEventArgs(link.Index, view.SelectedRows(0).Index)}))
+            Dim link As DataGridViewColumn = view.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.Tag Is RecordTests.Column(grid, "Contact"))
+            p.Session.Run(Sub() DesignerDialogs.Raise(view, "OnCellContentClick", New DataGridViewCellEventArgs(link.Index, view.SelectedRows(0).Index)))
             RecordTests.AssertShows(p, brown)
         End Using
     End Sub
@@ -143,12 +139,12 @@ Public Class GridTests
             p.AddProject("Roof", 100, brown)
             Dim garden = p.AddProject("Garden", 50, brown)
             Dim grid As CSEDataGrid = RecordTests.ShowContact(p, brown)
-            grid.Grid.DisplayLayout.Bands(0).SortedColumns.Add(Column(grid, "Project Name"), False)
+            grid.Grid.DisplayLayout.Bands(0).SortedColumns.Add(RecordTests.Column(grid, "Project Name"), False)
             Dim view As DataGridView = grid.Grid.Controls.OfType(Of DataGridView).Single
             Dim search = GetType(CSEDataGrid).GetField("_SearchString", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
             ' The grid's window, as on the shown detail view: the search string goes through its thread.
             Assert.NotEqual(IntPtr.Zero, grid.Handle)
-            p.Session.Run(Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, New Object() {New KeyPressEventArgs("g"c)}))
+            p.Session.Run(Sub() DesignerDialogs.Raise(view, "OnKeyPress", New KeyPressEventArgs("g"c)))
             Assert.Empty(p.Session.Errors)
             Assert.Equal("G", search.GetValue(grid))
             Assert.Equal(garden.ID, CType(grid.GetSelectedRowValues.Single, Act.Framework.CustomEntities.CustomSubEntity).ID)

@@ -118,8 +118,7 @@ Public Class LookupFieldTests
         ScreenDesignTests.Designing(Sub(p, form)
                                         CType(form.Controls.Find("chkGridlines", True)(0), CheckBox).Checked = True
                                         Assert.Equal(TableLayoutPanelCellBorderStyle.Inset, ScreenDesignTests.Table(form).CellBorderStyle)
-                                        Dim link As LinkLabel = CType(form.Controls.Find("lnkSaveMetadata", True)(0), LinkLabel)
-                                        Dim click = Sub() link.GetType.GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                                        Dim click = Sub() DesignerDialogs.Click(form, "lnkSaveMetadata")
                                         Dim file As String = WelvoVia.Designer.Globals.MetadataFile
                                         IO.File.Delete(file)
                                         p.Session.Run(click, Answer:=DialogResult.No)

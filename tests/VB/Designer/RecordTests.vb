@@ -8,8 +8,13 @@ Imports WelvoVia.Designer
 ''' </summary>
 Public Class RecordTests
 
+    ''' <summary>The grid's column of this caption.</summary>
+    Friend Shared Function Column(ByVal Grid As CSEDataGrid, ByVal Caption As String) As UltraGridColumn
+        Return Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = Caption)
+    End Function
+
     Friend Shared Function Rows(ByVal Grid As CSEDataGrid) As List(Of String)
-        Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Project Name")
+        Dim column As UltraGridColumn = RecordTests.Column(Grid, "Project Name")
         Return Grid.Grid.Rows.Cast(Of UltraGridRow).Select(Function(r) CStr(r.Cells(column).Value)).OrderBy(Function(n) n).ToList
     End Function
 
@@ -29,14 +34,18 @@ Public Class RecordTests
         CType(Grid.GetType.GetProperty(Item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem).PerformClick()
     End Sub
 
+    ''' <summary>The record form's cells.</summary>
+    Friend Shared Function Cells(ByVal Form As Form) As IEnumerable(Of ACTFieldControl)
+        Return Form.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl)
+    End Function
+
     ''' <summary>Types Text into the record form's field of this label and leaves the field.</summary>
     Friend Shared Sub Type(ByVal Form As Form, ByVal Label As String, ByVal Text As String)
-        Dim cell As ACTFieldControl = Form.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = Label)
+        Dim cell As ACTFieldControl = Cells(Form).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = Label)
         Dim box As NuPicklistControl = CType(cell.InputControl, NuPicklistControl)
-        Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box.TextBox, New Object() {EventArgs.Empty})
-        raise("OnEnter")
+        DesignerDialogs.Raise(box.TextBox, "OnEnter", EventArgs.Empty)
         box.TextBox.Text = Text
-        raise("OnLostFocus")
+        DesignerDialogs.Raise(box.TextBox, "OnLostFocus", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -109,7 +118,7 @@ Public Class RecordTests
 
     ''' <summary>The filter a user sets on a column through the grid's filter dialog.</summary>
     Friend Shared Sub Filter(ByVal Grid As CSEDataGrid, ByVal Caption As String, ByVal Value As String)
-        Dim column As UltraGridColumn = Grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = Caption)
+        Dim column As UltraGridColumn = RecordTests.Column(Grid, Caption)
         GetType(UltraGrid).GetMethod("SetFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Grid.Grid, New Object() {column, New FilterCondition(FilterComparisionOperator.Equals, Value)})
     End Sub
 
@@ -139,13 +148,13 @@ Public Class RecordTests
             Assert.Contains("Roof", IO.File.ReadAllText(file))
             Assert.DoesNotContain("Garden", IO.File.ReadAllText(file))
             ' Column width: the width dragged is kept for the relationship's grid.
-            Dim dragged As New DataGridViewTextBoxColumn With {.Tag = grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Budget"), .Width = 222}
+            Dim dragged As New DataGridViewTextBoxColumn With {.Tag = Column(grid, "Budget"), .Width = 222}
             GetType(UltraGrid).GetMethod("View_ColumnWidthChanged", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid.Grid, New Object() {grid.Grid, New DataGridViewColumnEventArgs(dragged)})
             Assert.Equal(222, p.ContactLink.ChildGridColumns.Single(Function(c) c.Field.DisplayName = "Budget").Width)
 
             p.LogOnAgain()
             grid = ShowContact(p, p.Contact("Brown"))
-            Dim budget As UltraGridColumn = grid.Grid.DisplayLayout.Bands(0).Columns.Cast(Of UltraGridColumn).Single(Function(c) c.Header.Caption = "Budget")
+            Dim budget As UltraGridColumn = Column(grid, "Budget")
             Assert.Equal(222, budget.Width)
         End Using
     End Sub
@@ -160,7 +169,7 @@ Public Class RecordTests
             Dim row As UltraGridRow = RowOf(grid, roof)
             row.Selected = True
             Dim view As DataGridView = grid.Grid.Controls.OfType(Of DataGridView).Single
-            p.Session.Run(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, New Object() {New DataGridViewCellEventArgs(0, view.SelectedRows(0).Index)}))
+            p.Session.Run(Sub() DesignerDialogs.Raise(view, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, view.SelectedRows(0).Index)))
             Dim opened As SubEntityForm = Application.OpenForms.OfType(Of SubEntityForm).Single
             Assert.Equal(roof.ID, opened.SubEntity.ID)
             opened.Close()
@@ -202,7 +211,7 @@ Public Class RecordTests
                               If TypeOf f IsNot Lookup Then Return
                               CType(f.Controls.Find("cboField", True)(0), ComboBox).SelectedItem = p.Field("Project Name")
                               f.Controls.Find("txtValue", True)(0).Text = "Roof"
-                              GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.Controls.Find("lnkFind", True)(0), New Object() {New LinkLabelLinkClickedEventArgs(Nothing)})
+                              DesignerDialogs.Click(f, "lnkFind")
                               found = Rows(f.Controls.OfType(Of CSEDataGrid).Single)
                               f.Close()
                           End Sub)

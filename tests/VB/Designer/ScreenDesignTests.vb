@@ -65,7 +65,7 @@ Public Class ScreenDesignTests
 
     ''' <summary>The form's cell of this label.</summary>
     Friend Shared Function Cell(ByVal Form As SubEntityForm, ByVal Label As String) As ACTFieldControl
-        Return Table(Form).Controls.OfType(Of ACTFieldControl).Single(Function(c) c.ControlItem.LabelText = Label)
+        Return RecordTests.Cells(Form).Single(Function(c) c.ControlItem.LabelText = Label)
     End Function
 
     <Fact>
@@ -87,11 +87,6 @@ Public Class ScreenDesignTests
         Return CType(Form.Controls.Find("Table", True)(0), TableLayoutPanel)
     End Function
 
-    ''' <summary>Raises a control's event by its On... method, as a user's click or move does.</summary>
-    Friend Shared Sub Raise(ByVal Control As Control, ByVal Method As String, ByVal e As EventArgs)
-        GetType(Control).GetMethod(Method, Flags).Invoke(Control, New Object() {e})
-    End Sub
-
     ''' <summary>Clicks a button of the designer panel.</summary>
     Friend Shared Sub Click(ByVal Form As Form, ByVal Button As String)
         CType(Form.Controls.Find(Button, True)(0), Button).PerformClick()
@@ -101,8 +96,8 @@ Public Class ScreenDesignTests
     Friend Shared Sub [Select](ByVal Form As SubEntityForm, ByVal Label As String)
         Dim field As BaseFieldControl = Cell(Form, Label).FieldControl
         Dim inside As Point = field.InputControl.Bounds.Location + New Size(2, 2)
-        Raise(field, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, inside.X, inside.Y, 0))
-        Raise(field, "OnClick", EventArgs.Empty)
+        DesignerDialogs.Raise(field, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, inside.X, inside.Y, 0))
+        DesignerDialogs.Raise(field, "OnClick", EventArgs.Empty)
     End Sub
 
     <Fact>
@@ -157,7 +152,7 @@ Public Class ScreenDesignTests
                       props.Controls.Find("txtLabelText", True)(0).Text = "Cost"
                       CType(props.Controls.Find("txtFieldWidth", True)(0), NumericUpDown).Value = 300
                       CType(props.Controls.Find("txtColumnSpan", True)(0), NumericUpDown).Value = 2
-                      p.Session.Run(Sub() Raise(props.Controls.Find("picTextColor", True)(0), "OnClick", EventArgs.Empty), Pick(Of ColorDialog)(Sub(d) d.Color = Color.Red))
+                      p.Session.Run(Sub() DesignerDialogs.Raise(props.Controls.Find("picTextColor", True)(0), "OnClick", EventArgs.Empty), Pick(Of ColorDialog)(Sub(d) d.Color = Color.Red))
                       p.Session.Run(Sub() Click(props, "btnLabelFont"), Pick(Of FontDialog)(Sub(d) d.Font = New Font(d.Font.FontFamily, 14)))
                       Dim budget As Layout.ControlItem = p.Screen.Controls.Single(Function(c) c.Field Is p.Field("Budget"))
                       Assert.Equal("Cost|300|2|" & Color.Red.ToArgb, budget.LabelText & "|" & budget.FieldControlWidth & "|" & CType(budget.LayoutPosition, Layout.TableLayoutPosition).ColumnSpan & "|" & budget.LabelTextColor.ToArgb)
@@ -168,7 +163,7 @@ Public Class ScreenDesignTests
     <Fact>
     Public Sub TheBackgroundColourAPictureAndATextGoOnTheScreen()
         Designing(Sub(p, form)
-                      p.Session.Run(Sub() Raise(form.Controls.Find("picBackgroundColor", True)(0), "OnClick", EventArgs.Empty), Pick(Of ColorDialog)(Sub(d) d.Color = Color.LightBlue))
+                      p.Session.Run(Sub() DesignerDialogs.Raise(form.Controls.Find("picBackgroundColor", True)(0), "OnClick", EventArgs.Empty), Pick(Of ColorDialog)(Sub(d) d.Color = Color.LightBlue))
                       Assert.Equal(Color.LightBlue.ToArgb, p.Screen.TableBackColor.ToArgb)
                       Dim file As String = IO.Path.Combine(p.Session.Folder, "logo.png")
                       Using b As New Bitmap(20, 10)
@@ -209,8 +204,8 @@ Public Class ScreenDesignTests
                       Dim cells As TableLayoutPanel = Table(form)
                       Dim target As Point = cells.PointToScreen(New Point(cells.Width - 20, cells.GetRowHeights(0) + 5))
                       Dim drag As New DragEventArgs(New DataObject(grid.Selected.Rows), 0, target.X, target.Y, DragDropEffects.Copy, DragDropEffects.None)
-                      Raise(cells, "OnDragOver", drag)
-                      Raise(cells, "OnDragDrop", drag)
+                      DesignerDialogs.Raise(cells, "OnDragOver", drag)
+                      DesignerDialogs.Raise(cells, "OnDragDrop", drag)
                       Assert.Equal(New Point(5, 1), Place(p.Screen, "Create Date"))
                       Assert.Equal(New TableLayoutPanelCellPosition(5, 1), cells.GetPositionFromControl(Cell(form, "Create Date")))
                   End Sub)

@@ -106,7 +106,7 @@ Public Class ScriptTests
             s.Run(Sub() add.PerformClick(), Sub(f)
                                                 If TypeOf f Is SubEntityForm Then
                                                     f.BeginInvoke(Sub()
-                                                                      GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(DesignerDialogs.Find(Of Button)(f, "btnEditScript"), New Object() {EventArgs.Empty})
+                                                                      DesignerDialogs.Raise(DesignerDialogs.Find(Of Button)(f, "btnEditScript"), "OnClick", EventArgs.Empty)
                                                                       CType(f.CancelButton, Button).PerformClick()
                                                                   End Sub)
                                                 ElseIf TypeOf f Is ScriptEditor Then
@@ -118,7 +118,7 @@ Public Class ScriptTests
             s.Run(Sub() add.PerformClick(), Sub(f)
                                                 If TypeOf f IsNot SubEntityForm Then Return
                                                 f.BeginInvoke(Sub()
-                                                                  Dim cell As ACTFieldControl = f.Controls.Find("Table", True)(0).Controls.OfType(Of ACTFieldControl).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = "Project Name")
+                                                                  Dim cell As ACTFieldControl = RecordTests.Cells(f).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = "Project Name")
                                                                   Dim box As NuPicklistControl = CType(cell.InputControl, NuPicklistControl)
                                                                   box.TextBox.Focus()
                                                                   box.TextBox.Text = "Bridge"
@@ -163,7 +163,7 @@ Public Class ScriptTests
             Dim box As Control = s.App.Controls.Find("PanelDetail", True)(0).Controls.Find(CType(title.FieldDescriptor, Act.Framework.ComponentModel.DBFieldDescriptor).Name, False).Single
             Dim combo As Control = box.Controls.OfType(Of Act.Shared.Windows.Forms.GenericComboBox).Single
             combo.Text = "Chief Tester"
-            s.Run(Sub() GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(combo, New Object() {EventArgs.Empty}))
+            s.Run(Sub() DesignerDialogs.Raise(combo, "OnLeave", EventArgs.Empty))
             Assert.Empty(s.Errors)
             Assert.Equal("Title was Chief Tester", Contact(s, "10000000-0000-0000-0000-000000000002").Fields("Referred By", False))
         End Using
