@@ -181,18 +181,21 @@ Namespace Act.Framework.Lookups
 
     Partial Public Class ContactLookup
         Public Function GetContacts(ByVal Sort() As Act.Shared.Collections.SortCriteria) As Contacts.ContactList
+            If Records.Count = 0 Then Return Records
             Return New Contacts.ContactList(Framework(Records).Contacts.Find(Of Contacts.Contact)(Records.Select(Function(r) r.ID), Sort, Nothing))
         End Function
     End Class
 
     Partial Public Class CompanyLookup
         Public Function GetCompanies(ByVal Sort() As Act.Shared.Collections.SortCriteria) As Companies.CompanyList
+            If Records.Count = 0 Then Return Records
             Return New Companies.CompanyList(Framework(Records).Companies.Find(Of Companies.Company)(Records.Select(Function(r) r.ID), Sort, Nothing))
         End Function
     End Class
 
     Partial Public Class GroupLookup
         Public Function GetGroups(ByVal Sort() As Act.Shared.Collections.SortCriteria) As Groups.GroupList
+            If Records.Count = 0 Then Return Records
             Return New Groups.GroupList(Framework(Records).Groups.Find(Of Groups.Group)(Records.Select(Function(r) r.ID), Sort, Nothing))
         End Function
     End Class
