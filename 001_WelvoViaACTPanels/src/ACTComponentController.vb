@@ -455,15 +455,12 @@ Public Class ACTComponentController
                         Case Globals.ComponentTypes.Contact
                             'get the contact(s) that are attached to this customsubentity, if the linked to object is a contact, the line (== nothing) will be true
                             Dim Contacts As ContactList = Nothing
-#If DESIGNER Then
                             Dim rel As Relationship = ACTField.Tag
                             ' A missing relationship, a missing child field or a child field
                             ' flagged as a contact field all use the contacts attached to the
                             ' entity, and only the first is kept.
                             If rel Is Nothing OrElse rel.ChildTableField Is Nothing OrElse rel.ChildTableField.IsContactField = True Then
-#End If
                                 Contacts = SubEntity.GetContacts(Nothing)
-#If DESIGNER Then
                             Else
                                 '********get related object from key
                                 Dim CID As String = CType(rel.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.GetValue(Component)
@@ -473,7 +470,6 @@ Public Class ACTComponentController
                                 ' fetched again on every call.
                                 Return Component
                             End If
-#End If
 
                             If Not Contacts Is Nothing AndAlso Contacts.Count > 0 Then
                                 Component = Contacts(0)
@@ -484,21 +480,17 @@ Public Class ACTComponentController
                         Case Globals.ComponentTypes.Company
                             'get the contact(s) that are attached to this customsubentity, if the linked to object is a contact, the line (== nothing) will be true
                             Dim Companies As CompanyList = Nothing
-#If DESIGNER Then
                             Dim rel As Relationship = ACTField.Tag
                             ' Only a Nothing relationship is tested here, so a non-Nothing one
                             ' must have ChildTableField set before it is read.
                             If rel Is Nothing OrElse rel.ChildTableField.IsCompanyField = True Then
-#End If
                                 Companies = SubEntity.GetCompanies(Nothing)
-#If DESIGNER Then
                             Else
                                 '********get related object from key
                                 Dim CID As String = CType(rel.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.GetValue(Component)
                                 Component = Globals.ACTApp.Companies.GetCompaniesByID(Nothing, New Guid() {New Guid(CID)})(0)
                                 Return Component
                             End If
-#End If
 
                             If Not Companies Is Nothing AndAlso Companies.Count > 0 Then
                                 Component = Companies(0)
@@ -509,19 +501,15 @@ Public Class ACTComponentController
                         Case Globals.ComponentTypes.Group
                             'get the contact(s) that are attached to this customsubentity, if the linked to object is a contact, the line (== nothing) will be true
                             Dim Groups As GroupList = Nothing
-#If DESIGNER Then
                             Dim rel As Relationship = ACTField.Tag
                             If rel Is Nothing OrElse rel.ChildTableField.IsGroupField = True Then
-#End If
                                 Groups = SubEntity.GetGroups(Nothing)
-#If DESIGNER Then
                             Else
                                 '********get related object from key
                                 Dim GID As String = CType(rel.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.GetValue(Component)
                                 Component = Globals.ACTApp.Groups.GetGroupsByID(Nothing, New Guid() {New Guid(GID)})(0)
                                 Return Component
                             End If
-#End If
 
                             If Not Groups Is Nothing AndAlso Groups.Count > 0 Then
                                 Component = Groups(0)
@@ -529,7 +517,6 @@ Public Class ACTComponentController
                                 Component = Nothing
                             End If
 
-#If DESIGNER Then
                         ' Needs a relationship whose child field holds the activity Guid; a
                         ' Nothing Tag throws and ends as Nothing. The result is the first instance
                         ' returned for that activity ID.
@@ -571,7 +558,6 @@ Public Class ACTComponentController
                                 End Try
 
                             End If
-#End If
                     End Select
             End Select
 
@@ -590,7 +576,6 @@ Public Class ACTComponentController
 
         Return Component
     End Function
-#If DESIGNER Then
     ''' <summary>
     ''' Loads the custom table row whose Guid is stored in the relationship's child field on
     ''' Component. Returns Nothing when there is no relationship, no key or no matching row.
@@ -601,10 +586,10 @@ Public Class ACTComponentController
         Dim Rel As Relationship = Nothing
         Rel = ACTField.Tag
         If Not Rel Is Nothing Then
-            Dim CID As String = CType(Rel.ChildTableField.FieldDescriptor.FieldDescriptor, DBFieldDescriptor).GetValue(Component)
+            Dim CID As String = CType(Rel.ChildTableField.FieldDescriptor, ACTFieldDescriptor).FieldDescriptor.GetValue(Component)
             If Not CID Is Nothing Then
                 ' TableName is the key into CTM.CustomTables, in the form noted above.
-                Dim SubEntities As CustomEntityList(Of CustomSubEntity) = CTM.CustomTables(TableName).Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(CID)})
+                Dim SubEntities As CustomEntityList(Of CustomSubEntity) = DRARAVAN.Globals.CTM.CustomTable(TableName).Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(CID)})
                 If SubEntities.Count > 0 Then
                     Return SubEntities(0)
                 End If
@@ -612,7 +597,6 @@ Public Class ACTComponentController
         End If
         Return Nothing
     End Function
-#End If
     ''' <summary>
     ''' Builds the field list fresh from the framework on every call, and GetField calls this for
     ''' each lookup. It leaves out fields without a display name, icon and image fields, and the raw
@@ -1509,7 +1493,6 @@ Public Class ACTComponentController
         End If
         Return FieldList
     End Function
-#If DESIGNER Then
     ''' <summary>
     ''' Each field gets the Relationship as its Tag. GetSubComponent reads that Tag to follow the
     ''' relationship and uses its hash in the cache key. Wrapped custom-field descriptors become
@@ -1519,8 +1502,8 @@ Public Class ACTComponentController
     Public Shared Function GetCustomSubEntityFields(ByVal Relationship As Relationship, ByVal Entity As ACTEntity) As ArrayList
         Dim FieldList As New ArrayList
         If Not Entity Is Nothing Then
-            Dim FieldDescriptors As List(Of Field) = Entity.FieldDescriptors
-            For Each FD As Field In FieldDescriptors
+            Dim FieldDescriptors As List(Of DRARAVAN.Field) = Entity.FieldDescriptors
+            For Each FD As DRARAVAN.Field In FieldDescriptors
                 Dim ADFD As DBFieldDescriptor
                 ' An exact type test, so subclasses of ACTFieldDescriptor do not take this branch.
                 ' IsSubclassOf below is false for DBFieldDescriptor itself, so only derived
@@ -1556,7 +1539,6 @@ Public Class ACTComponentController
         End If
         Return FieldList
     End Function
-#End If
 
     '*******************************************************************
     '*******************************************************************

@@ -236,12 +236,10 @@ Public Class ACTField
         If Not String.IsNullOrEmpty(DisplayCategory) Then
             xw.WriteAttributeString("DisplayCategory", Me.DisplayCategory)
         End If
-#If DESIGNER Then
         If Me.Tag IsNot Nothing Then
             ' Tag must be Nothing or a DRARAVAN.Relationship here, or the cast throws.
             xw.WriteAttributeString("RelationshipName", CType(Me.Tag, DRARAVAN.Relationship).RelationshipName)
         End If
-#End If
         xw.WriteEndElement()
     End Sub
 
@@ -315,7 +313,6 @@ Public Class ACTField
                     End If
 
             End Select
-#If DESIGNER Then
             Dim RelationshipName As String = reader("RelationshipName")
             Dim Rel As DRARAVAN.Relationship = Nothing
             If RelationshipName IsNot Nothing AndAlso RelationshipName.Length > 0 Then
@@ -329,9 +326,6 @@ Public Class ACTField
                     End If
                 Next
             End If
-#Else
-            Dim Rel As Object = Nothing
-#End If
             If Component IsNot Nothing Then
                 Try
                     For Each F As ACTField In Component.Fields

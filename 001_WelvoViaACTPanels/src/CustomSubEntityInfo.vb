@@ -16,9 +16,7 @@ Public Class CustomSubEntityInfo
     Private _SubEntityName As String
     Private _SubEntityDescriptor As CustomEntityDescriptor
     Private _SubEntityManager As CustomSubEntityManager(Of CustomSubEntity)
-#If DESIGNER Then
     Private _CustomTable As CustomTable
-#End If
     Private _Field As ACTField
     Private _Operator As String
     Private _Value As String
@@ -98,16 +96,14 @@ Public Class CustomSubEntityInfo
         End Get
     End Property
 
-#If DESIGNER Then
     Public ReadOnly Property CustomTable() As CustomTable
         Get
             ' Without ACTApp there is no custom table manager to ask.
             If (DRARAVAN.Globals.ACTApp Is Nothing) Then Return Nothing
 
-            Return DRARAVAN.Globals.CTM.CustomTables(SubEntityName)
+            Return DRARAVAN.Globals.CTM.CustomTable(SubEntityName)
         End Get
     End Property
-#End If
 
 
 #End Region
@@ -140,7 +136,6 @@ Public Class CustomSubEntityInfo
                 alReturn.AddRange(ACTComponentController.GetGroupFields)
             End If
 
-#If DESIGNER Then
             Try
                 If Not Me.CustomTable Is Nothing Then
                     For Each rel As Relationship In Me.CustomTable.Relationships
@@ -161,7 +156,6 @@ Public Class CustomSubEntityInfo
                     mmeExceptionShown = True
                 End If
             End Try
-#End If
 
             Return alReturn
         End Get
@@ -616,9 +610,8 @@ Public Class CustomSubEntityInfo
 #Region " Display Data Properly "
 
     Public Overrides Sub DoubleClickAction(ByVal Component As Object)
-#If DESIGNER Then
         If Not ACTUI Is Nothing Then
-            Dim tblEntity As CustomTable = DRARAVAN.Globals.CTM.CustomTables(Me.SubEntityName)
+            Dim tblEntity As CustomTable = DRARAVAN.Globals.CTM.CustomTable(Me.SubEntityName)
 
             If Not tblEntity Is Nothing Then
                 Dim entityForm As SubEntityForm = Nothing
@@ -647,7 +640,6 @@ Public Class CustomSubEntityInfo
                 End If
             End If
         End If
-#End If
     End Sub
 
     Public Overrides ReadOnly Property RightClickActions(ByVal SampleData As System.Collections.ICollection) As System.Collections.Generic.List(Of RightClickAction)

@@ -101,13 +101,9 @@ Public Class CustomSubEntityPreferences : Inherits BaseComponentProperties
       For Each FieldDescriptor As CustomEntityFieldDescriptor In cboDateField.Items
         ' The stored name may carry a "TableDisplayName$" prefix, so either the stripped name or a
         ' substring counts as a match. There is no Exit For, so the last matching item wins.
-#If DESIGNER Then
         If CustomSubEntityInfo.DateField IsNot Nothing AndAlso _
           (CustomSubEntityInfo.DateField.Name.Replace(CustomSubEntityInfo.CustomTable.DisplayName & "$", "") = FieldDescriptor.Name OrElse _
           CustomSubEntityInfo.DateField.Name.Contains(FieldDescriptor.Name)) Then
-#Else
-        If CustomSubEntityInfo.DateField IsNot Nothing AndAlso CustomSubEntityInfo.DateField.Name.Contains(FieldDescriptor.Name) Then
-#End If
           cboDateField.SelectedItem = FieldDescriptor
         End If
       Next
@@ -116,11 +112,7 @@ Public Class CustomSubEntityPreferences : Inherits BaseComponentProperties
     If CustomSubEntityInfo.Field IsNot Nothing Then
       For Each Field As ACTField In cboColumn.Items
         ' Here only the table display name is stripped, with no "$" separator.
-#If DESIGNER Then
         If Field.Name = CustomSubEntityInfo.Field.Name.Replace(CustomSubEntityInfo.CustomTable.DisplayName, "") Then
-#Else
-        If Field.Name = CustomSubEntityInfo.Field.Name Then
-#End If
           cboColumn.SelectedItem = Field
           Exit For
         End If

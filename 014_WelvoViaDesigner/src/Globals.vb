@@ -34,6 +34,15 @@ Public Class Globals
         ReplaceFieldValues = 1
     End Enum
 
+    ' The ACT! entity types as the dashboard's ACT! panels (001) name them.
+    Public Enum EntityTypes
+        ACTEntityActivity = MetaDataManager.EntityTypes.Activity
+        ACTEntityCompany = MetaDataManager.EntityTypes.Company
+        ACTEntityContact = MetaDataManager.EntityTypes.Contact
+        ACTEntityGroup = MetaDataManager.EntityTypes.Group
+        ACTEntityOpportunity = MetaDataManager.EntityTypes.Opportunity
+    End Enum
+
 #End Region
 
 #Region " Working Variables "
@@ -53,10 +62,11 @@ Public Class Globals
         End Get
     End Property
 
-    ' The members the web pages (004/006) reach through Globals, joined to the metadata manager's.
+    ' The members the web pages (004/006) and the ACT! panels (001) reach through Globals, joined to the
+    ' metadata manager's (Nothing before the Designer's logon).
     Public Shared ReadOnly Property ACTApp() As Act.Framework.ActFramework
         Get
-            Return _MetadataManager.ActFwk
+            Return _MetadataManager?.ActFwk
         End Get
     End Property
     Public Shared ReadOnly Property CTM() As CustomTableManager

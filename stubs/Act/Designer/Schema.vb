@@ -405,16 +405,16 @@ Namespace Act.Framework.CustomEntities
     End Class
 
     Partial Public Class CustomEntityManager
-        ''' <summary>Creates a custom table: its table, its entity row and its key and date fields.</summary>
+        ''' <summary>Creates a custom table: its table, its entity row and its key, record manager and date fields (as ACT!'s custom tables have).</summary>
         Public Sub CreateCustomSubEntity(ByVal Name As String, ByVal DisplayName As String, ByVal Parents As ParentEntity, ByVal RefreshSchema As Boolean)
             If String.IsNullOrWhiteSpace(Name) Then Throw New ArgumentException("A table needs a name.", "Name")
             If GetCustomEntityDescriptor(Name) IsNot Nothing Then Throw New ArgumentException("A table named " & Name & " already exists.", "Name")
             Dim table As String = "TBL_CUST_" & Regex.Replace(Name, "\W", "_").ToUpper
-            Framework.Execute(String.Format("CREATE TABLE ""{0}"" (ID TEXT PRIMARY KEY, CREATEDATE DATETIME, EDITDATE DATETIME)", table))
+            Framework.Execute(String.Format("CREATE TABLE ""{0}"" (ID TEXT PRIMARY KEY, MANAGERUSERNAME TEXT COLLATE NOCASE, CREATEDATE DATETIME, EDITDATE DATETIME)", table))
             Framework.Execute("INSERT INTO TBL_SYSENTITY (NAME, DISPLAYNAME, DESCRIPTION, TABLENAME, KEYCOLUMN, ISCUSTOM, PARENTENTITY) VALUES (@p0, @p1, @p1, @p2, 'ID', 1, @p3)",
                               Name, DisplayName, table, Parents.ToString)
             Framework.Execute("INSERT INTO TBL_SYSFIELD (ENTITYNAME, TABLENAME, COLUMNNAME, FUNCTIONCOLUMN, DISPLAYNAME, ACTDATATYPE, PHYDATATYPE) VALUES " &
-                              "(@p0, @p1, 'ID', 'ID', 'Record ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'CREATEDATE', 'CREATE_DATE', 'Create Date', 'Date Time', 'DATETIME'), " &
+                              "(@p0, @p1, 'ID', 'ID', 'Record ID', 'KeyID', 'UNIQUEIDENTIFIER'), (@p0, @p1, 'MANAGERUSERNAME', 'MANAGERUSERNAME', 'Record Manager', 'Character', 'NVARCHAR'), (@p0, @p1, 'CREATEDATE', 'CREATE_DATE', 'Create Date', 'Date Time', 'DATETIME'), " &
                               "(@p0, @p1, 'EDITDATE', 'EDITDATE', 'Edit Date', 'Date Time', 'DATETIME')", Name, table)
             If RefreshSchema Then Framework.Fields.RefreshSchema()
         End Sub
@@ -444,11 +444,12 @@ Namespace Act.Framework.CustomEntities
             Return list
         End Function
 
-        ''' <summary>A new record, written by its first Update.</summary>
+        ''' <summary>A new record of the current user's, written by its first Update.</summary>
         Public Function CreateCustomEntity() As T
             Dim record As New CustomSubEntity With {.EntityName = EntityName}
             record.LoadNew(Me)
             record.Fields("CREATEDATE", True) = Now
+            record.Fields("MANAGERUSERNAME", True) = Framework.CurrentUser.DisplayName
             Return CType(CObj(record), T)
         End Function
     End Class

@@ -180,6 +180,32 @@ Public Class RecordTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The dashboard's Custom Sub Entity component inside ACT! (A3, A4): it lists the table's rows
+    ''' with their contact's fields, and a double-click opens the row in the Designer's record form.
+    ''' </summary>
+    <Fact>
+    Public Sub TheDashboardsCustomTablePanelListsTheRowsAndOpensOneInTheRecordForm()
+        Using p As New RecordProjects
+            Dim roof = p.AddProject("Roof", 100, p.Contact("Brown"))
+            WelvoVia.ACTPanels.Globals.SetACTApp(p.Manager.ActFwk)
+            WelvoVia.ACTPanels.Globals.SetACTUI(p.Session.App)
+            Try
+                Dim c As New WelvoVia.ACTPanels.CustomSubEntityInfo With {.SubEntityName = "Projects", .UserNames = {"Admin User"}}
+                Dim Name As WelvoVia.ACTPanels.ACTField = c.Fields.Cast(Of WelvoVia.ACTPanels.ACTField).First(Function(f) f.DisplayName = "Contact")
+                Dim Row As Object = c.Components.Cast(Of Object).Single
+                Assert.Equal("Lucas Brown", Name.Value(Row))
+                p.Session.Run(Sub() c.DoubleClickAction(Row))
+                Dim opened As SubEntityForm = Application.OpenForms.OfType(Of SubEntityForm).Single
+                Assert.Equal(roof.ID, opened.SubEntity.ID)
+                opened.Close()
+            Finally
+                WelvoVia.ACTPanels.Globals.SetACTApp(Nothing)
+                WelvoVia.ACTPanels.Globals.SetACTUI(Nothing)
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AContactsTabListsItsProjectsAndFollowsTheCurrentContact()
         Using p As New RecordProjects

@@ -98,4 +98,33 @@ Public Class ComponentTests
         Assert.Equal(Expected, String.Join("|", DemoDashboard.Column(List, Caption).OrderBy(Function(s) s)))
     End Sub
 
+    ''' <summary>A lookup that matches no record lists no rows; it is not an invalid query.</summary>
+    <Fact>
+    Public Sub ALookupMatchingNoRecordListsNoRows()
+        Using d As New DialogDriver
+            Dim List As New ACTUltraListControl
+            DemoDashboard.Show(Saved(New ContactQueryInfo, "ContactQuery", Line("CONTACT", "City", OperatorEnum.EqualTo, "Atlantis")), List)
+            Assert.Empty(DemoDashboard.Column(List, "Contact"))
+            Assert.Empty(d.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A table made as the Designer makes it (ACT!'s CreateCustomSubEntity) lists the rows of the
+    ''' current user's with the fields of each row's contact.
+    ''' </summary>
+    <Fact>
+    Public Sub ACustomTableMadeByTheDesignerListsItsRowsWithTheirContacts()
+        ACTGlobals.ACTApp.CustomEntities.CreateCustomSubEntity("Projects", "Projects", Act.Framework.CustomEntities.ParentEntity.Contact, True)
+        Dim c As New CustomSubEntityInfo With {.SubEntityName = "Projects"}
+        For Each Contact As Act.Framework.Contacts.Contact In ACTGlobals.ACTApp.Contacts.GetContacts(Nothing, Nothing).Where(Function(k) k.FullName = "Laura Chen" OrElse k.FullName = "David Miller")
+            Dim Row As Act.Framework.CustomEntities.CustomSubEntity = c.SubEntityManager.CreateCustomEntity
+            Row.SetContacts(ACTGlobals.ACTApp.Contacts.GetContactAsContactList(Contact))
+            Row.Update()
+        Next
+        Dim List As New ACTUltraListControl With {.Columns = New ArrayList From {New ListColumn(ACTComponentController.GetField(ACTGlobals.ComponentTypes.Contact, ACTComponentController.FieldNameType.Name, "TBL_CONTACT.FULLNAME"), 100)}}
+        DemoDashboard.Show(c, List)
+        Assert.Equal("David Miller|Laura Chen", String.Join("|", DemoDashboard.Column(List, "Contact").OrderBy(Function(s) s)))
+    End Sub
+
 End Class
