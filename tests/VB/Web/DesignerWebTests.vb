@@ -80,14 +80,19 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
-    Public Sub ASelectedProjectIsDeletedWhenConfirmed()
+    Public Sub ASelectedProjectIsKeptAtNoAndDeletedAtYesAndTheDialogCloses()
         Site.AddProject("Old Shed", "Laura Chen")
         Dim b As New Browser(Site)
         b.Open(List)
         b.Click("imgDelete", Fields(b.InputName("grdData$sel"), b.Row("Old Shed")))
         Assert.Equal("designer/DeleteRecord.aspx", b.Opened)
         b.Open(b.Opened)
+        b.Click("No")
+        Assert.Contains("window.close()", b.Html)
+        Assert.Single(Site.ProjectIDs("Old Shed"))
+        b.Open("designer/DeleteRecord.aspx")
         b.Click("Yes")
+        Assert.Contains("window.close()", b.Html)
         Assert.Empty(Site.ProjectIDs("Old Shed"))
         Assert.DoesNotContain("Old Shed", b.Open(List))
     End Sub
