@@ -269,7 +269,7 @@ Public Class ACTEntity
         For Each f As Field In FieldDescriptors
             ' Only related-entity fields are searched here, and the relationship must be the
             ' same instance passed in, not merely an equal one.
-            If f.FieldDescriptor.GetType().Name Is GetType(RelatedEntityFieldDescriptor).Name Then
+            If f.FieldDescriptor.GetType().Name = GetType(RelatedEntityFieldDescriptor).Name Then
                 Dim _Relationship As Relationship = DirectCast(f.FieldDescriptor, RelatedEntityFieldDescriptor).Relationship
                 If _Relationship Is Relationship Then
                     If Not f Is Nothing AndAlso Not f.FieldDescriptor Is Nothing Then

@@ -55,22 +55,28 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub AColumnChosenInSelectColumnsShowsInTheGrid()
+    Public Sub AContactColumnChosenInSelectColumnsShowsInTheGridAndAfterANewLogon()
         Using p As New RecordProjects
+            p.AddProject("Roof", 100, p.Contact("Brown"))
+            p.Projects.RefreshRelatedFields()
             Dim grid As CSEDataGrid = RecordTests.ShowContact(p, p.Contact("Brown"))
             p.Session.Run(Sub() RecordTests.Click(grid, "btnSelectColumns"),
                           Sub(f)
                               If TypeOf f IsNot WelvoVia.Designer.SelectColumns Then Return
                               Dim bar = CType(f.Controls.Find("lstColumns", True)(0), Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar)
-                              Dim item = bar.Groups.SelectMany(Function(g) g.Items).Single(Function(i) i.Text = "Create Date")
+                              Dim item = bar.Groups.SelectMany(Function(g) g.Items).Single(Function(i) i.Text = "Phone")
                               item.Checked = True
                               CType(f.Controls.Find("btnMoveRight", True)(0), Button).PerformClick()
                               CType(f.AcceptButton, Button).PerformClick()
                           End Sub)
             Assert.Empty(p.Session.Errors)
             ' The column chosen is added to those shown before.
-            Assert.False(RecordTests.Column(grid, "Create Date").Hidden)
+            Assert.False(RecordTests.Column(grid, "Phone").Hidden)
             Assert.False(RecordTests.Column(grid, "Project Name").Hidden)
+            ' The related contact's column is read back from the personal settings.
+            p.LogOnAgain()
+            grid = RecordTests.ShowContact(p, p.Contact("Brown"))
+            Assert.Equal("206-555-0172", CStr(grid.Grid.Rows(0).Cells(RecordTests.Column(grid, "Phone")).Value))
         End Using
     End Sub
 

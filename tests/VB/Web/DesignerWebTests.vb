@@ -98,7 +98,7 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
-    Public Sub ChangedColumnsShowInTheListAtTheNextRequest()
+    Public Sub ChangedColumnsShowInTheListAtTheNextRequestAndInANewSession()
         ' Its own site: the columns are saved to the personal settings, which a new session loads.
         Using own As New WebSite
             Dim b As New Browser(own)
@@ -112,12 +112,15 @@ Public Class DesignerWebTests
             Else
                 b.Click("btnMoveRight", Fields(b.InputName("lstAllFields"), budget))
             End If
+            b.Click("btnMoveRight", Fields(b.InputName("lstAllFields"), "Project Owner.Phone"))
             b.Click("btnOK")
             Assert.Contains("window.close()", b.Html)
             Dim header As String = Regex.Match(b.Open(List), "<table id=""[^""]*grdData"">.*?</tr>", RegexOptions.Singleline).Value
             Assert.Equal(Not listed, header.Contains(">Budget<"))
             Assert.Contains(">Project Name<", header)
             Assert.Equal(Not listed, File.ReadAllText(own.PersonalFile).Contains("CUST_BUDGET"))
+            ' A new session reads the columns back, the related contact's Phone too.
+            Assert.Contains("<td>617-555-0101</td>", New Browser(own).Open(List))
         End Using
     End Sub
 
