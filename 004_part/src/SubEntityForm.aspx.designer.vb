@@ -10,13 +10,13 @@ Partial Class Designer_SubEntityForm
     Protected WithEvents Head1 As Global.System.Web.UI.HtmlControls.HtmlHead
 
     '''<summary>
-    '''ScriptManager control.
+    '''PageScriptManager control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents ScriptManager As Global.System.Web.UI.ScriptManager
+    Protected WithEvents PageScriptManager As Global.System.Web.UI.ScriptManager
 
     '''<summary>
     '''HeaderText control.

@@ -114,6 +114,11 @@ Inherits Act.Web.Framework.Page
             Next
             Me.Record.Update()
         End If
+        ' Link values are cached per record on the fields: cleared so the form shows a link just
+        ' picked or set, as the desktop lookup field control does before it shows its value.
+        For Each f As Field In Table.FieldDescriptors
+            f.ClearCachedData()
+        Next
         Title = Screen.Name
         HeaderText.Text = Screen.Name
         ' The controls are rebuilt on every request, postbacks included. Without that, the OK,

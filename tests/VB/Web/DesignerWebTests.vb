@@ -125,18 +125,23 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
-    Public Sub AContactPickedByNameIsLinkedToTheRecordTheFormOpensNext()
+    Public Sub TheContactSearchButtonOpensThePickerAndThePickedContactShowsOnTheFormAndInTheList()
         Dim id As Guid = Site.AddProject("Roof", "Laura Chen")
         Dim b As New Browser(Site)
-        b.Open("designer/default.aspx?ShowType=Contacts")
+        OpenForm(b, "Roof")
+        Dim form As String = b.Url
+        b.Click("Contact")
+        Assert.Equal("designer/default.aspx?ShowType=Contacts", b.Opened)
+        b.Open(b.Opened)
         Assert.Contains("Enter a search", b.Html)
         b.Click("btnSearch", Fields(b.InputName("txtSearchText"), "David%"))
         Assert.Contains("David Miller", b.Html)
         Assert.DoesNotContain("Laura Chen", b.Html)
         b.DoubleClick("David Miller")
         Assert.Contains("window.close()", b.Html)
-        b.Open("designer/SubEntityForm.aspx?Table=Projects&Screen=Projects&Record=" & id.ToString)
+        Assert.Contains("value=""David Miller"" readonly", b.Open(form))
         Assert.Equal({"David Miller"}, Site.ProjectContacts(id))
+        Assert.Matches("<td>Roof</td>(?:(?!</tr>).)*<td>David Miller</td>", b.Open("designer/default.aspx?Table=Projects"))
     End Sub
 
 End Class

@@ -6,9 +6,9 @@ Imports WelvoVia.Designer
 
 ''' <summary>
 ''' The Designer for the web in the web host stand-in, on a fresh copy of the demo database where a
-''' "Projects" table with a relationship to Contact (and its screen) is defined through the
-''' Designer's own code, with two projects of Laura Chen (the host's current contact) and one of
-''' David Miller.
+''' "Projects" table with a relationship to Contact (and its screen, with the Contact field) is
+''' defined through the Designer's own code, with two projects of Laura Chen (the host's current
+''' contact) and one of David Miller.
 ''' </summary>
 Public Class WebSite
     Implements IDisposable
@@ -53,9 +53,10 @@ Public Class WebSite
         Next
         m.CreateNewRelationship("Project Owner", MetaDataManager.EntityTypes.Contact, "Contact", "Projects", "", "Contact", "")
         Dim s As Layout.Screen = m.LayoutManager.Screens("Projects")
-        s.NumRows = 2
+        s.NumRows = 3
         s.AddControl(New Layout.ControlItem(t.GetField("Project Name"), New Layout.TableLayoutPosition(0, 0, 1, 1), s))
         s.AddControl(New Layout.ControlItem(t.GetField("Budget"), New Layout.TableLayoutPosition(1, 0, 1, 1), s))
+        s.AddControl(New Layout.ControlItem(t.FieldDescriptors.First(Function(f) f.IsContactField), New Layout.TableLayoutPosition(2, 0, 1, 1), s))
         m.Save(WelvoVia.Designer.Globals.MetadataFile, "Projects")
         AddProject(m, "Harbor Remodel", "Laura Chen")
         AddProject(m, "Dock Lights", "Laura Chen")
