@@ -20,7 +20,8 @@ Namespace Act.Web.Framework
     ''' The ACT! session of one browser session: the framework logged on to the database with the
     ''' user the web host names, and the session values (CurrentContactID...) of the record the
     ''' user has open. The host's settings are in the application domain's data (Act.Database,
-    ''' Act.User, Act.Password, Act.CurrentContact: a contact's full name).
+    ''' Act.User, Act.Password, Act.CurrentContact: a contact's full name, Act.CurrentGroup: a
+    ''' group's name).
     ''' </summary>
     Public Class ACTSessionManager
         Private ReadOnly _Framework As New ActFramework
@@ -45,6 +46,9 @@ Namespace Act.Web.Framework
                     Values("CurrentContactID") = c.ID.ToString
                     Values("CurrentCompanyID") = c.CompanyID.ToString
                 End If
+            Next
+            For Each g As Act.Framework.Groups.Group In _Framework.Groups.GetGroups(Nothing)
+                If g.Name = Setting("Act.CurrentGroup") Then Values("CurrentGroupID") = g.ID.ToString
             Next
         End Sub
 

@@ -36,6 +36,13 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
+    Public Sub TheCurrentGroupsMeetingsAreListed()
+        Dim html As String = New Browser(Site).Open("designer/default.aspx?Table=Meetings&Relationship=Meeting%20Group")
+        Assert.Contains("<td>Key Accounts Review</td>", html)
+        Assert.DoesNotContain("Trade Show Leads Review", html)
+    End Sub
+
+    <Fact>
     Public Sub AProjectAddedInTheFormIsTheCurrentContactsAndIsListed()
         Dim b As New Browser(Site)
         b.Open(List)

@@ -8,7 +8,8 @@ Imports WelvoVia.Designer
 ''' The Designer for the web in the web host stand-in, on a fresh copy of the demo database where a
 ''' "Projects" table with a relationship to Contact (and its screen, with the Contact field) is
 ''' defined through the Designer's own code, with two projects of Laura Chen (the host's current
-''' contact) and one of David Miller.
+''' contact) and one of David Miller; and a "Meetings" table related to groups, with a meeting of
+''' each group (Key Accounts is the host's current group).
 ''' </summary>
 Public Class WebSite
     Implements IDisposable
@@ -28,7 +29,7 @@ Public Class WebSite
         probe.Stop()
         Host = New WebHost(AppContext.BaseDirectory, port, New NameValueCollection From {
             {"Act.Database", Pad}, {"Act.User", "Admin"}, {"Act.Password", "admin"},
-            {"Act.CurrentContact", "Laura Chen"}, {"Application", "WelvoViaDesignerWeb;System.Resources.Extensions"}})
+            {"Act.CurrentContact", "Laura Chen"}, {"Act.CurrentGroup", "Key Accounts"}, {"Application", "WelvoViaDesignerWeb;System.Resources.Extensions"}})
     End Sub
 
     ''' <summary>Runs Action on the Designer's metadata manager of a logon of Admin (as the web start does).</summary>
@@ -57,10 +58,19 @@ Public Class WebSite
         s.AddControl(New Layout.ControlItem(t.GetField("Project Name"), New Layout.TableLayoutPosition(0, 0, 1, 1), s))
         s.AddControl(New Layout.ControlItem(t.GetField("Budget"), New Layout.TableLayoutPosition(1, 0, 1, 1), s))
         s.AddControl(New Layout.ControlItem(t.FieldDescriptors.First(Function(f) f.IsContactField), New Layout.TableLayoutPosition(2, 0, 1, 1), s))
+        Dim meetings As CustomTable = m.CTM.CreateNewTable("Meetings", "Meetings", Act.Framework.CustomEntities.ParentEntity.Group)
+        meetings.AddFieldToList(meetings.AddField("Meeting", "Meeting", "Meeting", Act.Framework.Database.FieldDataType.Character, True))
+        m.CreateNewRelationship("Meeting Group", MetaDataManager.EntityTypes.Group, "Group", "Meetings", "", "Group Name", "")
         m.Save(WelvoVia.Designer.Globals.MetadataFile, "Projects")
         AddProject(m, "Harbor Remodel", "Laura Chen")
         AddProject(m, "Dock Lights", "Laura Chen")
         AddProject(m, "Trade Show Booth", "David Miller")
+        For Each g As Act.Framework.Groups.Group In m.ActFwk.Groups.GetGroups(Nothing)
+            Dim row As Act.Framework.CustomEntities.CustomSubEntity = meetings.CreateRow
+            meetings.GetField("Meeting").SetValue(row, g.Name & " Review")
+            row.Update()
+            row.SetGroups(m.ActFwk.Groups.GetGroupAsGroupList(g))
+        Next
     End Sub
 
     ''' <summary>Adds a project of the contact (full name) through the Designer; returns its id.</summary>
