@@ -142,17 +142,17 @@ Public Class InfragisticsPrintManager
 
         If _report.Preferences.Printing.FitToMargins Then
             If Not ev.PageSettings.Landscape Then
-                ' Example: a printable width of 800 is 576 pt, so a 612 pt page scales by 576 /
-                ' 612 ≈ 0.94.
-                Dim scaleX As Single = ev.PageSettings.PrintableArea.Width * 72.0F / 100.0F / page.Width
-                Dim scaleY As Single = ev.PageSettings.PrintableArea.Height * 72.0F / 100.0F / page.Height
+                ' Scaled to the paper (Mono leaves PrintableArea empty). Example: a paper width of
+                ' 827 is 595 pt, so a 612 pt page scales by 595 / 612 ≈ 0.97.
+                Dim scaleX As Single = ev.PageSettings.PaperSize.Width * 72.0F / 100.0F / page.Width
+                Dim scaleY As Single = ev.PageSettings.PaperSize.Height * 72.0F / 100.0F / page.Height
 
                 g.Scale(scaleX, scaleY)
             Else
-                ' PrintableArea does not follow the Landscape flag, so its height is the landscape
+                ' PaperSize does not follow the Landscape flag, so its height is the landscape
                 ' width.
-                Dim scaleX As Single = ev.PageSettings.PrintableArea.Height * 72.0F / 100.0F / page.Width
-                Dim scaleY As Single = ev.PageSettings.PrintableArea.Width * 72.0F / 100.0F / page.Height
+                Dim scaleX As Single = ev.PageSettings.PaperSize.Height * 72.0F / 100.0F / page.Width
+                Dim scaleY As Single = ev.PageSettings.PaperSize.Width * 72.0F / 100.0F / page.Height
 
                 g.Scale(scaleX, scaleY)
             End If
