@@ -10,6 +10,8 @@ Public Class ACTPanel
     Inherits BasePanel
 
     Private Data As ICollection
+    ' The header's own text, to which the styles add the row count and their notes on each load.
+    Private ReadOnly HeaderText As String = lblRightHeaderText.Text
 
     Public Shared Shadows ReadOnly Property PanelName() As String
         Get
@@ -28,7 +30,11 @@ Public Class ACTPanel
     End Property
 
     Protected Overrides Sub RefreshData()
-        If Not Component Is Nothing Then Data = Component.Components
+        If Component Is Nothing Then Exit Sub
+        Dim NewData As ICollection = Component.Components
+        ' New records are loaded afresh, so the header starts again from its own text.
+        If Not NewData Is Data Then RightHeaderText = HeaderText
+        Data = NewData
     End Sub
 
     Protected Overrides Sub RefreshDisplay()
