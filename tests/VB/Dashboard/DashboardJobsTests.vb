@@ -173,6 +173,33 @@ Public Class DashboardJobsTests
             Assert.Contains(Company, PdfText)
             Assert.Contains(Company, Workbook)
         Next
+
+        ' The printer's pages (drawn here for a preview) are scaled to its paper, upright and across;
+        ' upright, the footer's page number is at the foot of the paper (Mono's preview draws every
+        ' page upright).
+        For Each Landscape As Boolean In {False, True}
+            Dash.PrintOptions.IsLandscape = Landscape
+            Dim Manager As New InfragisticsPrintManager
+            Manager.GenerateReport(New Collection From {Grid.CellPanel(1, 0)}, Dash.PrintOptions)
+            Dim Preview As New Printing.PreviewPrintController
+            Manager.PrintDocument.PrintController = Preview
+            Manager.PrintDocument.Print()
+            Dim Page As Bitmap = CType(Preview.GetPreviewPageInfo().Single().Image, Bitmap)
+            Dim Inked = Function(Top As Integer) Enumerable.Range(Top, Page.Height \ 10).Any(Function(y) Enumerable.Range(0, Page.Width).Any(Function(x) Page.GetPixel(x, y).R < 128))
+            Assert.True(Inked(0))
+            If Not Landscape Then Assert.True(Inked(Page.Height * 8 \ 10))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheToolbarRefreshKeepsOneRowCountInTheListsHeader()
+        AddRow("Company", "List")
+        Dim Companies As BasePanel = Grid.CellPanel(1, 0)
+        For Each Time As Integer In {1, 2}
+            CType(Dash.Controls.OfType(Of ToolStrip).First(Function(t) t.Name = "tlbMain").Items("btnRefresh"), ToolStripButton).PerformClick()
+            Assert.True(DialogDriver.WaitFor(Function() Not Companies.Refreshing AndAlso Companies.DisplayStyle.Visible))
+        Next
+        Assert.Equal("(3)", Companies.RightHeaderText.TrimEnd())
     End Sub
 
     <Fact>
