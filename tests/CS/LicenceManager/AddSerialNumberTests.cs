@@ -23,7 +23,7 @@ public class AddSerialNumberTests : LicenceManagerTest
         DialogDriver.Find<Button>(form, "AddSerialNumberButton").PerformClick();
 
         Assert.True(DialogDriver.WaitFor(() => driver.Messages.Count > 0));
-        Assert.Equal("The Serial Number cannot be verified: " + new ApplicationException(null).Message, driver.Messages[0]);
+        Assert.Equal("The Serial Number cannot be verified: The serial number DW-2002 was refused: this licence server validates no serial numbers.", driver.Messages[0]);
         DialogDriver.Find<Button>(form, "NextButton").PerformClick();
         Assert.Equal(0, manager.LicenseDataSet.license.Rows.Count);
         Assert.False(DialogDriver.Find<Button>(form, "AssociateUsersButton").Enabled);
