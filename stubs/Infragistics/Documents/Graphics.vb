@@ -8,10 +8,12 @@ Namespace Infragistics.Documents.Graphics
 
         ''' <summary>
         ''' Report pages are laid out in points (1/72 inch): device pixels scaled by dpi / 72 (a
-        ''' point page unit would misplace text under Mono's GDI+).
+        ''' point page unit would misplace text under Mono's GDI+). Set anew for each page: Mono's
+        ''' printer hands every page the same Graphics.
         ''' </summary>
         Public Sub New(ByVal graphics As System.Drawing.Graphics)
             Target = graphics
+            Target.ResetTransform()
             Target.PageUnit = GraphicsUnit.Pixel
             Target.ScaleTransform(Target.DpiX / 72.0F, Target.DpiY / 72.0F)
         End Sub

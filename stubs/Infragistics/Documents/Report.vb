@@ -432,8 +432,14 @@ Namespace Infragistics.Documents.Report
         Friend Sub Paint(ByVal g As System.Drawing.Graphics)
             Select Case Kind
                 Case DrawKind.Text
-                    Using brush As New SolidBrush(Color), format As New StringFormat(StringFormatFlags.NoWrap) With {.Alignment = Align, .Trimming = StringTrimming.EllipsisCharacter}
-                        g.DrawString(Text, PageBuilder.WorldFont(Font), brush, Rect, format)
+                    ' As outlines clipped to the box: Mono's printer surface draws no text in a pixel page unit.
+                    Using brush As New SolidBrush(Color), format As New StringFormat(StringFormatFlags.NoWrap) With {.Alignment = Align}, path As New System.Drawing.Drawing2D.GraphicsPath
+                        path.AddString(Text, Font.FontFamily, Font.Style, Font.SizeInPoints, Rect, format)
+                        Dim state = g.Save()
+                        g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
+                        g.IntersectClip(Rect)
+                        g.FillPath(brush, path)
+                        g.Restore(state)
                     End Using
                 Case DrawKind.Image
                     g.DrawImage(Image, Rect)
