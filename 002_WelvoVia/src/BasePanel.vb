@@ -815,6 +815,9 @@ Public Class BasePanel
                 ' label: 500 \ 200 = 2, giving 3 lines and 48 px.
                 height = hei * (1 + g.MeasureString(Title, lblName.Font).Width \ lblName.Width)
                 If height > hei * 3 Then height = hei * 3
+                ' The title label shares the header with the line and the options strip docked
+                ' under it, so their height is added: Mono's Label draws no line that does not fit.
+                height += pnlLine.Height + pnlOptionsText.Height
                 If CInt(height) <> pnlHeader.Height Then pnlHeader.Height = CInt(height)
             Else
                 If lblName.Width <= 0 Then

@@ -91,6 +91,9 @@ Public Class DashboardJobsTests
         Assert.Equal("Company", Companies.Component.Name)
         Assert.Equal("Company List", Companies.Title)
         Assert.NotEmpty(DemoDashboard.Column(Companies.DisplayStyle, "Company"))
+        ' Its title label holds a line of the title (Mono's Label draws no line that does not fit).
+        Dim TitleLabel As Label = Find(Of Label)(Companies, "lblName")
+        Assert.InRange(TitleLabel.CreateGraphics().MeasureString(TitleLabel.Text, TitleLabel.Font).Height, 1, TitleLabel.Height)
 
         ' Ctrl-drop of its title on the first (blank) panel's title puts a copy there.
         Dim Blank As BasePanel = Grid.CellPanel(0, 0)
