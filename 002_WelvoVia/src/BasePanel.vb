@@ -872,10 +872,11 @@ Public Class BasePanel
         panelCell = p.CellIndex
         Dim thisPanelIndex As Integer = StripIndex
         Dim thisPanelCell As Integer = CellIndex
-        ' KeyState bit 8 is the Ctrl key. A Ctrl-drop puts a copy of the dragged panel into this
-        ' cell, with cloned component and display style, and leaves the original where it was. A
-        ' plain drop swaps the two panels.
-        If (e.KeyState And 8) = 8 Then
+        ' KeyState bit 8 is the Ctrl key (Mono hands every drop a KeyState of 0, so the keyboard's
+        ' Ctrl is read too). A Ctrl-drop puts a copy of the dragged panel into this cell, with
+        ' cloned component and display style, and leaves the original where it was. A plain drop
+        ' swaps the two panels.
+        If (e.KeyState And 8) = 8 OrElse (Control.ModifierKeys And Keys.Control) = Keys.Control Then
             Dim NewPanel As BasePanel = Activator.CreateInstance(p.GetType)
             NewPanel.Component = p.Component.Clone
             NewPanel.DisplayStyle = p.DisplayStyle.Clone

@@ -95,9 +95,17 @@ Public Class DashboardJobsTests
         Dim TitleLabel As Label = Find(Of Label)(Companies, "lblName")
         Assert.InRange(TitleLabel.CreateGraphics().MeasureString(TitleLabel.Text, TitleLabel.Font).Height, 1, TitleLabel.Height)
 
-        ' Ctrl-drop of its title on the first (blank) panel's title puts a copy there.
+        ' Ctrl held while its title is dropped on the first (blank) panel's title puts a copy there
+        ' (Mono's drops carry a KeyState of 0; Ctrl is held in Mono's keyboard state).
         Dim Blank As BasePanel = Grid.CellPanel(0, 0)
-        Raise(Find(Of Label)(Blank, "lblName"), "OnDragDrop", New DragEventArgs(New DataObject(Companies), 8, 0, 0, DragDropEffects.All, DragDropEffects.Move))
+        Dim Keyboard As Object = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Dim KeyStates As Byte() = CType(Keyboard.GetType.GetField("key_state_table", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Keyboard), Byte())
+        KeyStates(Keys.ControlKey) = &H80
+        Try
+            Raise(Find(Of Label)(Blank, "lblName"), "OnDragDrop", New DragEventArgs(New DataObject(Companies), 0, 0, 0, DragDropEffects.All, DragDropEffects.Move))
+        Finally
+            KeyStates(Keys.ControlKey) = 0
+        End Try
         Dim Copy As BasePanel = Grid.CellPanel(0, 0)
         Assert.NotSame(Blank, Copy)
         Assert.NotSame(Companies.Component, Copy.Component)
