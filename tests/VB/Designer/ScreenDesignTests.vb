@@ -199,6 +199,8 @@ Public Class ScreenDesignTests
         Designing(Sub(p, form)
                       Dim grid As UltraGrid = CType(Application.OpenForms.OfType(Of QuickView).Single.Controls.Find("grdData", True)(0), UltraGrid)
                       Dim line As Point = LineOf(grid, Function(o) o Is p.Field("Create Date"))
+                      ' Its line selected alone (the double click that opened the screen selected the screen's line).
+                      grid.Controls.OfType(Of DataGridView).Single.ClearSelection()
                       grid.Controls.OfType(Of DataGridView).Single.Rows(line.Y).Selected = True
                       ' QuickView drags its selected rows (DoDragDrop, which waits for a real mouse on Mono): the same data dropped on row 1 of the last column.
                       Dim cells As TableLayoutPanel = Table(form)

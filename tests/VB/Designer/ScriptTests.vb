@@ -201,6 +201,34 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub ADoubleClickOnAScriptsRowSelectorOrNameCellOpensThatScript()
+        Using s As New DesignerSession
+            s.LogOn("Admin", "admin", "Standard")
+            Compiled(AddGlobalScript(s, "First", ""))
+            Compiled(AddGlobalScript(s, "Second", ""))
+            Dim opened As New List(Of String)
+            Dim d As New DesignerDialogs
+            d.Add("ScriptEditor", Sub(f)
+                                      opened.Add(CType(f, ScriptEditor).Script.Name)
+                                      f.Close()
+                                  End Sub)
+            d.Run(s, Sub() OnScriptsPanel(s, Sub(p)
+                                                 Dim view As DataGridView = DesignerDialogs.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(p, "grdScripts").Controls.OfType(Of DataGridView).Single
+                                                 Application.DoEvents() ' the grid shows its rows
+                                                 ' On the second row's selector.
+                                                 Dim selector As Rectangle = view.GetCellDisplayRectangle(-1, 1, False)
+                                                 DesignerDialogs.Raise(view, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, selector.X + 2, selector.Y + 2, 0))
+                                                 ' On the first row's Name cell: the first click puts it in edit mode, its text box takes the second.
+                                                 Dim name As Integer = view.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Name").Index
+                                                 view.CurrentCell = view(name, 0)
+                                                 DesignerDialogs.Raise(view, "OnCellClick", New DataGridViewCellEventArgs(name, 0))
+                                                 DesignerDialogs.Raise(view.EditingControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+                                             End Sub))
+            Assert.Equal({"Second", "First"}, opened)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheScriptsPanelDeletesTheSelectedGlobalScriptOnceConfirmed()
         Using s As New DesignerSession
             s.LogOn("Admin", "admin", "Standard")

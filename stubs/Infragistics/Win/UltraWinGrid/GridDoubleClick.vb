@@ -1,5 +1,6 @@
 ' Stand-in for the grid's double-click and drag events (Infragistics UltraWinGrid): a double click
-' on a data cell raises DoubleClickCell and DoubleClickRow, on a column header DoubleClickHeader;
+' on a data cell (also one in edit mode) raises DoubleClickCell and DoubleClickRow, on a row selector
+' DoubleClickRow, on a column header DoubleClickHeader;
 ' dragging the selected rows raises SelectionDrag; the Excel exporter's cell events.
 Imports System.ComponentModel
 
@@ -44,7 +45,37 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim cell = CellAt(e.RowIndex, e.ColumnIndex)
             If cell Is Nothing Then Return
             RaiseEvent DoubleClickCell(Me, New DoubleClickCellEventArgs(cell))
-            RaiseEvent DoubleClickRow(Me, New DoubleClickRowEventArgs(cell.Row))
+            RaiseDoubleClickRow(e.RowIndex)
+        End Sub
+
+        Private Sub View_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles _view.MouseDoubleClick
+            Dim hit = _view.HitTest(e.X, e.Y)
+            Dim line = LineAt(hit.RowIndex)
+            If hit.Type = DataGridViewHitTestType.RowHeader AndAlso line IsNot Nothing AndAlso line.Kind = LineKind.Data Then RaiseDoubleClickRow(hit.RowIndex)
+        End Sub
+
+        ''' <summary>The handlers act on the selected rows, so the row double-clicked is selected.</summary>
+        Private Sub RaiseDoubleClickRow(ByVal index As Integer)
+            If Not _view.Rows(index).Selected Then
+                _view.ClearSelection()
+                _view.Rows(index).Selected = True
+            End If
+            RaiseEvent DoubleClickRow(Me, New DoubleClickRowEventArgs(_lines(index).Row))
+        End Sub
+
+        Private Sub View_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles _view.EditingControlShowing
+            RemoveHandler e.Control.MouseDown, AddressOf EditingControl_MouseDown
+            AddHandler e.Control.MouseDown, AddressOf EditingControl_MouseDown
+        End Sub
+
+        ''' <summary>A cell in edit mode takes the clicks: its double click, or a click soon after the
+        ''' click that began the edit, is a double click on the cell.</summary>
+        Private Sub EditingControl_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+            Dim soon = (Date.Now - _editClicked).TotalMilliseconds <= SystemInformation.DoubleClickTime
+            _editClicked = Date.MinValue
+            If (e.Clicks = 2 OrElse soon) AndAlso _view.CurrentCell IsNot Nothing Then
+                View_CellDoubleClick(_view, New DataGridViewCellEventArgs(_view.CurrentCell.ColumnIndex, _view.CurrentCell.RowIndex))
+            End If
         End Sub
 
         Private Sub View_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles _view.MouseMove

@@ -18,6 +18,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private _viewDirty As Boolean
         Private _editCell As UltraGridCell
         Private _editText As String
+        Private _editClicked As Date
         Private _columnOffset As Integer
 
         Public Event AfterSortChange(ByVal sender As Object, ByVal e As BandEventArgs)
@@ -276,7 +277,10 @@ Namespace Infragistics.Win.UltraWinGrid
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse _view.ReadOnly Then Return
             Dim line = LineAt(e.RowIndex)
             Dim column = ColumnAt(line, e.ColumnIndex)
-            If column IsNot Nothing AndAlso CanEdit(column) AndAlso Not column.IsCheckBox Then _view.BeginEdit(True)
+            If column IsNot Nothing AndAlso CanEdit(column) AndAlso Not column.IsCheckBox Then
+                _editClicked = Date.Now
+                _view.BeginEdit(True)
+            End If
         End Sub
 
         Private Sub View_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles _view.CellBeginEdit
