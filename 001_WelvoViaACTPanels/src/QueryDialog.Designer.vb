@@ -78,6 +78,7 @@ Partial Class QueryDialog
         '
         'btnOK
         '
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.None
         Me.btnOK.Location = New System.Drawing.Point(608, 5)
         '
         'btnCancel

@@ -52,6 +52,10 @@ Partial Class UpdateFields
         '
         Me.Panel2.Location = New System.Drawing.Point(0, 321)
         '
+        'btnOK
+        '
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.None
+        '
         'pnlMain
         '
         Me.pnlMain.Controls.Add(Me.grpUsers)

@@ -442,6 +442,7 @@ Public Class UpdateFields
                 Next
             End If
         End If
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Function GetSelectedField() As ComponentModel.DBFieldDescriptor

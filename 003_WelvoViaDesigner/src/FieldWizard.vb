@@ -42,6 +42,8 @@ Public Class FieldWizard
     End Sub
 
     Protected Overrides Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' OK closes the wizard unless this is None; the base handler sets OK when all went well.
+        DialogResult = DialogResult.None
         Dim fd As FieldDescriptor
         If Field Is Nothing Then
             fd = CustomTable.AddField(txtName.Text, txtName.Text, txtName.Text, CType(CInt(cboType.SelectedItem), FieldDataType), False)

@@ -31,6 +31,8 @@ Public Class TableWizard
     End Sub
 
     Protected Overrides Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' OK closes the wizard unless this is None; the base handler sets OK when all went well.
+        DialogResult = DialogResult.None
         If CustomTable Is Nothing Then
             Dim parents As ParentEntity
             If chkContact.Checked Then parents = parents Or ParentEntity.Contact

@@ -739,10 +739,9 @@ Public Class AdvancedQuery
 
         'Ensure the query is valid
         If Not QueryItems.IsQueryValid Then
-            ' btnOK's DialogResult is OK in the designer. Resetting it to None here keeps the
-            ' dialog open while the query is invalid.
-            Me.DialogResult = Windows.Forms.DialogResult.None
             MsgBox("Your query is invalid.  You must fix your query before attempting to click OK.")
+        Else
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -18,7 +18,7 @@ Namespace Act.Shared.Windows.Forms
         Private ReadOnly pnlTitle As New Panel With {.Dock = DockStyle.Top, .Height = 40, .BackColor = Color.White}
         Private ReadOnly lblTitle As New Label With {.Dock = DockStyle.Fill, .Font = New Font(FontFamily.GenericSansSerif, 14), .TextAlign = ContentAlignment.MiddleLeft}
         Protected WithEvents pnlFooter As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-        Protected WithEvents btnOK As New Button With {.Text = "OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23), .DialogResult = DialogResult.OK}
+        Protected WithEvents btnOK As New Button With {.Text = "OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23)}
         Protected WithEvents btnCancel As New Button With {.Text = "Cancel", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .Size = New Size(75, 23), .DialogResult = DialogResult.Cancel}
 
         Public Sub New()
@@ -95,8 +95,29 @@ Namespace Act.Shared.Windows.Forms
             btnOK.Location = New Point(If(btnCancel.Visible, pnlFooter.Width - 165, pnlFooter.Width - 85), 6)
         End Sub
 
+        ' Mono closes a modal form as soon as its DialogResult is set, so OK's result is held while
+        ' its Click is handled (a handler sets None to keep the dialog open) and set after it.
+        Private Clicking As Boolean
+        Private Result As DialogResult
+
+        Public Shadows Property DialogResult As DialogResult
+            Get
+                Return If(Clicking, Result, MyBase.DialogResult)
+            End Get
+            Set(ByVal value As DialogResult)
+                If Clicking Then Result = value Else MyBase.DialogResult = value
+            End Set
+        End Property
+
         Private Sub OK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-            btnOK_Click(sender, e)
+            Clicking = True
+            Result = DialogResult.OK
+            Try
+                btnOK_Click(sender, e)
+            Finally
+                Clicking = False
+            End Try
+            If Result <> DialogResult.None Then DialogResult = Result
         End Sub
 
         Private Sub Cancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
@@ -106,7 +127,7 @@ Namespace Act.Shared.Windows.Forms
         ''' <summary>Closes the dialog with OK.</summary>
         Protected Overridable Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs)
             DialogResult = DialogResult.OK
-            Close()
+            If Not Modal Then Close()
         End Sub
 
         Protected Overridable Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs)

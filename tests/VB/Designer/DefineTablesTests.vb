@@ -121,10 +121,12 @@ Public Class DefineTablesTests
             Dim names As New Queue(Of String)({"Projects", "", "Projects"})
             Dim stillOpen As New List(Of Boolean)
             d.Add("TableWizard", Sub(w)
+                                     Dim closed As Boolean
+                                     AddHandler w.FormClosed, Sub() closed = True
                                      DesignerDialogs.Find(Of TextBox)(w, "txtName").Text = names.Dequeue
                                      DesignerDialogs.OK(w)
-                                     stillOpen.Add(w.Visible)
-                                     If w.Visible Then w.Close()
+                                     stillOpen.Add(Not closed)
+                                     If Not closed Then w.Close()
                                  End Sub)
             d.Add("DefineFields", Sub(f)
                                       For i As Integer = 1 To 3

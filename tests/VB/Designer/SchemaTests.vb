@@ -84,11 +84,16 @@ Public Class SchemaTests
             ImportTests.MakeProjects(s)
             Dim file As String = Path.Combine(s.Folder, "Demo Export.draravan.xml")
             For Each name As String In {"", file}
+                Dim closed As Boolean = False, stayedOpen As Boolean = False
                 DefineFieldsLink(s, "lnkExportSchema", "ExportSchema", Sub(f)
+                                                                          AddHandler f.FormClosed, Sub() closed = True
                                                                           DesignerDialogs.Find(Of TextBox)(f, "txtFileName").Text = name
                                                                           DesignerDialogs.OK(f)
+                                                                          stayedOpen = Not closed
+                                                                          If stayedOpen Then f.Close()
                                                                       End Sub)
                 Assert.Equal(If(name = "", {"You must enter a filename before you can save."}, {}), s.Messages)
+                Assert.Equal(name = "", stayedOpen)
             Next
 
             Dim log As String = ""

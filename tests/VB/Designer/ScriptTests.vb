@@ -25,13 +25,16 @@ Public Class ScriptTests
 
     ''' <summary>
     ''' Writes Code in the editor and clicks OK; returns the compiler's errors that the editor lists
-    ''' (it then stays open, and is closed here).
+    ''' while it stays open (it is then closed here).
     ''' </summary>
     Private Shared Function Compile(ByVal Editor As Form, ByVal Code As String) As List(Of String)
         Write(Editor, Code)
+        Dim closed As Boolean
+        AddHandler Editor.FormClosed, Sub() closed = True
         DesignerDialogs.OK(Editor)
+        If closed Then Return New List(Of String)
         Dim errors As List(Of String) = DesignerDialogs.Find(Of ListView)(Editor, "ListView1").Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " @" & i.SubItems(1).Text).ToList
-        If Editor.DialogResult = DialogResult.None Then Editor.Close()
+        Editor.Close()
         Return errors
     End Function
 

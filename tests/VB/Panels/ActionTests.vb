@@ -177,16 +177,17 @@ Public Class ActionTests
     Public Sub AnEmptyAmountShowsItsMessageAndKeepsTheDialogOpen()
         Dim Start As Date = Activity("Integration review").StartTime
         Dim Style As ACTUltraListControl = List(New ActivityInfo With {.UserNames = Everyone})
-        Dim StillOpen As Boolean, Messages As String() = Nothing
+        Dim StillOpen As Boolean, Closed As Boolean, Messages As String() = Nothing
         Using d As New DialogDriver(Sub(f)
                                         If Not TypeOf f Is UpdateFields Then Exit Sub
+                                        AddHandler f.FormClosed, Sub() Closed = True
                                         Relative(f, "")
                                         ' The message box opens inside this handler: a driver of its own answers it.
                                         Using Inner As New DialogDriver
                                             Find(Of Button)(f, "btnOK").PerformClick()
                                             Messages = Inner.Messages.ToArray
                                         End Using
-                                        StillOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                                        StillOpen = Not Closed
                                         Find(Of Button)(f, "btnCancel").PerformClick()
                                     End Sub)
             RightClick(Style, "Details", "Reschedule Activity", "Review the API integration plan")

@@ -110,9 +110,10 @@ Public Class QueryDialogTests
     <Fact>
     Public Sub AnInvalidQueryShowsItsMessageAndTheDialogStaysOpen()
         Dim Panel As BasePanel = ActionTests.OnDashboard(New CompanyQueryInfo, New ACTUltraListControl)
-        Dim StillOpen As Boolean, Messages As String() = Nothing
+        Dim StillOpen As Boolean, Closed As Boolean, Messages As String() = Nothing
         Using d As New DialogDriver(Sub(f)
                                         If Not TypeOf f Is QueryDialog Then Exit Sub
+                                        AddHandler f.FormClosed, Sub() Closed = True
                                         AddLine(f, "Industry", "Equal To", "Food", "And")
                                         LineMenu(f, 0, "mnuAddlp")
                                         ' The message box opens inside this handler: a driver of its own answers it.
@@ -120,7 +121,7 @@ Public Class QueryDialogTests
                                             ActionTests.Find(Of Button)(f, "btnOK").PerformClick()
                                             Messages = Inner.Messages.ToArray
                                         End Using
-                                        StillOpen = f.Visible AndAlso f.DialogResult = DialogResult.None
+                                        StillOpen = Not Closed
                                         f.DialogResult = DialogResult.Cancel
                                     End Sub)
             Preferences(Panel)

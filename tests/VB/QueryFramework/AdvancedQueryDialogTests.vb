@@ -59,6 +59,33 @@ Public Class AdvancedQueryDialogTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OKOnAnInvalidQueryKeepsTheModalDialogOpenWithItsLineAndClosesItWithOKOnceTheQueryIsFixed()
+        Dim line As QueryItem = Demo.Line("CONTACT", "City", "Equals", "Boston")
+        line.LParenthesis = "(("
+        line.RParenthesis = ")"
+        Dim contacts As New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT CONTACT.* FROM CONTACT", .FinalSQL = "SELECT CONTACT.* FROM CONTACT"}
+        Demo.Engine.BaseQueries.Add(contacts)
+        Dim closed As Boolean, linesKept As Integer = -1
+        Dim steps As Action(Of Form) = Sub(f)
+                                           If Not TypeOf f Is AdvancedQuery Then Return
+                                           AddHandler f.FormClosed, Sub() closed = True
+                                           Find(Of ComboBox)(f, "cboQueries").SelectedItem = contacts
+                                           CType(f, AdvancedQuery).QueryItems.Add(line)
+                                           f.BeginInvoke(Sub()
+                                                             Find(Of Button)(f, "btnOK").PerformClick()
+                                                             If Not closed Then linesKept = CType(f, AdvancedQuery).QueryItems.Count
+                                                             line.LParenthesis = "("
+                                                             Find(Of Button)(f, "btnOK").PerformClick()
+                                                         End Sub)
+                                       End Sub
+        Using dialog As New AdvancedQuery(Demo.Engine), driver As New DialogDriver(steps)
+            Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+            Assert.Equal({"Your query is invalid.  You must fix your query before attempting to click OK."}, driver.Messages)
+            Assert.Equal(1, linesKept)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("CONTACT", "ID/Status", "Customer, Prospect, Vendor, Partner")>
     <InlineData("ACTIVITY", "Activity Type", "Call, Meeting, To-do, Personal Activity")>
