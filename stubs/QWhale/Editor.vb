@@ -73,6 +73,7 @@ Namespace QWhale.Editor
 
         Public Sub New()
             Multiline = True
+            AcceptsReturn = True
             ScrollBars = ScrollBars.Both
             WordWrap = False
             AcceptsTab = True
