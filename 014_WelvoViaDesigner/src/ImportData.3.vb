@@ -90,7 +90,9 @@ Partial Public Class ImportData
             Else
                 Try
                     ' A malformed connection string throws ArgumentException here, and only its
-                    ' message is shown. Fill opens and closes the connection itself.
+                    ' message is shown. Fill opens and closes the connection itself. Mono has no OLE DB;
+                    ' an OleDb object made there ends the program when it is finalized.
+                    If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
                     Dim clnConnection As New OleDbConnection(txtConnectionString.Text)
                     Dim oddaOLE As New OleDbDataAdapter(txtSelectStatement.Text, clnConnection)
                     Try

@@ -102,6 +102,8 @@ Partial Public Class ImportData
                     Dim con As System.Data.OleDb.OleDbConnection
                     Dim da As System.Data.OleDb.OleDbDataAdapter
                     Try
+                        ' Mono has no OLE DB; an OleDb object made there ends the program when it is finalized.
+                        If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
                         con = New System.Data.OleDb.OleDbConnection(txtConnectionString.Text)
                         da = New System.Data.OleDb.OleDbDataAdapter(txtSelectStatement.Text, con)
                         Try

@@ -802,6 +802,8 @@ Public Class ImportHelper
            & System.IO.Path.GetDirectoryName(strFileName) & "\;Extended Properties=""text;HDR=Yes;FMT=Delimited"""
 
         Try
+            ' Mono has no OLE DB; an OleDb object made there ends the program when it is finalized.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
             ' Open a connection.
             Dim objConn As New System.Data.OleDb.OleDbConnection(strConnString)
 
