@@ -60,6 +60,10 @@ Namespace Act.Framework.ComponentModel
             End Get
         End Property
 
+        Public Overrides Function ToString() As String
+            Return _DisplayName
+        End Function
+
         Public Overrides ReadOnly Property PropertyType As Type
             Get
                 Select Case PhysicalDataType
