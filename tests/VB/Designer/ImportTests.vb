@@ -15,7 +15,8 @@ Public Class ImportTests
         "Warehouse Audit,800,david@northwind.example" & vbLf &
         """Cloud Migration, Phase 1"",5000,priya@summit.example" & vbLf &
         "Menu Redesign,300,emma@blueharbor.example" & vbLf &
-        "Partner Portal,2500,sofia@rossi.example" & vbLf
+        "Partner Portal,2500,sofia@rossi.example" & vbLf &
+        "Lost Project,100,nobody@nowhere.example" & vbLf
 
     ''' <summary>
     ''' Makes the Projects table (linked to contacts; Project Name, Budget, a Status pick list and an Owner ID
@@ -79,7 +80,8 @@ Public Class ImportTests
                                     DesignerDialogs.Find(Of Button)(w, "btnAddContactMatch").PerformClick()
                                     Dim match As ImportHelper.DataMapItem = CType(DesignerDialogs.Find(Of UltraGrid)(w, "GridContactMatch").Rows(0).ListObject, ImportHelper.DataMapItem)
                                     match.SourceField = "Email"
-                                    match.ACTField = DesignerDialogs.Find(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(w, "cboMatchContactFields").Items.Cast(Of Infragistics.Win.ValueListItem).Select(Function(i) CType(i.DataValue, ComponentModel.PropertyDescriptor)).Single(Function(p) p.DisplayName = "E-mail")
+                                    ' The field as the list shows it.
+                                    match.ACTField = CType(DesignerDialogs.Find(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(w, "cboMatchContactFields").Items.Cast(Of Infragistics.Win.ValueListItem).Single(Function(i) i.DisplayText = "E-mail").DataValue, ComponentModel.PropertyDescriptor)
                                     nxt.PerformClick()
                                     Dim fields As List(Of Object) = DesignerDialogs.Find(Of Infragistics.Win.UltraWinEditors.UltraComboEditor)(w, "cboMapFieldDescriptors").Items.Cast(Of Infragistics.Win.ValueListItem).Select(Function(i) i.DataValue).ToList
                                     For Each r As UltraGridRow In DesignerDialogs.Find(Of UltraGrid)(w, "gridMap").Rows
@@ -135,7 +137,11 @@ Public Class ImportTests
             Assert.Equal({"Cloud Migration, Phase 1|5000|priya@summit.example", "Harbor Website|1200|laura@northwind.example", "Menu Redesign|300|emma@blueharbor.example",
                           "Partner Portal|2500|sofia@rossi.example", "Warehouse Audit|800|david@northwind.example"},
                          rows.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
-            Assert.Contains("New records: 5", IO.File.ReadAllText(LogFile()))
+            Dim first As String = IO.File.ReadAllText(LogFile())
+            Assert.Contains("New records: 5", first)
+            ' The row whose e-mail no contact has.
+            Assert.Contains("No matching records found for this row.", first)
+            Assert.Contains("No main entity found: 1", first)
 
             RunWizard(s, file, True)
             Assert.Equal(5, DesignerDialogs.Sql(s, "SELECT ID FROM TBL_CUST_PROJECTS").Rows.Count)
@@ -201,6 +207,29 @@ Public Class ImportTests
             d.RunMenu(s, "File/DesignerImport")
             Assert.Equal({"You must create match rules"}, s.Messages)
             Assert.Equal("Match", page)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnotherDataSourceShowsTheCodesMessageAndTheWizardStaysOnItsPage()
+        Dim file As String = Nothing
+        Using s As DesignerSession = ProjectsSession(file)
+            Dim page As String = ""
+            Dim d As New DesignerDialogs
+            d.Add("ImportData", Sub(w)
+                                    Dim nxt As Button = DesignerDialogs.Find(Of Button)(w, "btnNext")
+                                    nxt.PerformClick()
+                                    DesignerDialogs.Find(Of RadioButton)(w, "optOtherDataSource").Checked = True
+                                    DesignerDialogs.Find(Of TextBox)(w, "txtConnectionString").Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & s.Folder
+                                    DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
+                                    nxt.PerformClick()
+                                    page = DesignerDialogs.Find(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(w, "tabMain").SelectedTab.Text
+                                    DesignerDialogs.Find(Of Button)(w, "btnClose").PerformClick()
+                                End Sub)
+            d.RunMenu(s, "File/DesignerImport")
+            ' Mono has no OLE DB: the wizard makes no OleDb object there (its finalizer would end the program).
+            Assert.Equal({"Invalid data source or select statement.  Operation is not supported on this platform."}, s.Messages)
+            Assert.Equal("DataSource", page)
         End Using
     End Sub
 
