@@ -826,15 +826,7 @@ Public Class CustomTable
 
       '11.0/5.4 - Change imageFields to attachments
       Select Case FieldDataType
-        Case MetaDataManager.FieldDataTypes.Image
-          FieldDataType = FieldDataType.Attachment
-        Case MetaDataManager.FieldDataTypes.Image120
-          FieldDataType = FieldDataType.Attachment
-        Case MetaDataManager.FieldDataTypes.Image75
-          FieldDataType = FieldDataType.Attachment
-        Case MetaDataManager.FieldDataTypes.Image75_ActProperty
-          FieldDataType = FieldDataType.Attachment
-        Case MetaDataManager.FieldDataTypes.Image75_CalendarEventCategory
+        Case MetaDataManager.FieldDataTypes.Picture
           FieldDataType = FieldDataType.Attachment
       End Select
 

@@ -109,9 +109,9 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
                         If Date.TryParse(Value, dt) Then
                             fld.SetValue(Component, dt)
                         End If
-                    Case MetaDataManager.FieldDataTypes.Integer
+                    Case MetaDataManager.FieldDataTypes.Number
                         fld.SetValue(Component, CInt(Value))
-                    Case MetaDataManager.FieldDataTypes.Boolean
+                    Case MetaDataManager.FieldDataTypes.YesNo
                         fld.SetValue(Component, CBool(Value))
                     Case Else
                         fld.SetValue(Component, CStr(Value))

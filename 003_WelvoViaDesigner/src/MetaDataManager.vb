@@ -1300,32 +1300,6 @@ Public Class MetaDataManager
     Contact = 103
     Company = 104
     Group = 105
-
-    ' The names other parts of the Designer give the same types.
-    [Boolean] = YesNo
-    Text = Character
-    [String] = Character
-    BulletedList = Character
-    CheckedListBox = Character
-    ComboBox = Character
-    GroupBy = Character
-    HTML = Memo
-    [Integer] = Number
-    Integer_32 = Number
-    NumberData = Number
-    Money = Currency
-    FinancialNumeric_20_2 = Currency
-    Percent = [Decimal]
-    Numeric_15_7 = [Decimal]
-    Day = [Date]
-    DateAndTime = DateTime
-    DayandTime = DateTime
-    TimeList = Time
-    Image = Picture
-    Image120 = Picture
-    Image75 = Picture
-    Image75_ActProperty = Picture
-    Image75_CalendarEventCategory = Picture
   End Enum
 
   ''' <summary>The column types that field controls check values by, as the field types they are.</summary>

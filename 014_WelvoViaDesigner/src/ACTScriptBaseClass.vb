@@ -232,7 +232,7 @@ Public Class ACTScriptBaseClass : Implements IACTScript
                     TheField.SetValue(Component, Nothing)
                 Else
                     Select Case TheField.ACTFieldType
-                        Case MetaDataManager.FieldDataTypes.Currency, MetaDataManager.FieldDataTypes.Percent
+                        Case MetaDataManager.FieldDataTypes.Currency, MetaDataManager.FieldDataTypes.Decimal
                             ' A value that cannot convert to the field's type throws here; only
                             ' Update failures are wrapped below.
                             TheField.SetValue(Component, CType(Value, Decimal))
@@ -242,9 +242,9 @@ Public Class ACTScriptBaseClass : Implements IACTScript
                             ' field is left unchanged without an error, but Update below still
                             ' runs when requested.
                             If Date.TryParse(CStr(Value), DateValue) Then TheField.SetValue(Component, DateValue)
-                        Case MetaDataManager.FieldDataTypes.Integer
+                        Case MetaDataManager.FieldDataTypes.Number
                             TheField.SetValue(Component, CType(Value, Integer))
-                        Case MetaDataManager.FieldDataTypes.Boolean
+                        Case MetaDataManager.FieldDataTypes.YesNo
                             TheField.SetValue(Component, CType(Value, Boolean))
                         Case Else
                             TheField.SetValue(Component, CType(Value, String))

@@ -43,9 +43,9 @@ Partial Public Class CSEDataGrid
 				' Left is the default. The numeric cases below override it to right.
 				gridcolumn.Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Left
 				Select Case c.ACTFieldType
-					Case MetaDataManager.FieldDataTypes.Text
+					Case MetaDataManager.FieldDataTypes.Character
 						gridcolumn.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.TextBox
-					Case MetaDataManager.FieldDataTypes.DateAndTime
+					Case MetaDataManager.FieldDataTypes.DateTime
 						gridcolumn.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.DateTime
 					Case MetaDataManager.FieldDataTypes.YesNo
 						gridcolumn.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox
@@ -68,7 +68,7 @@ Partial Public Class CSEDataGrid
 						gridcolumn.Header.Appearance.TextHAlign = Infragistics.Win.HAlign.Right
 					Case MetaDataManager.FieldDataTypes.Memo
 						gridcolumn.CellMultiLine = Infragistics.Win.DefaultableBoolean.True
-					Case MetaDataManager.FieldDataTypes.HTML
+					Case MetaDataManager.FieldDataTypes.Memo
 						gridcolumn.Style = Infragistics.Win.UltraWinGrid.ColumnStyle.HTMLUIElement
 					Case Else
 						If c.IsActivityField _

@@ -156,13 +156,13 @@ Public Class Calculation
                             ' are always updated.
                             If String.IsNullOrEmpty(ExistingResult) OrElse ExistingResult <> ChildCount Then
                                 Select Case ResultField.ACTFieldType
-                                    Case MetaDataManager.FieldDataTypes.Integer_32
+                                    Case MetaDataManager.FieldDataTypes.Number
                                         ResultField.FieldDescriptor.SetValue(Parent, ChildCount)
 
-                                    Case MetaDataManager.FieldDataTypes.FinancialNumeric_20_2
+                                    Case MetaDataManager.FieldDataTypes.Currency
                                         ResultField.FieldDescriptor.SetValue(Parent, ChildCount)
 
-                                    Case MetaDataManager.FieldDataTypes.Numeric_15_7
+                                    Case MetaDataManager.FieldDataTypes.Decimal
 
                                         ResultField.FieldDescriptor.SetValue(Parent, ChildCount)
                                 End Select
@@ -173,16 +173,16 @@ Public Class Calculation
                         Case Operations.Sum
                             If String.IsNullOrEmpty(ExistingResult) OrElse ExistingResult <> Result Then
                                 Select Case ResultField.ACTFieldType
-                                    Case MetaDataManager.FieldDataTypes.Integer_32
+                                    Case MetaDataManager.FieldDataTypes.Number
                                         ' CInt rounds half to even, so a sum of 2.5 is stored as 2
                                         ' and 3.5 as 4. A sum outside the Int32 range throws, and
                                         ' that is caught and logged below.
                                         ResultField.FieldDescriptor.SetValue(Parent, CInt(Result))
 
-                                    Case MetaDataManager.FieldDataTypes.FinancialNumeric_20_2
+                                    Case MetaDataManager.FieldDataTypes.Currency
                                         ResultField.FieldDescriptor.SetValue(Parent, CDec(Result))
 
-                                    Case MetaDataManager.FieldDataTypes.Numeric_15_7
+                                    Case MetaDataManager.FieldDataTypes.Decimal
 
                                         ResultField.FieldDescriptor.SetValue(Parent, CDec(Result))
                                 End Select

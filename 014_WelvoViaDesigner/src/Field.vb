@@ -1020,7 +1020,7 @@ Public Class Field
                     ' the field unchanged, and no error is raised.
                     If Date.TryParse(value, dte) Then FieldDescriptor.SetValue(component, dte)
 
-                Case MetaDataManager.FieldDataTypes.Integer
+                Case MetaDataManager.FieldDataTypes.Number
                     ' CInt rounds halves to even, so "12.5" gives 12 and "13.5" gives 14. Input
                     ' that cannot convert throws before the cache is touched.
                     FieldDescriptor.SetValue(component, CInt(value))

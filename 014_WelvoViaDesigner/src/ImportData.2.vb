@@ -66,7 +66,7 @@ Partial Public Class ImportData
                 If CFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Date AndAlso _
                 CFD.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime AndAlso _
                 CFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Time AndAlso _
-                CFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Boolean Then
+                CFD.ACTFieldType <> MetaDataManager.FieldDataTypes.YesNo Then
                     cboMatchContactFields.Items.Add(CFD)
                 End If
             Next
@@ -80,7 +80,7 @@ Partial Public Class ImportData
                 If GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Date AndAlso _
                 GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime AndAlso _
                 GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Time AndAlso _
-                GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Boolean Then
+                GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.YesNo Then
                     cboMatchCompanyFields.Items.Add(GFD)
                 End If
             Next
@@ -94,7 +94,7 @@ Partial Public Class ImportData
                 If GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Date AndAlso _
                 GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime AndAlso _
                 GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Time AndAlso _
-                GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.Boolean Then
+                GFD.ACTFieldType <> MetaDataManager.FieldDataTypes.YesNo Then
                     cboMatchGroupFields.Items.Add(GFD)
                 End If
             Next
@@ -108,7 +108,7 @@ Partial Public Class ImportData
                 If OFDs.ACTFieldType <> MetaDataManager.FieldDataTypes.Date AndAlso _
                 OFDs.ACTFieldType <> MetaDataManager.FieldDataTypes.DateTime AndAlso _
                 OFDs.ACTFieldType <> MetaDataManager.FieldDataTypes.Time AndAlso _
-                OFDs.ACTFieldType <> MetaDataManager.FieldDataTypes.Boolean Then
+                OFDs.ACTFieldType <> MetaDataManager.FieldDataTypes.YesNo Then
                     cboMatchOpportunityFields.Items.Add(OFDs)
                 End If
             Next

@@ -547,17 +547,17 @@ Public Class ImportHelper
                                         'Now go through the list of datamap items
                                         If Not dmi.ACTField Is Nothing AndAlso dmi.ACTField.Name <> "-None" AndAlso (dmi.ACTField.DisplayName <> "Contact" AndAlso dmi.ACTField.DisplayName <> "Company" AndAlso dmi.ACTField.DisplayName <> "Group" AndAlso dmi.ACTField.DisplayName <> "Opportunity") Then
                                             Select Case CType(dmi.ACTField, Field).ACTFieldType
-                                                Case FieldDataTypes.String, FieldDataTypes.Text, FieldDataTypes.BulletedList, FieldDataTypes.CheckedListBox, FieldDataTypes.ComboBox, FieldDataTypes.TimeList, FieldDataTypes.GroupBy
+                                                Case FieldDataTypes.Character, FieldDataTypes.Time
                                                     Dim v = GetString(dr, dmi.SourceField).ToString
                                                     If UpdateRecord(csr, dmi.ACTField.Name, v) Then SomethingChanged = True
-                                                Case FieldDataTypes.Integer
+                                                Case FieldDataTypes.Number
                                                     ' A null source becomes 0. Converting the Double to
                                                     ' Integer rounds to the nearest even number (2.5
                                                     ' becomes 2, 3.5 becomes 4), and a value out of
                                                     ' range throws, which the field's Catch logs.
                                                     Dim v As Object = CType(GetNumber(dr, dmi.SourceField), Integer)
                                                     If UpdateRecord(csr, dmi.ACTField.Name, v) Then SomethingChanged = True
-                                                Case FieldDataTypes.Decimal, FieldDataTypes.Money
+                                                Case FieldDataTypes.Decimal, FieldDataTypes.Currency
                                                     Dim v As Object = CType(GetNumber(dr, dmi.SourceField), Decimal)
                                                     If UpdateRecord(csr, dmi.ACTField.Name, v) Then SomethingChanged = True
                                                 Case FieldDataTypes.Date, FieldDataTypes.DateTime, FieldDataTypes.Time
@@ -568,7 +568,7 @@ Public Class ImportHelper
                                                     If Date.TryParse(dr(dmi.SourceField).ToString, v) Then
                                                         If UpdateRecord(csr, dmi.ACTField.Name, v) Then SomethingChanged = True
                                                     End If
-                                                Case FieldDataTypes.Boolean
+                                                Case FieldDataTypes.YesNo
                                                     ' A null source is written as False.
                                                     Dim v As Object = GetBoolean(dr, dmi.SourceField)
                                                     If UpdateRecord(csr, dmi.ACTField.Name, v) Then SomethingChanged = True

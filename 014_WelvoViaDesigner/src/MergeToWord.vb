@@ -693,13 +693,13 @@ Partial Public Class MergeToWord
         End If
 
         Select Case CType(Field.ACTFieldType, MetaDataManager.FieldDataTypes)
-            Case MetaDataManager.FieldDataTypes.Decimal, MetaDataManager.FieldDataTypes.NumberData
+            Case MetaDataManager.FieldDataTypes.Decimal, MetaDataManager.FieldDataTypes.Number
                 value = FormatNumber(Field, value)
 
             Case MetaDataManager.FieldDataTypes.Currency
                 value = FormatCurrency(Field, value)
 
-            Case MetaDataManager.FieldDataTypes.Day
+            Case MetaDataManager.FieldDataTypes.Date
                 Dim x As Date
                 If Not Date.TryParse(value, x) Then
                     value = ""
@@ -707,7 +707,7 @@ Partial Public Class MergeToWord
                     value = x.ToShortDateString
                 End If
 
-            Case MetaDataManager.FieldDataTypes.DayandTime
+            Case MetaDataManager.FieldDataTypes.DateTime
                 Dim x As Date
                 If Not Date.TryParse(value, x) Then
                     value = ""
