@@ -3,8 +3,9 @@
 ' and a TBL_SYSFIELD row; creating a custom sub-entity creates a real table with a TBL_SYSENTITY row
 ' and its key and date fields; deleting either drops them. Each change rebuilds the reporting views
 ' (EXEC PRC_REPORT_MAKE_OLEDBVIEWS). A character field's length is kept in its PHYDATATYPE
-' (NVARCHAR(n)); its pick list in PICKLISTID; its access type (field security) in ACCESSTYPE; whether it
-' may be left empty (required) in ALLOWEMPTY.
+' (NVARCHAR(n)); its pick list in PICKLISTID (whether it limits to the list in the list's
+' LIMITTOLIST); its access type (field security) in ACCESSTYPE; whether it may be left empty
+' (required) in ALLOWEMPTY.
 Imports System.ComponentModel
 Imports System.Text.RegularExpressions
 Imports Act.Framework.ComponentModel
@@ -161,7 +162,7 @@ Namespace Act.Framework.Database
             Dim size As Match = Regex.Match(CStr(Row("PHYDATATYPE")), "\((\d+)\)")
             If size.Success Then Properties(FieldProperty.Length) = New LengthAttribute(CInt(size.Groups(1).Value))
             PickListID = If(Row.IsNull("PICKLISTID"), Nothing, CStr(Row("PICKLISTID")))
-            If PickListID IsNot Nothing Then Properties(FieldProperty.PickList) = New PickListAttribute With {.ListID = PickListID}
+            If PickListID IsNot Nothing Then Properties(FieldProperty.PickList) = New PickListAttribute With {.ListID = PickListID, .IsLimitToList = Not Row.IsNull("LIMITTOLIST") AndAlso CBool(Row("LIMITTOLIST"))}
             AllowEmpty = CBool(Row("ALLOWEMPTY"))
             If Not Row.IsNull("ACCESSTYPE") Then AccessType = CType([Enum].Parse(GetType(MetaData.Column.AccessTypeNum), CStr(Row("ACCESSTYPE"))), MetaData.Column.AccessTypeNum)
             IsSaved = True
@@ -256,7 +257,7 @@ Namespace Act.Framework.Database
         ''' <summary>The fields of the entity of this name (TBL_SYSFIELD.ENTITYNAME).</summary>
         Friend Function GetFieldsOf(ByVal EntityName As String) As FieldDescriptorCollection
             Dim list As New FieldDescriptorCollection
-            For Each row As DataRow In Framework.Query("SELECT * FROM TBL_SYSFIELD WHERE ENTITYNAME = @p0 ORDER BY FIELDID", EntityName).Rows
+            For Each row As DataRow In Framework.Query("SELECT F.*, P.LIMITTOLIST FROM TBL_SYSFIELD F LEFT JOIN TBL_PICKLIST P ON P.PICKLISTID = F.PICKLISTID WHERE F.ENTITYNAME = @p0 ORDER BY F.FIELDID", EntityName).Rows
                 list.Add(New FieldDescriptor(row))
             Next
             Return list
@@ -266,6 +267,7 @@ Namespace Act.Framework.Database
         Public Sub Save(ByVal Field As FieldDescriptor)
             Dim pickList As PickListAttribute = TryCast(Field.Attributes(FieldProperty.PickList), PickListAttribute)
             If pickList IsNot Nothing Then Field.PickListID = If(pickList.PickList Is Nothing, Nothing, pickList.PickList.ID)
+            If pickList IsNot Nothing AndAlso pickList.PickList IsNot Nothing Then Framework.Execute("UPDATE TBL_PICKLIST SET LIMITTOLIST = @p0 WHERE PICKLISTID = @p1", pickList.IsLimitToList, pickList.PickList.ID)
             If Field.IsSaved Then
                 Framework.Execute("UPDATE TBL_SYSFIELD SET DISPLAYNAME = @p0, PHYDATATYPE = @p1, PICKLISTID = @p2, ACCESSTYPE = @p5, ALLOWEMPTY = @p6 WHERE TABLENAME = @p3 AND COLUMNNAME = @p4",
                                   Field.Name, Field.PhysicalType, Field.PickListID, Field.TableName, Field.ColumnName, Field.AccessType.ToString, Field.AllowEmpty)

@@ -26,13 +26,14 @@ Public Class DefineTablesTests
     End Function
 
     ''' <summary>Adds a field through the field wizard as the user fills it.</summary>
-    Private Shared Sub AddField(ByVal Dialogs As DesignerDialogs, ByVal DefineFields As Form, ByVal Name As String, ByVal Type As FieldType, Optional ByVal Length As Integer = 0, Optional ByVal PickList As String = "", Optional ByVal Items As String = "")
+    Private Shared Sub AddField(ByVal Dialogs As DesignerDialogs, ByVal DefineFields As Form, ByVal Name As String, ByVal Type As FieldType, Optional ByVal Length As Integer = 0, Optional ByVal PickList As String = "", Optional ByVal Items As String = "", Optional ByVal LimitToList As Boolean = False)
         Dialogs.Add("FieldWizard", Sub(w)
                                        DesignerDialogs.Find(Of TextBox)(w, "txtName").Text = Name
                                        DesignerDialogs.Find(Of ComboBox)(w, "cboType").SelectedItem = Type
                                        If Length > 0 Then DesignerDialogs.Find(Of NumericUpDown)(w, "nudLength").Value = Length
                                        DesignerDialogs.Find(Of ComboBox)(w, "cboPickList").Text = PickList
                                        DesignerDialogs.Find(Of TextBox)(w, "txtPickListItems").Text = Items
+                                       DesignerDialogs.Find(Of CheckBox)(w, "chkLimitToList").Checked = LimitToList
                                        DesignerDialogs.OK(w)
                                    End Sub)
         DesignerDialogs.Click(DefineFields, "lnkAddField")
@@ -55,10 +56,12 @@ Public Class DefineTablesTests
                                       AddField(d, f, "Project Name", FieldType.Character, Length:=80)
                                       AddField(d, f, "Start Date", FieldType.Date)
                                       AddField(d, f, "Budget", FieldType.Number)
-                                      AddField(d, f, "Status", FieldType.Character, PickList:="Project Status", Items:="Open" & vbCrLf & "Closed")
+                                      AddField(d, f, "Status", FieldType.Character, PickList:="Project Status", Items:="Open" & vbCrLf & "Closed", LimitToList:=True)
                                       Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = DesignerDialogs.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdFields")
                                       Dim shown As List(Of String) = grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Select(Function(r) CType(r.ListObject, Designer.Field).DisplayName).ToList
                                       Assert.Subset(shown.ToHashSet, {"Project Name", "Start Date", "Budget", "Status"}.ToHashSet)
+                                      ' Each field type shows its own name.
+                                      Assert.Equal({"Character", "Date", "Number"}, {"Project Name", "Start Date", "Budget"}.Select(Function(n) grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CType(r.ListObject, Designer.Field).DisplayName = n).Cells("ACTFieldType").Text))
 
                                       d.Add("DefineRelationships", Sub(w)
                                                                        DesignerDialogs.Find(Of ComboBox)(w, "cboParent").SelectedItem = "Contact"
@@ -93,8 +96,10 @@ Public Class DefineTablesTests
             Next
             Assert.Equal({"Open", "Closed"}, DesignerDialogs.Sql(s, "SELECT i.VALUE FROM TBL_SYSFIELD f JOIN TBL_PICKLISTITEM i ON i.PICKLISTID = f.PICKLISTID WHERE f.COLUMNNAME = 'CUST_STATUS' ORDER BY i.ORDINAL").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
             Assert.Equal("NVARCHAR(80)", DesignerDialogs.Sql(s, "SELECT PHYDATATYPE FROM TBL_SYSFIELD WHERE COLUMNNAME = 'CUST_PROJECT_NAME'").Rows(0)(0))
+            Assert.True(CBool(DesignerDialogs.Sql(s, "SELECT p.LIMITTOLIST FROM TBL_SYSFIELD f JOIN TBL_PICKLIST p ON p.PICKLISTID = f.PICKLISTID WHERE f.COLUMNNAME = 'CUST_STATUS'").Rows(0)(0)))
             Dim metadata As String = File.ReadAllText(CStr(s.MetadataManager.MetadataFile).Replace("\", "/"))
             Assert.Contains("<Table Name=""Projects""", metadata)
+            Assert.Contains("PicklistName=""Project Status"" IsLimitToList=""True""", metadata)
             Assert.Contains("<Screen Name=""Project Details""", metadata)
             s.LogOff()
 
