@@ -1,12 +1,13 @@
 ' Stand-in for ACT!'s main window as a person sees it, and for ACT!'s own views in it. The window
 ' shows the menus of its "Connected Menus" command bar (File holds Exit), the tool bar of the view
 ' shown, the nav pane (ACT!'s side bar "NavBar", whose buttons open ACT!'s views and the buttons
-' plug-ins add, over the explorer bar of groups) and the view shown: one of ACT!'s own views or a
-' plug-in's (a control or a form). ACT!'s own views show records plainly: a list view lists the
-' current list of its record type; a detail view shows the current record's fields, those its
-' layout file names (one display name a line) or all of them without one, and saves the text
-' fields changed; the contact detail view adds tabs of the contact's activities, history and notes
-' under a splitter. The activity dialog edits an activity's regarding text, start and end.
+' plug-ins add, over the explorer bar of groups, where the group of ACT!'s view shown is selected)
+' and the view shown: one of ACT!'s own views or a plug-in's (a control or a form). ACT!'s own views
+' show records plainly: a list view lists the current list of its record type; a detail view shows
+' the current record's fields, those its layout file names (one display name a line) or all of them
+' without one, and saves the text fields changed; under a splitter it has the tabs plug-ins add to
+' its layout, and the contact detail view tabs of the contact's activities, history and notes. The
+' activity dialog edits an activity's regarding text, start and end.
 Imports System.ComponentModel
 Imports Act.Framework
 Imports Act.Framework.ComponentModel
@@ -103,6 +104,7 @@ Namespace Act.UI
             Next
             _CurrentView = TryCast(View, IView)
             _CurrentViewName = ViewName
+            If TypeOf View Is RecordView Then NavBar.Groups(CType(View, RecordView).NavGroup).Selected = True
             If _CurrentView IsNot Nothing Then _CurrentView.OnViewActivate()
             RaiseEvent ViewLoaded(Me, New ViewEventArgs(ViewName))
             RaiseEvent CurrentViewChanged(Me, EventArgs.Empty)
@@ -133,6 +135,8 @@ Namespace Act.UI
         Private ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .MultiSelect = False,
                                                         .SelectionMode = DataGridViewSelectionMode.FullRowSelect}
         Protected ReadOnly PanelDetail As New Panel With {.Name = "PanelDetail", .Dock = DockStyle.Fill, .AutoScroll = True}
+        ''' <summary>A detail view's tabs under its fields: ACT!'s own and those plug-ins add to the layout.</summary>
+        Protected ReadOnly Tabs As New TabControl With {.Name = "Tabs", .Dock = DockStyle.Fill}
         Private Records As IList
         Private _Layout As LayoutFileInfo
         Private Filling As Boolean
@@ -156,9 +160,23 @@ Namespace Act.UI
                 AddHandler Grid.SelectionChanged, Sub() If Not Filling AndAlso Grid.CurrentRow IsNot Nothing Then Current = CType(Records(Grid.CurrentRow.Index), EntityRecord)
                 AddHandler Grid.CellDoubleClick, Sub() App.ShowView("Act.UI.I" & Kind & "DetailView")
             Else
-                Controls.Add(PanelDetail)
+                PanelDetail.Dock = DockStyle.Top
+                PanelDetail.Height = 300
+                Controls.AddRange(New Control() {Tabs, New Splitter With {.Name = "Split", .Dock = DockStyle.Top}, PanelDetail})
             End If
         End Sub
+
+        ''' <summary>Places a tab a plug-in adds to the current layout.</summary>
+        Friend Sub AddTab(ByVal Tab As TabPage)
+            If Not IsList Then Tabs.TabPages.Add(Tab)
+        End Sub
+
+        ''' <summary>The nav bar's group of the view's record type (Contacts, Companies...), selected while the view shows.</summary>
+        Friend ReadOnly Property NavGroup As String
+            Get
+                Return If(Kind.EndsWith("y"), Kind.Substring(0, Kind.Length - 1) & "ies", Kind & "s")
+            End Get
+        End Property
 
         Private ReadOnly Property IsList As Boolean
             Get
@@ -338,8 +356,6 @@ Namespace Act.UI
     Friend Class ContactDetailView
         Inherits RecordView
 
-        Private ReadOnly Tabs As New TabControl With {.Name = "Tabs", .Dock = DockStyle.Fill}
-
         ''' <summary>The tabs: name, text, and the table, key, date and text columns and link name of their records.</summary>
         Private Shared ReadOnly TabRecords As String()() = {
             New String() {"activitiesTab", "Activities", "TBL_ACTIVITY", "ACTIVITYID", "STARTTIME", "REGARDING", "ACTIVITY"},
@@ -348,14 +364,10 @@ Namespace Act.UI
 
         Friend Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.IContactDetailView")
-            PanelDetail.Dock = DockStyle.Top
-            PanelDetail.Height = 300
             For Each t As String() In TabRecords
                 Tabs.TabPages.Add(t(0), t(1))
                 Tabs.TabPages(t(0)).Controls.Add(New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False})
             Next
-            Controls.Clear()
-            Controls.AddRange(New Control() {Tabs, New Splitter With {.Name = "Split", .Dock = DockStyle.Top}, PanelDetail})
         End Sub
 
         Public Sub ShowContact(ByVal Contact As Global.Act.Framework.Contacts.Contact)

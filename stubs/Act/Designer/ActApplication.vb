@@ -95,6 +95,7 @@ Namespace Act.UI
             For Each name As String In {"Contacts", "Groups", "Companies", "Opportunities"}
                 NavBar.Groups.Add(name, name)
             Next
+            NavBar.Groups("Contacts").Selected = True
             Controls.Add(NavBar)
             BuildWindow()
         End Sub
@@ -302,11 +303,13 @@ Namespace Act.UI
 
         Friend Sub SetCurrentLayout(ByVal Layout As LayoutFileInfo)
             Layouts(Layout.layoutType) = Layout
-            Tabs.RemoveAll(Function(t) t.IsDisposed)
         End Sub
 
+        ''' <summary>Places the tab in the detail view shown; a tab disposed leaves the view and the list.</summary>
         Public Sub AddTabToCurrentLayout(ByVal Tab As Control)
             Tabs.Add(Tab)
+            AddHandler Tab.Disposed, Sub() Tabs.Remove(Tab)
+            If TypeOf App.CurrentView Is RecordView Then CType(App.CurrentView, RecordView).AddTab(CType(Tab, TabPage))
         End Sub
     End Class
 

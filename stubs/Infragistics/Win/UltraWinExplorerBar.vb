@@ -92,6 +92,7 @@ Namespace Infragistics.Win.UltraWinExplorerBar
 
         Protected Overrides Sub OnAfterSelect(ByVal e As TreeViewEventArgs)
             MyBase.OnAfterSelect(e)
+            ShowContainers()
             Dim item = TryCast(e.Node.Tag, UltraExplorerBarItem)
             If item Is Nothing OrElse e.Action = TreeViewAction.Unknown Then Return
             item.Checked = True

@@ -1,6 +1,7 @@
 ' Stand-in for the explorer bar's groups as hosts and plug-ins add them (Infragistics
 ' UltraWinExplorerBar): a group added by key and text, with its header settings and the container
-' control it shows; the bar's selected group is the group of the selected node.
+' control it shows under the groups while it is selected; the bar's selected group is the group of
+' the selected node.
 Imports System.ComponentModel
 
 Namespace Infragistics.Win.UltraWinExplorerBar
@@ -41,6 +42,21 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     Partial Public Class UltraExplorerBarGroup
         Public ReadOnly Property Settings As New UltraExplorerBarGroupSettings
         Public Property Container As UltraExplorerBarContainerControl
+
+        ''' <summary>Whether the group is the bar's selected group; selecting it selects its header.</summary>
+        Public Property Selected As Boolean
+            Get
+                Return Bar IsNot Nothing AndAlso Bar.SelectedGroup Is Me
+            End Get
+            Set(ByVal value As Boolean)
+                If Bar Is Nothing Then Return
+                If value Then
+                    Bar.SelectedNode = Node
+                ElseIf Selected Then
+                    Bar.SelectedNode = Nothing
+                End If
+            End Set
+        End Property
     End Class
 
     Partial Public Class UltraExplorerBar
@@ -54,6 +70,20 @@ Namespace Infragistics.Win.UltraWinExplorerBar
                 Return Groups.FirstOrDefault(Function(g) g.Node Is node)
             End Get
         End Property
+
+        ''' <summary>A group's container lies under the groups.</summary>
+        Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If TypeOf e.Control Is UltraExplorerBarContainerControl Then e.Control.Dock = DockStyle.Bottom
+            ShowContainers()
+        End Sub
+
+        ''' <summary>Only the selected group's container shows.</summary>
+        Private Sub ShowContainers()
+            For Each g As UltraExplorerBarGroup In Groups
+                If g.Container IsNot Nothing Then g.Container.Visible = g Is SelectedGroup
+            Next
+        End Sub
     End Class
 
 End Namespace

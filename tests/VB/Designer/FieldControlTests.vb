@@ -198,7 +198,8 @@ Public Class FieldControlTests
     Private Shared Function SitesTab(ByVal p As RecordProjects, ByVal Kind As ACTTabPage.EntityTypes) As CSEDataGrid
         p.Session.Run(Sub() p.Session.App.ShowView("Act.UI.I" & Kind.ToString & "DetailView"))
         Assert.True(p.Session.Errors.Count = 0, String.Join(vbLf, p.Session.Errors))
-        Dim tab As ACTTabPage = p.Session.App.UILayoutDesignerManager.Tabs.OfType(Of ACTTabPage).Single(Function(t) Not t.IsDisposed AndAlso t.ParentEntity = Kind)
+        Dim tab As ACTTabPage = RecordTests.ViewTabs(p).OfType(Of ACTTabPage).Single
+        Assert.Equal(Kind, tab.ParentEntity)
         Assert.Equal("Sites", tab.Text)
         Return tab.Controls.OfType(Of CSEDataGrid).Single
     End Function

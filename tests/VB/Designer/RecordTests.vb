@@ -19,9 +19,14 @@ Public Class RecordTests
     End Function
 
     Friend Shared Function TabGrid(ByVal p As RecordProjects) As CSEDataGrid
-        Dim tab As ACTTabPage = p.Session.App.UILayoutDesignerManager.Tabs.OfType(Of ACTTabPage).Single(Function(t) Not t.IsDisposed)
+        Dim tab As ACTTabPage = ViewTabs(p).OfType(Of ACTTabPage).Single
         Assert.Equal("Projects", tab.Text)
         Return tab.Controls.OfType(Of CSEDataGrid).Single
+    End Function
+
+    ''' <summary>The tabs of the detail view shown.</summary>
+    Friend Shared Function ViewTabs(ByVal p As RecordProjects) As TabControl.TabPageCollection
+        Return CType(CType(p.Session.App.CurrentView, Control).Controls.Find("Tabs", False).Single, TabControl).TabPages
     End Function
 
     ''' <summary>The grid's row of this record.</summary>
@@ -29,9 +34,14 @@ Public Class RecordTests
         Return Grid.Grid.Rows.Cast(Of UltraGridRow).Single(Function(r) CType(r.ListObject, Act.Framework.CustomEntities.CustomSubEntity).ID = Record.ID)
     End Function
 
+    ''' <summary>A button or menu item of the grid's tool bar or right-click menu.</summary>
+    Friend Shared Function Item(ByVal Grid As CSEDataGrid, ByVal Name As String) As ToolStripItem
+        Return CType(Grid.GetType.GetProperty(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem)
+    End Function
+
     ''' <summary>Clicks a button or menu item of the grid's tool bar or right-click menu.</summary>
-    Friend Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Item As String)
-        CType(Grid.GetType.GetProperty(Item, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Grid), ToolStripItem).PerformClick()
+    Friend Shared Sub Click(ByVal Grid As CSEDataGrid, ByVal Name As String)
+        Item(Grid, Name).PerformClick()
     End Sub
 
     ''' <summary>The record form's cells.</summary>
@@ -72,6 +82,29 @@ Public Class RecordTests
             Finally
                 If form.Visible Then form.Close()
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheTablesNavBarGroupOpensItsListAndTheViewMenuSelectsIt()
+        Using p As New RecordProjects
+            p.AddProject("Roof", 100, p.Contact("Brown"))
+            p.Projects.ShowListView = True
+            p.LogOnAgain()
+            Dim s As DesignerSession = p.Session, bar As Infragistics.Win.UltraWinExplorerBar.UltraExplorerBar = s.App.NavBar
+            ' The Designer adds the table's group to ACT!'s nav bar once the bar is up.
+            Assert.True(DialogDriver.WaitFor(Function() bar.Groups.Any(Function(g) g.Key = "Projects"), 10))
+            ' A click on the group: the bar's click, then the group selected, as the tree does.
+            s.Run(Sub()
+                      DesignerDialogs.Raise(bar, "OnClick", EventArgs.Empty)
+                      bar.Groups("Projects").Selected = True
+                      DialogDriver.WaitFor(Function() TypeOf s.App.CurrentView Is TableList, 5)
+                  End Sub)
+            Assert.Equal({"Roof"}, Rows(CType(s.App.CurrentView, TableList).Controls.OfType(Of CSEDataGrid).Single))
+            s.App.UIContactManager.ShowDetailView()
+            Assert.True(bar.Groups("Contacts").Selected)
+            s.Run(Sub() s.App.ExecuteCommand("act-ui://com.act/application/menu/View/Projects"))
+            Assert.True(bar.Groups("Projects").Selected)
         End Using
     End Sub
 
@@ -221,6 +254,10 @@ Public Class RecordTests
             Assert.Equal({"Roof"}, Rows(grid))
             p.Session.App.ApplicationState.CurrentContact = chen
             Assert.Equal({"Garden"}, Rows(grid))
+            ' Shown again, the view has its new tab; the old one, disposed, is gone.
+            p.Session.Run(Sub() p.Session.App.ShowView("Act.UI.IContactDetailView"))
+            Assert.Equal({"Garden"}, Rows(TabGrid(p)))
+            Assert.Single(p.Session.App.UILayoutDesignerManager.Tabs)
         End Using
     End Sub
 
