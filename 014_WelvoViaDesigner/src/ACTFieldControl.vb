@@ -191,6 +191,11 @@ Public Class ACTFieldControl
         ' Each control is handed its item through the property: the text and picture controls are
         ' made without it, and the grid fills itself when handed it.
         Control.ControlItem = ControlItem
+        ' The label shows the control item's label text (the field's name unless the screen names another).
+        If ControlItem IsNot Nothing AndAlso Control.Label IsNot Nothing Then
+            _LabelText = ControlItem.LabelText
+            Control.Label.Text = _LabelText
+        End If
         Control.Dock = DockStyle.Fill
         AddHandler Control.ExitField, AddressOf FieldControl_ExitField
         AddHandler Control.Clicked, AddressOf FieldControl_Clicked

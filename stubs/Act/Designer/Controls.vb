@@ -371,10 +371,10 @@ Namespace Act.Framework.Contacts
     End Enum
 
     Partial Public Class ContactManager
-        ''' <summary>What the current user may do with contacts.</summary>
+        ''' <summary>What the current user may do with contacts: a browse user browses, the other roles browse and edit.</summary>
         Public ReadOnly Property ContactPermission As ContactPermission
             Get
-                Return If(Framework.CurrentUser.Role.Name = "Browse", ContactPermission.Browse, ContactPermission.Edit)
+                Return If(Framework.CurrentUser.Role.Name = "Browse", ContactPermission.Browse, ContactPermission.Browse Or ContactPermission.Edit)
             End Get
         End Property
 
@@ -551,6 +551,11 @@ Namespace Act.UI.PickList
 
         ''' <summary>Whether a change is written to the record when the field is left.</summary>
         Public Property PersistChanges As Boolean = True
+
+        ''' <summary>The field keeps the size a layout gives it, auto-sized or not.</summary>
+        Public Overrides Function GetPreferredSize(ByVal proposedSize As Size) As Size
+            Return Size
+        End Function
 
         ''' <summary>Called by the derived control once its parts exist.</summary>
         Protected Sub AfterInit()

@@ -128,6 +128,12 @@ Public Class RecordTests
             ShowContact(p, brown)
             Dim record As Act.Framework.CustomEntities.CustomSubEntity = Nothing
             Dim form As SubEntityForm = RecordForm(p, brown, record)
+            ' Each field shows its name and an input of the screen's width that Admin can type into.
+            For Each cell As ACTFieldControl In Cells(form)
+                Assert.Equal(cell.Field.DisplayName, cell.FieldControl.Label.Text)
+                Assert.Equal(cell.ControlItem.FieldControlWidth, cell.InputControl.Width)
+                Assert.False(CType(cell.InputControl, NuPicklistControl).TextBox.ReadOnly)
+            Next
             Type(form, "Project Name", "Bridge")
             Type(form, "Budget", "250")
             p.Session.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
