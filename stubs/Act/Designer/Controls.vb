@@ -90,6 +90,13 @@ Namespace Act.Shared.Windows.Forms
             End Set
         End Property
 
+        ''' <summary>The title band and footer keep their edges: content docked in the dialog gets the area between them.</summary>
+        Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If pnlTitle.Parent Is Me Then pnlTitle.SendToBack()
+            pnlFooter.SendToBack()
+        End Sub
+
         Private Sub PlaceButtons() Handles pnlFooter.Resize
             btnCancel.Location = New Point(pnlFooter.Width - 85, 6)
             btnOK.Location = New Point(If(btnCancel.Visible, pnlFooter.Width - 165, pnlFooter.Width - 85), 6)

@@ -190,7 +190,10 @@ Public Class DefineTablesTests
                                       Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = DesignerDialogs.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(f, "grdFields")
                                       grid.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Single(Function(r) CType(r.ListObject, Designer.Field).DisplayName = "Budget").Selected = True
                                       d.Add("FieldSecurity", Sub(w)
-                                                                 Dim access As ComboBox = w.Controls.OfType(Of UserControl).Single.Controls.OfType(Of ComboBox).Single
+                                                                 Dim page As UserControl = w.Controls.OfType(Of UserControl).Single
+                                                                 ' The page lies below the dialog's title band.
+                                                                 Assert.Equal(w.Controls.OfType(Of Panel).Single(Function(c) c.Dock = DockStyle.Top).Bottom, page.Top)
+                                                                 Dim access As ComboBox = page.Controls.OfType(Of ComboBox).Single
                                                                  access.SelectedItem = "ReadOnly"
                                                                  DesignerDialogs.OK(w)
                                                              End Sub)
