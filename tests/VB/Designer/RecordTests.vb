@@ -176,7 +176,9 @@ Public Class RecordTests
             Assert.Contains("<ColumnFilter Column=""Project Name""", p.ContactLink.GridFilter)
             Assert.NotEqual("", grid.Controls.Find("lblFooterText", True)(0).Text)
 
-            ' Export to Excel: the file chosen in the save dialog holds the rows.
+            ' Office is registered (the README's setup step): its buttons show. Export to Excel: the file
+            ' chosen in the save dialog holds the rows.
+            Assert.True(Item(grid, "btnExportToExcel").Available AndAlso Item(grid, "btnMergeToWord").Available)
             Dim file As String = IO.Path.Combine(p.Session.Folder, "Projects Export.xls")
             p.Session.Run(Sub() Click(grid, "btnExportToExcel"), Sub(f)
                                                                       If f.GetType.Name <> "DialogForm" Then Return
