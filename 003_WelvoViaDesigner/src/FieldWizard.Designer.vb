@@ -102,6 +102,7 @@ Partial Class FieldWizard
         Me.txtPickListItems.Location = New System.Drawing.Point(116, 172)
         Me.txtPickListItems.Size = New System.Drawing.Size(252, 70)
         Me.txtPickListItems.Multiline = True
+        Me.txtPickListItems.AcceptsReturn = True
         Me.txtPickListItems.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.txtPickListItems.Name = "txtPickListItems"
         '

@@ -32,6 +32,7 @@ Public Class FieldWizard
         cboType.Enabled = False
         If Field.MaxLength > 0 Then nudLength.Value = Field.MaxLength
         If Field.HasDropdown Then cboPickList.Text = MetadataManager.ActFwk.PickLists.GetPickList(Field.DropdownAttribute.PickListID).Name
+        If Field.HasDropdown Then chkLimitToList.Checked = Field.DropdownAttribute.IsLimitToList
     End Sub
 
     Private Sub cboType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboType.SelectedIndexChanged
