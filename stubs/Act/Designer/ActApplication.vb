@@ -75,7 +75,7 @@ Namespace Act.UI
         Public ReadOnly Property CurrentView As IView
 
         ''' <summary>The nav bar: ACT!'s groups of views, to which plug-ins add their own.</summary>
-        Public ReadOnly NavBar As New UltraExplorerBar With {.Name = "ultraExplorerBar1", .Dock = DockStyle.Left, .Width = 160}
+        Public ReadOnly NavBar As New UltraExplorerBar With {.Name = "ultraExplorerBar1", .Dock = DockStyle.Left, .Width = 160, .Style = UltraExplorerBarStyle.OutlookNavigationPane}
 
         ''' <summary>
         ''' ACT! ships the Infragistics assemblies that its plug-ins load by their versioned names

@@ -1,7 +1,7 @@
 ' Stand-in for the explorer bar's groups as hosts and plug-ins add them (Infragistics
 ' UltraWinExplorerBar): a group added by key and text, with its header settings and the container
-' control it shows under the groups while it is selected; the bar's selected group is the group of
-' the selected node.
+' control it shows (in the navigation pane style, under the groups while it is selected); the bar's
+' selected group is the group of the selected node.
 Imports System.ComponentModel
 
 Namespace Infragistics.Win.UltraWinExplorerBar
@@ -71,15 +71,16 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             End Get
         End Property
 
-        ''' <summary>A group's container lies under the groups.</summary>
+        ''' <summary>In the navigation pane style a group's container lies under the groups.</summary>
         Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
             MyBase.OnControlAdded(e)
-            If TypeOf e.Control Is UltraExplorerBarContainerControl Then e.Control.Dock = DockStyle.Bottom
+            If Style = UltraExplorerBarStyle.OutlookNavigationPane AndAlso TypeOf e.Control Is UltraExplorerBarContainerControl Then e.Control.Dock = DockStyle.Bottom
             ShowContainers()
         End Sub
 
-        ''' <summary>Only the selected group's container shows.</summary>
+        ''' <summary>In the navigation pane style only the selected group's container shows.</summary>
         Private Sub ShowContainers()
+            If Style <> UltraExplorerBarStyle.OutlookNavigationPane Then Return
             For Each g As UltraExplorerBarGroup In Groups
                 If g.Container IsNot Nothing Then g.Container.Visible = g Is SelectedGroup
             Next
