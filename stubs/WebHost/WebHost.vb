@@ -101,7 +101,9 @@ Public Class WebHost
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Listener.Close()
-        Host.Stop()
+        ' Unloaded here and now: ASP.NET's own unload (HttpRuntime.UnloadAppDomain) runs later on a
+        ' thread of its own, and Mono was seen to abort a request of another site while it ran.
+        AppDomain.Unload(Host.Domain)
         Try
             Directory.Delete(Site, True)
         Catch ex As IOException
@@ -125,9 +127,11 @@ Public Class AppHost
         Return New Object() {w.Status, w.ResponseHeaders.ToArray, w.Output.ToArray}
     End Function
 
-    Public Sub [Stop]()
-        HttpRuntime.UnloadAppDomain()
-    End Sub
+    Public ReadOnly Property Domain As AppDomain
+        Get
+            Return AppDomain.CurrentDomain
+        End Get
+    End Property
 
     Public Overrides Function InitializeLifetimeService() As Object
         Return Nothing
