@@ -38,6 +38,8 @@ Public Class DesignerSession
         Next
         Plugin.OnLoad(App)
         DeletePersonalFiles()
+        ' The file dialogs open on the desktop, as on a user's machine (Mono's refuses a missing one).
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
     End Sub
 
     ''' <summary>
