@@ -52,7 +52,6 @@ Public Class ImportTests
     ''' given), all records or the first FirstN, skipping or updating duplicates. Returns the import log window's lines.
     ''' </summary>
     Private Shared Function RunWizard(ByVal s As DesignerSession, ByVal CsvFile As String, ByVal Skip As Boolean, Optional ByVal LoadMap As String = Nothing, Optional ByVal SaveMap As String = Nothing, Optional ByVal FirstN As Integer = 0) As List(Of String)
-        LogFile()
         Dim d As New DesignerDialogs
         Dim log As ListBox = Nothing
         d.Add("ImportLog", Sub(f) log = CType(f.Controls.Find("lstLog", True).Single, ListBox))
@@ -109,11 +108,9 @@ Public Class ImportTests
         Return lines
     End Function
 
-    ''' <summary>The import's log file on the desktop (the folder made if missing).</summary>
+    ''' <summary>The import's log file on the desktop.</summary>
     Private Shared Function LogFile() As String
-        Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        Directory.CreateDirectory(desktop)
-        Return Path.Combine(desktop, "ACTDesignerImport.txt")
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "ACTDesignerImport.txt")
     End Function
 
     ''' <summary>A session behind the licence check with the Projects table, and the CSV file written in its folder.</summary>
