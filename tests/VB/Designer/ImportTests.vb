@@ -108,6 +108,24 @@ Public Class ImportTests
         Return lines
     End Function
 
+    ''' <summary>
+    ''' Opens the import wizard, passes its first page, runs Steps on it (Next given) and returns the
+    ''' page it then shows; the wizard is then closed.
+    ''' </summary>
+    Private Shared Function PageAfter(ByVal s As DesignerSession, ByVal Steps As Action(Of Form, Button)) As String
+        Dim page As String = ""
+        Dim d As New DesignerDialogs
+        d.Add("ImportData", Sub(w)
+                                Dim nxt As Button = DesignerDialogs.Find(Of Button)(w, "btnNext")
+                                nxt.PerformClick()
+                                Steps(w, nxt)
+                                page = DesignerDialogs.Find(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(w, "tabMain").SelectedTab.Text
+                                DesignerDialogs.Find(Of Button)(w, "btnClose").PerformClick()
+                            End Sub)
+        d.RunMenu(s, "File/DesignerImport")
+        Return page
+    End Function
+
     ''' <summary>The import's log file on the desktop.</summary>
     Private Shared Function LogFile() As String
         Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "ACTDesignerImport.txt")
@@ -186,22 +204,15 @@ Public Class ImportTests
     Public Sub TheWizardStaysOnTheMatchPageUntilAMatchRuleIsMade()
         Dim file As String = Nothing
         Using s As DesignerSession = ProjectsSession(file)
-            Dim page As String = ""
-            Dim d As New DesignerDialogs
-            d.Add("ImportData", Sub(w)
-                                    Dim nxt As Button = DesignerDialogs.Find(Of Button)(w, "btnNext")
-                                    nxt.PerformClick()
-                                    DesignerDialogs.Find(Of RadioButton)(w, "optCSV").Checked = True
-                                    DesignerDialogs.Find(Of TextBox)(w, "txtSourceFile").Text = file
-                                    nxt.PerformClick()
-                                    Dim entities As ComboBox = DesignerDialogs.Find(Of ComboBox)(w, "cboEntities")
-                                    entities.SelectedItem = entities.Items.Cast(Of CustomTable).Single(Function(t) t.DisplayName = "Projects")
-                                    nxt.PerformClick()
-                                    nxt.PerformClick()
-                                    page = DesignerDialogs.Find(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(w, "tabMain").SelectedTab.Text
-                                    DesignerDialogs.Find(Of Button)(w, "btnClose").PerformClick()
-                                End Sub)
-            d.RunMenu(s, "File/DesignerImport")
+            Dim page As String = PageAfter(s, Sub(w, nxt)
+                                                  DesignerDialogs.Find(Of RadioButton)(w, "optCSV").Checked = True
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtSourceFile").Text = file
+                                                  nxt.PerformClick()
+                                                  Dim entities As ComboBox = DesignerDialogs.Find(Of ComboBox)(w, "cboEntities")
+                                                  entities.SelectedItem = entities.Items.Cast(Of CustomTable).Single(Function(t) t.DisplayName = "Projects")
+                                                  nxt.PerformClick()
+                                                  nxt.PerformClick()
+                                              End Sub)
             Assert.Equal({"You must create match rules"}, s.Messages)
             Assert.Equal("Match", page)
         End Using
@@ -211,19 +222,12 @@ Public Class ImportTests
     Public Sub AnotherDataSourceShowsTheCodesMessageAndTheWizardStaysOnItsPage()
         Dim file As String = Nothing
         Using s As DesignerSession = ProjectsSession(file)
-            Dim page As String = ""
-            Dim d As New DesignerDialogs
-            d.Add("ImportData", Sub(w)
-                                    Dim nxt As Button = DesignerDialogs.Find(Of Button)(w, "btnNext")
-                                    nxt.PerformClick()
-                                    DesignerDialogs.Find(Of RadioButton)(w, "optOtherDataSource").Checked = True
-                                    DesignerDialogs.Find(Of TextBox)(w, "txtConnectionString").Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & s.Folder
-                                    DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
-                                    nxt.PerformClick()
-                                    page = DesignerDialogs.Find(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(w, "tabMain").SelectedTab.Text
-                                    DesignerDialogs.Find(Of Button)(w, "btnClose").PerformClick()
-                                End Sub)
-            d.RunMenu(s, "File/DesignerImport")
+            Dim page As String = PageAfter(s, Sub(w, nxt)
+                                                  DesignerDialogs.Find(Of RadioButton)(w, "optOtherDataSource").Checked = True
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtConnectionString").Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & s.Folder
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
+                                                  nxt.PerformClick()
+                                              End Sub)
             ' Mono has no OLE DB: the wizard makes no OleDb object there (its finalizer would end the program).
             Assert.Equal({"Invalid data source or select statement.  Operation is not supported on this platform."}, s.Messages)
             Assert.Equal("DataSource", page)
