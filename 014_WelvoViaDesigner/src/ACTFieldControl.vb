@@ -115,6 +115,7 @@ Public Class ACTFieldControl
         End Get
         Set(ByVal value As Integer)
             If FieldControl IsNot Nothing Then FieldControl.LabelWidth = value
+            FitFieldControl()
         End Set
     End Property
 
@@ -182,6 +183,7 @@ Public Class ACTFieldControl
 
     Private Sub SetFieldControl(ByVal Control As BaseFieldControl)
         If FieldControl IsNot Nothing Then
+            RemoveHandler FieldControl.Resized, AddressOf FieldControl_Resized
             RemoveHandler FieldControl.ExitField, AddressOf FieldControl_ExitField
             RemoveHandler FieldControl.Clicked, AddressOf FieldControl_Clicked
             RemoveHandler FieldControl.MouseMoved, AddressOf FieldControl_MouseMoved
@@ -197,10 +199,21 @@ Public Class ACTFieldControl
             Control.Label.Text = _LabelText
         End If
         Control.Dock = DockStyle.Fill
+        AddHandler Control.Resized, AddressOf FieldControl_Resized
         AddHandler Control.ExitField, AddressOf FieldControl_ExitField
         AddHandler Control.Clicked, AddressOf FieldControl_Clicked
         AddHandler Control.MouseMoved, AddressOf FieldControl_MouseMoved
         Controls.Add(Control)
+        FitFieldControl()
+    End Sub
+
+    ''' <summary>The cell takes its field control's size (label, input and, while an error is set, its marker).</summary>
+    Private Sub FitFieldControl()
+        If FieldControl IsNot Nothing Then Size = New Size(FieldControl.TotalWidth, FieldControl.TotalHeight)
+    End Sub
+
+    Private Sub FieldControl_Resized(ByVal sender As Object, ByVal e As EventArgs)
+        FitFieldControl()
     End Sub
 
     ''' <summary>The field control fills the cell, so its click and drag are the cell's (the screen designer selects and drags cells).</summary>

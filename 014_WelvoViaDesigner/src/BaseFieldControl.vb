@@ -74,6 +74,13 @@ Public Class BaseFieldControl
 
     Public Overridable ReadOnly Property Label As Control
     Public Overridable Property LabelWidth As Integer
+        Get
+            Return If(Label Is Nothing, 0, Label.Width)
+        End Get
+        Set(ByVal value As Integer)
+            If Label IsNot Nothing Then Label.Width = value
+        End Set
+    End Property
     Public Overridable ReadOnly Property InputControl As Control
     Public Overridable ReadOnly Property TotalWidth As Integer
     Public Overridable ReadOnly Property TotalHeight As Integer
@@ -94,10 +101,12 @@ Public Class BaseFieldControl
 
     Public Sub SetError(ByVal Control As Control, ByVal Message As String)
         ErrorProvider.SetError(Control, Message)
+        OnResized(Control, EventArgs.Empty)
     End Sub
 
     Public Sub ClearError()
         If InputControl IsNot Nothing Then ErrorProvider.SetError(InputControl, "")
+        OnResized(InputControl, EventArgs.Empty)
     End Sub
 
     Protected Sub OnClicked(ByVal sender As Object, ByVal e As EventArgs)

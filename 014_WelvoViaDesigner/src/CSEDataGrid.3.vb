@@ -295,7 +295,7 @@ Partial Class CSEDataGrid
 		'tsMainToolStrip
 		'
 		Me.tsMainToolStrip.AutoSize = False
-		Me.tsMainToolStrip.BackColor = System.Drawing.Color.Transparent
+		Me.tsMainToolStrip.BackColor = System.Drawing.SystemColors.Control
 		Me.tsMainToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
 		Me.tsMainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnAdd, Me.btnDelete, Me.btnSelectColumns, Me.btnExportToExcel, Me.btnMergeToWord, Me.btnSendMail, Me.btnPrint, Me.ToolStripSeparator1, Me.btnShowFilterToolbar, Me.btnRefresh, Me.btnGroup})
 		Me.tsMainToolStrip.Location = New System.Drawing.Point(0, 0)

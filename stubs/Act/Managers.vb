@@ -97,7 +97,8 @@ Namespace Act.Framework.ComponentModel
         End Function
 
         Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
-            If TypeOf component Is EntityRecord Then CType(component, EntityRecord).SetValue(Me, value) : Return
+            ' As ACT! does, a value set is announced to the record's listeners.
+            If TypeOf component Is EntityRecord Then CType(component, EntityRecord).SetValue(Me, value) : CType(component, EntityRecord).Fields.OnFieldChanged(Name) : Return
             Throw New NotSupportedException("No entity type of this stand-in holds " & Name & " yet.")
         End Sub
 

@@ -80,11 +80,15 @@ Namespace Act.Shared.Windows.Forms
             End Set
         End Property
 
+        ' Whether Cancel is meant to show (its Visible reads False until the dialog shows).
+        Private CancelShown As Boolean = True
+
         Public Property ShowCancelButton As Boolean
             Get
-                Return btnCancel.Visible
+                Return CancelShown
             End Get
             Set(ByVal value As Boolean)
+                CancelShown = value
                 btnCancel.Visible = value
                 PlaceButtons()
             End Set
@@ -99,7 +103,7 @@ Namespace Act.Shared.Windows.Forms
 
         Private Sub PlaceButtons() Handles pnlFooter.Resize
             btnCancel.Location = New Point(pnlFooter.Width - 85, 6)
-            btnOK.Location = New Point(If(btnCancel.Visible, pnlFooter.Width - 165, pnlFooter.Width - 85), 6)
+            btnOK.Location = New Point(If(CancelShown, pnlFooter.Width - 165, pnlFooter.Width - 85), 6)
         End Sub
 
         ' Mono closes a modal form as soon as its DialogResult is set, so OK's result is held while
@@ -525,6 +529,16 @@ Namespace Act.UI.PickList
             Get
                 Return comboBox.TextBox
             End Get
+        End Property
+
+        ''' <summary>The field's text is its box's.</summary>
+        Public Overrides Property Text As String
+            Get
+                Return If(comboBox Is Nothing, MyBase.Text, comboBox.Text)
+            End Get
+            Set(ByVal value As String)
+                If comboBox Is Nothing Then MyBase.Text = value Else comboBox.Text = value
+            End Set
         End Property
 
         Public ReadOnly Property TextBoxBase As TextBoxBase

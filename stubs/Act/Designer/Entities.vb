@@ -47,10 +47,13 @@ Namespace Act.Framework.MutableEntities
             Set(ByVal value As Object)
                 Dim fd As DBFieldDescriptor = Entity.Manager.FindField(Name)
                 If fd Is Nothing Then Throw New ArgumentException("There is no field named " & Name & ".", "Name")
-                Entity.SetValue(fd, value)
-                RaiseEvent FieldChanged(fd.Name)
+                fd.SetValue(Entity, value)
             End Set
         End Property
+
+        Friend Sub OnFieldChanged(ByVal FieldName As String)
+            RaiseEvent FieldChanged(FieldName)
+        End Sub
     End Class
 
     ''' <summary>A record of any entity; its values live in Act.Framework.EntityRecord.</summary>

@@ -79,6 +79,11 @@ Public Class RecordTests
                 Assert.Equal("You cannot save this record until you fix all errors.  Look for the red circle next to fields.", s.Messages.First)
                 Assert.Equal("", String.Join(vbLf, s.Messages.Skip(1)))
                 Assert.True(form.Visible)
+                ' Each cell takes its field's size: an input of its own height, and room for the marker beside the bad field.
+                Dim name As ACTFieldControl = Cells(form).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = "Project Name")
+                Assert.True(name.HasError)
+                Assert.Equal(name.InputControl.Height, name.Height)
+                Assert.InRange(name.InputControl.Right + 16, 0, name.Width)
             Finally
                 If form.Visible Then form.Close()
             End Try
@@ -260,6 +265,13 @@ Public Class RecordTests
             Assert.Empty(p.Session.Errors)
             Dim grid As CSEDataGrid = TabGrid(p)
             Assert.Equal({"Roof"}, Rows(grid))
+            ' Its tool strip shows on the tab: painted in a colour of its own, not black.
+            Dim strip As Control = grid.Controls.Find("tsMainToolStrip", True).Single
+            Using shot As New Bitmap(strip.Width, strip.Height)
+                strip.DrawToBitmap(shot, New Rectangle(Point.Empty, strip.Size))
+                Dim back As Color = shot.GetPixel(strip.Width - 2, strip.Height \ 2)
+                Assert.True(back.A = 255 AndAlso back.ToArgb <> Color.Black.ToArgb, back.ToString)
+            End Using
             p.Session.App.ApplicationState.CurrentContact = chen
             Assert.Equal({"Garden"}, Rows(grid))
             ' Shown again, the view has its new tab; the old one, disposed, is gone.

@@ -117,10 +117,12 @@ Public Class ScriptTests
                                                 End If
                                             End Sub)
             Compiled(errors)
-            ' A new record's form runs the script as it loads.
+            ' A new record's form runs the script as it loads, and shows the value it sets.
+            Dim shown As String = Nothing
             s.Run(Sub() add.PerformClick(), Sub(f)
                                                 If TypeOf f IsNot SubEntityForm Then Return
                                                 f.BeginInvoke(Sub()
+                                                                  shown = RecordTests.Cells(f).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = "Budget").InputControl.Text
                                                                   Dim cell As ACTFieldControl = RecordTests.Cells(f).Single(Function(c) c.Field IsNot Nothing AndAlso c.Field.DisplayName = "Project Name")
                                                                   Dim box As NuPicklistControl = CType(cell.InputControl, NuPicklistControl)
                                                                   box.TextBox.Focus()
@@ -129,6 +131,7 @@ Public Class ScriptTests
                                                               End Sub)
                                             End Sub)
             Assert.Empty(s.Errors)
+            Assert.Equal("99", shown)
             Dim saved = p.Projects.GetRows(p.Contact("Brown"), CType(Nothing, Act.Shared.Collections.SortCriteria()))
             Assert.Equal(99D, CDec(p.Field("Budget").GetValue(saved.Single)))
         End Using
@@ -210,10 +213,16 @@ Public Class ScriptTests
             Compiled(AddGlobalScript(s, "First", ""))
             Compiled(AddGlobalScript(s, "Second", ""))
             Dim opened As New List(Of String)
+            Dim kept As New List(Of String)
             Dim d As New DesignerDialogs
             d.Add("ScriptEditor", Sub(f)
-                                      opened.Add(CType(f, ScriptEditor).Script.Name)
-                                      f.Close()
+                                      Dim script As Scripting.Script = CType(f, ScriptEditor).Script
+                                      opened.Add(script.Name)
+                                      ' A change, then Cancel clicked where the footer shows it: the editor closes and the script keeps its text.
+                                      Write(f, "' not kept")
+                                      Dim cancel As Button = CType(f.CancelButton, Button)
+                                      CType(cancel.Parent.GetChildAtPoint(New Point(cancel.Left + cancel.Width \ 2, cancel.Top + cancel.Height \ 2)), Button).PerformClick()
+                                      kept.Add(script.SourceCode)
                                   End Sub)
             d.Run(s, Sub() OnScriptsPanel(s, Sub(p)
                                                  Dim view As DataGridView = DesignerDialogs.Find(Of Infragistics.Win.UltraWinGrid.UltraGrid)(p, "grdScripts").Controls.OfType(Of DataGridView).Single
@@ -228,6 +237,7 @@ Public Class ScriptTests
                                                  DesignerDialogs.Raise(view.EditingControl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
                                              End Sub))
             Assert.Equal({"Second", "First"}, opened)
+            Assert.DoesNotContain(kept, Function(c) c.Contains("not kept"))
         End Using
     End Sub
 

@@ -527,7 +527,7 @@ Namespace Infragistics.Win.UltraWinGrid
 #Region " Events passed on from the DataGridView "
 
         Private Sub View_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _view.SelectionChanged
-            If Not _refreshing Then RaiseEvent AfterSelectChange(Me, New AfterSelectChangeEventArgs(GetType(UltraGridRow)))
+            If Not _refreshing AndAlso Not Disposing Then RaiseEvent AfterSelectChange(Me, New AfterSelectChangeEventArgs(GetType(UltraGridRow)))
         End Sub
 
         Private Sub View_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles _view.KeyDown
