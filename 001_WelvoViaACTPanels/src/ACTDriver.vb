@@ -84,6 +84,8 @@ Public Class ACTDriver : Implements IPluginDriver
       Dim ACTApp As New ActFramework
       ACTApp.LogOn(Globals.Args("DatabasePath"), Globals.Args("Username"), Globals.Args("Password"))
       Globals.SetACTApp(ACTApp)
+      ' The Designer's custom tables, which the Custom Sub Entity panel reads, as the Designer's logon in ACT! starts them.
+      DRARAVAN.Globals.Initialize(Nothing, New DRARAVAN.MetaDataManager(ACTApp, Nothing))
     Catch ex As Exception
       Logging.WriteToLog("Could not log on to ACT!: " & ex.ToString, Logging.DiagnosticLevel.Error)
       Progress.Close()

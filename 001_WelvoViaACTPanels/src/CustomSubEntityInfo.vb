@@ -309,13 +309,13 @@ Public Class CustomSubEntityInfo
                             If reader.NodeType = XmlNodeType.Element Then
                                 Select Case reader.Name
                                     Case "FilterDateField"
-                                        Me._DateField = CType(ACTField.Deserialize(reader, CType(-1, Globals.ComponentTypes), Me), ACTField)
+                                        Me._DateField = CType(ACTField.Deserialize(reader, Globals.ComponentTypes.CustomSubEntity, Me), ACTField)
                                     Case "Filter"
                                         ' Attributes are read first, while the reader is still
                                         ' positioned on the Filter element.
                                         Me.Operator = reader("FilterOperator")
                                         Me.Value = reader("FilterValue")
-                                        Me._Field = CType(ACTField.Deserialize(reader, CType(-1, Globals.ComponentTypes), Me), ACTField)
+                                        Me._Field = CType(ACTField.Deserialize(reader, Globals.ComponentTypes.CustomSubEntity, Me), ACTField)
                                 End Select
                             End If
                         Loop Until (reader.NodeType = XmlNodeType.EndElement AndAlso reader.Name = "CustomSubEntity")

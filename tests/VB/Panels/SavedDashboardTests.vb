@@ -68,16 +68,7 @@ Public Class SavedDashboardTests
             Grid.CellPanel(3, 0) = NewPanel(Activities, KPI)
             First.SaveDashboard(Saved)
 
-            ' A second dashboard, in its window as the program shows it, opens the file.
-            Dim Host As New Form With {.Width = 1000, .Height = 900}
-            Dim Second As New Dashboard With {.Dock = DockStyle.Fill}
-            Host.Controls.Add(Second)
-            Using d As New DialogDriver(Sub(f) If TypeOf f Is Activate Then f.DialogResult = DialogResult.Cancel)
-                Host.Show()
-                DemoDashboard.SetEdition("Manager")
-                Second.OpenDashboard(Saved)
-                Assert.Empty(d.Messages)
-            End Using
+            Dim Second As Dashboard = Reopen(Saved)
             Dim Restored As DashboardGrid = GridOf(Second)
             Assert.Equal(4, Restored.NumStrips)
             Restored.RefreshAllPanels()
@@ -109,7 +100,71 @@ Public Class SavedDashboardTests
             Dim K As ACTUltraKPI = Assert.IsType(Of ACTUltraKPI)(Panels(3).DisplayStyle)
             Assert.Equal({"# Call", "# Meeting"}, K.KPIs.Select(Function(i) i.Name).ToArray)
             Assert.Equal("Admin User 0 1; Maria Lopez 1 1; Sam Carter 0 0", DemoDashboard.KPITable(K))
-            Host.Close()
+            Second.FindForm.Close()
+        Finally
+            If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
+            File.Delete(Saved)
+        End Try
+    End Sub
+
+    ''' <summary>A second dashboard, in its window as the program shows it, opens the saved file.</summary>
+    Private Shared Function Reopen(ByVal Saved As String) As Dashboard
+        Dim Host As New Form With {.Width = 1000, .Height = 900}
+        Dim Second As New Dashboard With {.Dock = DockStyle.Fill}
+        Host.Controls.Add(Second)
+        Using d As New DialogDriver(Sub(f) If TypeOf f Is Activate Then f.DialogResult = DialogResult.Cancel)
+            Host.Show()
+            DemoDashboard.SetEdition("Manager")
+            Second.OpenDashboard(Saved)
+            Assert.Empty(d.Messages)
+        End Using
+        Return Second
+    End Function
+
+    ''' <summary>
+    ''' A Custom Sub Entity panel's field and date filters, set in its Data Properties in the
+    ''' dashboard started alone, come back with the saved dashboard: the same rows, and the Data
+    ''' Properties show them again.
+    ''' </summary>
+    <Fact>
+    Public Sub ACustomSubEntityPanelsFiltersComeBackWithItsSavedDashboard()
+        Dim Settings As String = If(File.Exists(WelvoVia.Globals.GlobalSettingsPath), File.ReadAllText(WelvoVia.Globals.GlobalSettingsPath), Nothing)
+        Dim Saved As String = Path.Combine(Path.GetTempPath(), "actpanels-" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            Dim Calls As New CustomSubEntityInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .DateFrom = "Last 30 Days"}
+            Using Prefs As Form = Calls.PropertiesForm
+                Prefs.Show()
+                Dim Tables As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboEntities")
+                Tables.SelectedItem = Tables.Items.Cast(Of Act.Framework.CustomEntities.CustomEntityDescriptor).Single(Function(t) t.DisplayName = "Service Call")
+                ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByDate").Checked = True
+                ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByField").Checked = True
+                Dim Columns As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboColumn")
+                Columns.SelectedItem = Columns.Items.Cast(Of ACTField).Single(Function(f) f.DisplayName = "Status")
+                ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem = "="
+                ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text = "Open"
+                CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
+            End Using
+            Dim First As New Dashboard
+            GridOf(First).AddStrip()
+            GridOf(First).CellPanel(0, 0) = NewPanel(Calls, New ACTUltraListControl)
+            First.SaveDashboard(Saved)
+
+            Dim Second As Dashboard = Reopen(Saved)
+            Dim Panel As BasePanel = GridOf(Second).CellPanel(0, 0)
+            Panel.BeginRefreshData(True)
+            Assert.True(DialogDriver.WaitFor(Function() Not Panel.Refreshing))
+            Dim C As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Panel.Component)
+            Assert.StartsWith("Status", C.Field.DisplayName)
+            Assert.StartsWith("Call Date", C.DateField.DisplayName)
+            Assert.Equal({"Cold room alarm", "Scanner driver update"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle), "Subject (Service Call)").OrderBy(Function(s) s).ToArray)
+            Using Prefs As Form = C.PropertiesForm
+                Prefs.Show()
+                Assert.Equal("Status", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboColumn").SelectedItem, ACTField).DisplayName)
+                Assert.Equal("=", ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem)
+                Assert.Equal("Open", ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text)
+                Assert.Equal("Call Date", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboDateField").SelectedItem, Act.Framework.ComponentModel.DBFieldDescriptor).DisplayName)
+            End Using
+            Second.FindForm.Close()
         Finally
             If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
             File.Delete(Saved)
