@@ -139,6 +139,27 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub AGridWithSelectedRowsClosesWithACTWithoutAnError()
+        Using p As New RecordProjects
+            p.AddProject("Roof", 100, p.Contact("Brown"))
+            p.AddProject("Shed", 100, p.Contact("Brown"))
+            Dim grid As CSEDataGrid = RecordTests.ShowContact(p, p.Contact("Brown"))
+            p.Session.App.Show()
+            Application.DoEvents()
+            For Each r As UltraGridRow In grid.Grid.Rows
+                r.Selected = True
+            Next
+            ' ACT! closing: the log-off, then its window goes.
+            p.Session.Run(Sub()
+                              p.Session.LogOff()
+                              p.Session.App.Close()
+                          End Sub)
+            Assert.Empty(p.Session.Errors)
+            Assert.True(grid.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TypingSelectsTheFirstRowWhoseSortedColumnStartsWithTheKeys()
         Using p As New RecordProjects
             Dim brown = p.Contact("Brown")
