@@ -11,7 +11,7 @@ Public Module ActProgram
     Public Sub Main(ByVal Args() As String)
         Application.EnableVisualStyles()
         ' An error in an event handler is shown and the program goes on, as Windows Forms does by
-        ' default (Mono would end the program); Quit ends it.
+        ' default (Mono would end the program); Abort ends it.
         AddHandler Application.ThreadException, Sub(s, e) If New ThreadExceptionDialog(e.Exception).ShowDialog() = DialogResult.Abort Then Application.Exit()
         Application.Run(Start(Args, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Plugins")))
     End Sub
