@@ -9,9 +9,18 @@ Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 ''' to the same demo records.
 ''' </summary>
 Public Class SavedDashboardTests
-    Implements IClassFixture(Of DemoDashboard)
+    Implements IClassFixture(Of DemoDashboard), IDisposable
+
+    ' Opening and saving name the file in the user's settings; they are put back after each test.
+    Private ReadOnly Settings As String = If(File.Exists(WelvoVia.Globals.GlobalSettingsPath), File.ReadAllText(WelvoVia.Globals.GlobalSettingsPath), Nothing)
+    Private ReadOnly Saved As String = Path.Combine(Path.GetTempPath(), "actpanels-" & Guid.NewGuid.ToString("N") & ".xml")
 
     Public Sub New(ByVal Demo As DemoDashboard)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
+        File.Delete(Saved)
     End Sub
 
     Private Shared Function GridOf(ByVal Dash As Dashboard) As DashboardGrid
@@ -31,80 +40,72 @@ Public Class SavedDashboardTests
 
     <Fact>
     Public Sub ASavedDashboardWithACTPanelsOpensWithTheSameComponentsFiltersAndStyles()
-        ' Opening and saving name the file in the user's settings; they are put back afterwards.
-        Dim Settings As String = If(File.Exists(WelvoVia.Globals.GlobalSettingsPath), File.ReadAllText(WelvoVia.Globals.GlobalSettingsPath), Nothing)
-        Dim Saved As String = Path.Combine(Path.GetTempPath(), "actpanels-" & Guid.NewGuid.ToString("N") & ".xml")
-        Try
-            ' The histories on their end date, chosen in the component's preferences as the user does.
-            Dim History As New HistoryInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .Types = {"Call Completed", "E-mail Sent"}, .DateFrom = "Last 30 Days"}
-            Using Prefs As Form = History.PropertiesForm
-                Prefs.Show()
-                Dim Dates As ComboBox = CType(Prefs.Controls.Find("cboDateField", True)(0), ComboBox)
-                Dates.SelectedIndex = Dates.Items.Cast(Of ACTField).ToList.FindIndex(Function(i) i.DisplayName = "End Date")
-                CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
-            End Using
-            Assert.Equal("End Date", History.DateField.DisplayName)
+        ' The histories on their end date, chosen in the component's preferences as the user does.
+        Dim History As New HistoryInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .Types = {"Call Completed", "E-mail Sent"}, .DateFrom = "Last 30 Days"}
+        Using Prefs As Form = History.PropertiesForm
+            Prefs.Show()
+            Dim Dates As ComboBox = CType(Prefs.Controls.Find("cboDateField", True)(0), ComboBox)
+            Dates.SelectedIndex = Dates.Items.Cast(Of ACTField).ToList.FindIndex(Function(i) i.DisplayName = "End Date")
+            CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
+        End Using
+        Assert.Equal("End Date", History.DateField.DisplayName)
 
-            Dim Group As New ContactByGroupInfo With {.GroupID = "30000000-0000-0000-0000-000000000001"}
-            Dim List As New ACTUltraListControl
-            List.Columns = New ArrayList From {New ListColumn(Field(Group, "Contact"), 120), New ListColumn(Field(Group, "City"), 80)}
+        Dim Group As New ContactByGroupInfo With {.GroupID = "30000000-0000-0000-0000-000000000001"}
+        Dim List As New ACTUltraListControl
+        List.Columns = New ArrayList From {New ListColumn(Field(Group, "Contact"), 120), New ListColumn(Field(Group, "City"), 80)}
 
-            Dim Opportunities As New OpportunityInfo With {.UserNames = {"Admin User", "Maria Lopez", "Sam Carter"}, .Process = "Standard Sales", .ShowOpen = True, .ShowWon = True, .ShowLost = True, .DateFrom = "Last 60 Days"}
-            Dim Graph As New ACTGraphControl
-            Graph.CategoryField = Field(Opportunities, "Stage")
+        Dim Opportunities As New OpportunityInfo With {.UserNames = {"Admin User", "Maria Lopez", "Sam Carter"}, .Process = "Standard Sales", .ShowOpen = True, .ShowWon = True, .ShowLost = True, .DateFrom = "Last 60 Days"}
+        Dim Graph As New ACTGraphControl
+        Graph.CategoryField = Field(Opportunities, "Stage")
 
-            Dim Activities As New ActivityInfo With {.UserNames = {"Admin User", "Maria Lopez", "Sam Carter"}}
-            Dim KPI As New ACTUltraKPI
-            KPI.KPIs = Activities.KPIs.Where(Function(i) i.Name = "# Call" OrElse i.Name = "# Meeting").ToList
+        Dim Activities As New ActivityInfo With {.UserNames = {"Admin User", "Maria Lopez", "Sam Carter"}}
+        Dim KPI As New ACTUltraKPI
+        KPI.KPIs = Activities.KPIs.Where(Function(i) i.Name = "# Call" OrElse i.Name = "# Meeting").ToList
 
-            Dim First As New Dashboard
-            Dim Grid As DashboardGrid = GridOf(First)
-            Grid.AddStrip()
-            Grid.AddStrip()
-            Grid.AddStrip()
-            Grid.CellPanel(0, 0) = NewPanel(History, New ACTUltraListControl)
-            Grid.CellPanel(1, 0) = NewPanel(Group, List)
-            Grid.CellPanel(2, 0) = NewPanel(Opportunities, Graph)
-            Grid.CellPanel(3, 0) = NewPanel(Activities, KPI)
-            First.SaveDashboard(Saved)
+        Dim First As New Dashboard
+        Dim Grid As DashboardGrid = GridOf(First)
+        Grid.AddStrip()
+        Grid.AddStrip()
+        Grid.AddStrip()
+        Grid.CellPanel(0, 0) = NewPanel(History, New ACTUltraListControl)
+        Grid.CellPanel(1, 0) = NewPanel(Group, List)
+        Grid.CellPanel(2, 0) = NewPanel(Opportunities, Graph)
+        Grid.CellPanel(3, 0) = NewPanel(Activities, KPI)
+        First.SaveDashboard(Saved)
 
-            Dim Second As Dashboard = Reopen(Saved)
-            Dim Restored As DashboardGrid = GridOf(Second)
-            Assert.Equal(4, Restored.NumStrips)
-            Restored.RefreshAllPanels()
-            Assert.True(DialogDriver.WaitFor(Function() Restored.GetAllPanels.All(Function(p) Not p.Refreshing)))
-            Dim Panels As BasePanel() = Enumerable.Range(0, 4).Select(Function(i) Restored.CellPanel(i, 0)).ToArray
-            Assert.All(Panels, Sub(p) Assert.IsType(Of ACTPanel)(p))
+        Dim Second As Dashboard = Reopen(Saved)
+        Dim Restored As DashboardGrid = GridOf(Second)
+        Assert.Equal(4, Restored.NumStrips)
+        Restored.RefreshAllPanels()
+        Assert.True(DialogDriver.WaitFor(Function() Restored.GetAllPanels.All(Function(p) Not p.Refreshing)))
+        Dim Panels As BasePanel() = Enumerable.Range(0, 4).Select(Function(i) Restored.CellPanel(i, 0)).ToArray
+        Assert.All(Panels, Sub(p) Assert.IsType(Of ACTPanel)(p))
 
-            Dim H As HistoryInfo = Assert.IsType(Of HistoryInfo)(Panels(0).Component)
-            Assert.Equal("End Date", H.DateField.DisplayName)
-            Assert.Equal({"Maria Lopez", "Sam Carter"}, H.UserNames)
-            Assert.Equal({"Call Completed", "E-mail Sent"}, H.Types)
-            Assert.Equal("Last 30 Days", H.DateFrom(False))
-            Assert.Equal("Delivery schedule|Licence quote", String.Join("|", DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panels(0).DisplayStyle), "Regarding").OrderBy(Function(s) s)))
+        Dim H As HistoryInfo = Assert.IsType(Of HistoryInfo)(Panels(0).Component)
+        Assert.Equal("End Date", H.DateField.DisplayName)
+        Assert.Equal({"Maria Lopez", "Sam Carter"}, H.UserNames)
+        Assert.Equal({"Call Completed", "E-mail Sent"}, H.Types)
+        Assert.Equal("Last 30 Days", H.DateFrom(False))
+        Assert.Equal("Delivery schedule|Licence quote", String.Join("|", DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panels(0).DisplayStyle), "Regarding").OrderBy(Function(s) s)))
 
-            Dim G As ContactByGroupInfo = Assert.IsType(Of ContactByGroupInfo)(Panels(1).Component)
-            Assert.Equal("30000000-0000-0000-0000-000000000001", G.GroupID)
-            Dim L As ACTUltraListControl = Assert.IsType(Of ACTUltraListControl)(Panels(1).DisplayStyle)
-            Assert.Equal({"Contact", "City"}, L.Columns.Cast(Of ListColumn).Select(Function(c) c.Field.DisplayName).ToArray)
-            Assert.Equal({"Laura Chen", "Priya Patel"}, DemoDashboard.Column(L, "Contact").OrderBy(Function(s) s).ToArray)
+        Dim G As ContactByGroupInfo = Assert.IsType(Of ContactByGroupInfo)(Panels(1).Component)
+        Assert.Equal("30000000-0000-0000-0000-000000000001", G.GroupID)
+        Dim L As ACTUltraListControl = Assert.IsType(Of ACTUltraListControl)(Panels(1).DisplayStyle)
+        Assert.Equal({"Contact", "City"}, L.Columns.Cast(Of ListColumn).Select(Function(c) c.Field.DisplayName).ToArray)
+        Assert.Equal({"Laura Chen", "Priya Patel"}, DemoDashboard.Column(L, "Contact").OrderBy(Function(s) s).ToArray)
 
-            Dim O As OpportunityInfo = Assert.IsType(Of OpportunityInfo)(Panels(2).Component)
-            Assert.Equal("Standard Sales", O.Process)
-            Assert.True(O.ShowLost)
-            Dim Chart As ACTGraphControl = Assert.IsType(Of ACTGraphControl)(Panels(2).DisplayStyle)
-            Assert.Equal("Stage", Chart.CategoryField.DisplayName)
-            Assert.Equal("Close=1|Present=1|Propose=1", DemoDashboard.Series(Chart))
+        Dim O As OpportunityInfo = Assert.IsType(Of OpportunityInfo)(Panels(2).Component)
+        Assert.Equal("Standard Sales", O.Process)
+        Assert.True(O.ShowLost)
+        Dim Chart As ACTGraphControl = Assert.IsType(Of ACTGraphControl)(Panels(2).DisplayStyle)
+        Assert.Equal("Stage", Chart.CategoryField.DisplayName)
+        Assert.Equal("Close=1|Present=1|Propose=1", DemoDashboard.Series(Chart))
 
-            Assert.IsType(Of ActivityInfo)(Panels(3).Component)
-            Dim K As ACTUltraKPI = Assert.IsType(Of ACTUltraKPI)(Panels(3).DisplayStyle)
-            Assert.Equal({"# Call", "# Meeting"}, K.KPIs.Select(Function(i) i.Name).ToArray)
-            Assert.Equal("Admin User 0 1; Maria Lopez 1 1; Sam Carter 0 0", DemoDashboard.KPITable(K))
-            Second.FindForm.Close()
-        Finally
-            If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
-            File.Delete(Saved)
-        End Try
+        Assert.IsType(Of ActivityInfo)(Panels(3).Component)
+        Dim K As ACTUltraKPI = Assert.IsType(Of ACTUltraKPI)(Panels(3).DisplayStyle)
+        Assert.Equal({"# Call", "# Meeting"}, K.KPIs.Select(Function(i) i.Name).ToArray)
+        Assert.Equal("Admin User 0 1; Maria Lopez 1 1; Sam Carter 0 0", DemoDashboard.KPITable(K))
+        Second.FindForm.Close()
     End Sub
 
     ''' <summary>A second dashboard, in its window as the program shows it, opens the saved file.</summary>
@@ -128,47 +129,40 @@ Public Class SavedDashboardTests
     ''' </summary>
     <Fact>
     Public Sub ACustomSubEntityPanelsFiltersComeBackWithItsSavedDashboard()
-        Dim Settings As String = If(File.Exists(WelvoVia.Globals.GlobalSettingsPath), File.ReadAllText(WelvoVia.Globals.GlobalSettingsPath), Nothing)
-        Dim Saved As String = Path.Combine(Path.GetTempPath(), "actpanels-" & Guid.NewGuid.ToString("N") & ".xml")
-        Try
-            Dim Calls As New CustomSubEntityInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .DateFrom = "Last 30 Days"}
-            Using Prefs As Form = Calls.PropertiesForm
-                Prefs.Show()
-                Dim Tables As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboEntities")
-                Tables.SelectedItem = Tables.Items.Cast(Of Act.Framework.CustomEntities.CustomEntityDescriptor).Single(Function(t) t.DisplayName = "Service Call")
-                ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByDate").Checked = True
-                ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByField").Checked = True
-                Dim Columns As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboColumn")
-                Columns.SelectedItem = Columns.Items.Cast(Of ACTField).Single(Function(f) f.DisplayName = "Status")
-                ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem = "="
-                ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text = "Open"
-                CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
-            End Using
-            Dim First As New Dashboard
-            GridOf(First).AddStrip()
-            GridOf(First).CellPanel(0, 0) = NewPanel(Calls, New ACTUltraListControl)
-            First.SaveDashboard(Saved)
+        Dim Calls As New CustomSubEntityInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .DateFrom = "Last 30 Days"}
+        Using Prefs As Form = Calls.PropertiesForm
+            Prefs.Show()
+            Dim Tables As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboEntities")
+            Tables.SelectedItem = Tables.Items.Cast(Of Act.Framework.CustomEntities.CustomEntityDescriptor).Single(Function(t) t.DisplayName = "Service Call")
+            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByDate").Checked = True
+            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByField").Checked = True
+            Dim Columns As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboColumn")
+            Columns.SelectedItem = Columns.Items.Cast(Of ACTField).Single(Function(f) f.DisplayName = "Status")
+            ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem = "="
+            ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text = "Open"
+            CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
+        End Using
+        Dim First As New Dashboard
+        GridOf(First).AddStrip()
+        GridOf(First).CellPanel(0, 0) = NewPanel(Calls, New ACTUltraListControl)
+        First.SaveDashboard(Saved)
 
-            Dim Second As Dashboard = Reopen(Saved)
-            Dim Panel As BasePanel = GridOf(Second).CellPanel(0, 0)
-            Panel.BeginRefreshData(True)
-            Assert.True(DialogDriver.WaitFor(Function() Not Panel.Refreshing))
-            Dim C As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Panel.Component)
-            Assert.StartsWith("Status", C.Field.DisplayName)
-            Assert.StartsWith("Call Date", C.DateField.DisplayName)
-            Assert.Equal({"Cold room alarm", "Scanner driver update"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle), "Subject (Service Call)").OrderBy(Function(s) s).ToArray)
-            Using Prefs As Form = C.PropertiesForm
-                Prefs.Show()
-                Assert.Equal("Status", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboColumn").SelectedItem, ACTField).DisplayName)
-                Assert.Equal("=", ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem)
-                Assert.Equal("Open", ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text)
-                Assert.Equal("Call Date", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboDateField").SelectedItem, Act.Framework.ComponentModel.DBFieldDescriptor).DisplayName)
-            End Using
-            Second.FindForm.Close()
-        Finally
-            If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
-            File.Delete(Saved)
-        End Try
+        Dim Second As Dashboard = Reopen(Saved)
+        Dim Panel As BasePanel = GridOf(Second).CellPanel(0, 0)
+        Panel.BeginRefreshData(True)
+        Assert.True(DialogDriver.WaitFor(Function() Not Panel.Refreshing))
+        Dim C As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Panel.Component)
+        Assert.StartsWith("Status", C.Field.DisplayName)
+        Assert.StartsWith("Call Date", C.DateField.DisplayName)
+        Assert.Equal({"Cold room alarm", "Scanner driver update"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle), "Subject (Service Call)").OrderBy(Function(s) s).ToArray)
+        Using Prefs As Form = C.PropertiesForm
+            Prefs.Show()
+            Assert.Equal("Status", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboColumn").SelectedItem, ACTField).DisplayName)
+            Assert.Equal("=", ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem)
+            Assert.Equal("Open", ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text)
+            Assert.Equal("Call Date", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboDateField").SelectedItem, Act.Framework.ComponentModel.DBFieldDescriptor).DisplayName)
+        End Using
+        Second.FindForm.Close()
     End Sub
 
 End Class
