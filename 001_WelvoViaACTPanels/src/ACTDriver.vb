@@ -84,8 +84,10 @@ Public Class ACTDriver : Implements IPluginDriver
       Dim ACTApp As New ActFramework
       ACTApp.LogOn(Globals.Args("DatabasePath"), Globals.Args("Username"), Globals.Args("Password"))
       Globals.SetACTApp(ACTApp)
-      ' The Designer's custom tables, which the Custom Sub Entity panel reads, as the Designer's logon in ACT! starts them.
-      DRARAVAN.Globals.Initialize(Nothing, New DRARAVAN.MetaDataManager(ACTApp, Nothing))
+      ' The Designer's custom tables, which the Custom Sub Entity panel reads, started as a caller without an ACT! window starts them.
+      Dim DesignerMetaData As New DRARAVAN.MetaDataManager(ACTApp, Nothing)
+      DRARAVAN.Globals.Initialize(Nothing, DesignerMetaData)
+      DesignerMetaData.Activate()
     Catch ex As Exception
       Logging.WriteToLog("Could not log on to ACT!: " & ex.ToString, Logging.DiagnosticLevel.Error)
       Progress.Close()

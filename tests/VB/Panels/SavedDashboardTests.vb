@@ -123,46 +123,71 @@ Public Class SavedDashboardTests
     End Function
 
     ''' <summary>
-    ''' A Custom Sub Entity panel's field and date filters, set in its Data Properties in the
+    ''' Custom Sub Entity panels' field and date filters, set in their Data Properties in the
     ''' dashboard started alone, come back with the saved dashboard: the same rows, and the Data
-    ''' Properties show them again.
+    ''' Properties show them again; also on a second custom table, read after the first.
     ''' </summary>
     <Fact>
     Public Sub ACustomSubEntityPanelsFiltersComeBackWithItsSavedDashboard()
         Dim Calls As New CustomSubEntityInfo With {.UserNames = {"Maria Lopez", "Sam Carter"}, .DateFrom = "Last 30 Days"}
-        Using Prefs As Form = Calls.PropertiesForm
-            Prefs.Show()
-            Dim Tables As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboEntities")
-            Tables.SelectedItem = Tables.Items.Cast(Of Act.Framework.CustomEntities.CustomEntityDescriptor).Single(Function(t) t.DisplayName = "Service Call")
-            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByDate").Checked = True
-            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByField").Checked = True
-            Dim Columns As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboColumn")
-            Columns.SelectedItem = Columns.Items.Cast(Of ACTField).Single(Function(f) f.DisplayName = "Status")
-            ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem = "="
-            ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text = "Open"
-            CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
-        End Using
+        SetFilter(Calls, "Service Call", "Status", "Open", True)
+        Dim ACTApp As Act.Framework.ActFramework = ACTGlobals.ACTApp
+        ACTApp.CustomEntities.CreateCustomSubEntity("VPVisits", "VP Visits", Act.Framework.CustomEntities.ParentEntity.Contact, True)
+        Dim Manager = ACTApp.CustomEntities.GetSubEntityManager(Of Act.Framework.CustomEntities.CustomSubEntity)(ACTApp.CustomEntities.GetCustomEntityDescriptor("VPVisits"))
+        Manager.CreateCustomEntity().Update()
+        Dim Visit As Act.Framework.CustomEntities.CustomSubEntity = Manager.CreateCustomEntity()
+        Visit.Fields("MANAGERUSERNAME", True) = "Maria Lopez"
+        Visit.Update()
+        Dim Visits As New CustomSubEntityInfo With {.UserNames = {"Admin User", "Maria Lopez"}}
+        SetFilter(Visits, "VP Visits", "Record Manager", "Maria Lopez", False)
         Dim First As New Dashboard
         GridOf(First).AddStrip()
+        GridOf(First).AddStrip()
         GridOf(First).CellPanel(0, 0) = NewPanel(Calls, New ACTUltraListControl)
+        GridOf(First).CellPanel(1, 0) = NewPanel(Visits, New ACTUltraListControl)
         First.SaveDashboard(Saved)
 
         Dim Second As Dashboard = Reopen(Saved)
-        Dim Panel As BasePanel = GridOf(Second).CellPanel(0, 0)
-        Panel.BeginRefreshData(True)
-        Assert.True(DialogDriver.WaitFor(Function() Not Panel.Refreshing))
-        Dim C As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Panel.Component)
+        Dim Restored As DashboardGrid = GridOf(Second)
+        Restored.RefreshAllPanels()
+        Assert.True(DialogDriver.WaitFor(Function() Restored.GetAllPanels.All(Function(p) Not p.Refreshing)))
+        Dim C As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Restored.CellPanel(0, 0).Component)
         Assert.StartsWith("Status", C.Field.DisplayName)
         Assert.StartsWith("Call Date", C.DateField.DisplayName)
-        Assert.Equal({"Cold room alarm", "Scanner driver update"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Panel.DisplayStyle), "Subject (Service Call)").OrderBy(Function(s) s).ToArray)
+        Assert.Equal({"Cold room alarm", "Scanner driver update"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Restored.CellPanel(0, 0).DisplayStyle), "Subject (Service Call)").OrderBy(Function(s) s).ToArray)
         Using Prefs As Form = C.PropertiesForm
             Prefs.Show()
-            Assert.Equal("Status", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboColumn").SelectedItem, ACTField).DisplayName)
-            Assert.Equal("=", ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem)
-            Assert.Equal("Open", ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text)
+            Assert.Equal("Status = Open", FieldFilter(Prefs))
             Assert.Equal("Call Date", CType(ActionTests.Find(Of ComboBox)(Prefs, "cboDateField").SelectedItem, Act.Framework.ComponentModel.DBFieldDescriptor).DisplayName)
+        End Using
+        Dim V As CustomSubEntityInfo = Assert.IsType(Of CustomSubEntityInfo)(Restored.CellPanel(1, 0).Component)
+        Assert.Equal({"Maria Lopez"}, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Restored.CellPanel(1, 0).DisplayStyle), "Record Manager (VP Visits)"))
+        Using Prefs As Form = V.PropertiesForm
+            Prefs.Show()
+            Assert.Equal("Record Manager = Maria Lopez", FieldFilter(Prefs))
         End Using
         Second.FindForm.Close()
     End Sub
+
+    ''' <summary>Sets a Custom Sub Entity panel's table and field filter (and its date filter) in its Data Properties, as the user does.</summary>
+    Private Shared Sub SetFilter(ByVal Info As CustomSubEntityInfo, ByVal Table As String, ByVal Column As String, ByVal Value As String, ByVal ByDate As Boolean)
+        Using Prefs As Form = Info.PropertiesForm
+            Prefs.Show()
+            Dim Tables As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboEntities")
+            Tables.SelectedItem = Tables.Items.Cast(Of Act.Framework.CustomEntities.CustomEntityDescriptor).Single(Function(t) t.DisplayName = Table)
+            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByDate").Checked = ByDate
+            ActionTests.Find(Of CheckBox)(Prefs, "chkFilterByField").Checked = True
+            Dim Columns As ComboBox = ActionTests.Find(Of ComboBox)(Prefs, "cboColumn")
+            Columns.SelectedItem = Columns.Items.Cast(Of ACTField).Single(Function(f) f.DisplayName = Column)
+            ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem = "="
+            ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text = Value
+            CType(Prefs.Controls.Find("btnOK", True)(0), Button).PerformClick()
+        End Using
+    End Sub
+
+    ''' <summary>The field filter the Data Properties show: field, operator and value.</summary>
+    Private Shared Function FieldFilter(ByVal Prefs As Form) As String
+        Return CType(ActionTests.Find(Of ComboBox)(Prefs, "cboColumn").SelectedItem, ACTField).DisplayName & " " & ActionTests.Find(Of ComboBox)(Prefs, "cboOperator").SelectedItem & " " & ActionTests.Find(Of ComboBox)(Prefs, "cboValue").Text
+    End Function
 
 End Class
