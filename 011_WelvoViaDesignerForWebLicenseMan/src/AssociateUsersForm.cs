@@ -264,6 +264,7 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
                         }
                     }
                 }
+                actFramework.LogOff();
                 LoggingManager.LogEvent("Successfully retrieved ACT! Users", "Count: " + actUsers.Count.ToString(), System.Diagnostics.TraceEventType.Verbose);
             }
             catch (ApplicationException ex)
@@ -399,7 +400,7 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
                 UpdateFormStatus(string.Empty);
                 ShowWaitPanel(false);
             }
-            else
+            else if (e.Result != null)
             {
                 // On success e.Result is the same instance that was passed in, now with
                 // ConnectionVerified set; re-entering NextButton_Click lets
@@ -439,7 +440,7 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
             {
                 MessageBox.Show(this, "There is a problem retrieving the ACT! Users. " + e.Error.Message, "Problem retrieving ACT! Users", MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
-            else
+            else if (e.Result != null)
             {
                 unassignedActUsers = (Users)e.Result;
                 ActUsersComboBox.DataSource = unassignedActUsers;
