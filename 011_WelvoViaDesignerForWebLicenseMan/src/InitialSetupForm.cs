@@ -384,8 +384,8 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
                 {
                     // Children whose AppRoot equals the site's own root application path are
                     // skipped. For site name 1, that path is "/LM/W3SVC/1/ROOT". A child that has
-                    // no AppRoot value throws here.
-                    if (!directoryPath.Properties["AppRoot"].Value.Equals(roodPath))
+                    // no AppRoot value is listed.
+                    if (!roodPath.Equals(directoryPath.Properties["AppRoot"].Value))
                     {
                         this.VirtualDirectoryComboBox.Items.Add(new DirectoryEntryHelper(directoryPath));
                     }
@@ -450,12 +450,17 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
 
         private void InstallButton_Click(object sender, EventArgs e)
         {
+            if (this.fileCopyBackgroundWorker.IsBusy)
+            {
+                return;
+            }
+
             LoggingManager.LogEvent("Starting installation.", "Starting installation process.",
                 TraceEventType.Information);
             this.UpdateFormStatus("Installing WelvoVia Designer for Web. Please wait...");
             this.ShowWaitPanel(true);
             // Only the v11 button is disabled while the copy runs. The v12+ button stays enabled,
-            // and starting the worker while it is busy makes RunWorkerAsync throw.
+            // so both install handlers return early while the worker is busy.
             this.btnInstallPre12.Enabled = false;
             this.CurrentStatusLabel.Text = "In Progress";
 
@@ -473,6 +478,11 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
 
         private void btnInstall12_Click(object sender, EventArgs e)
         {
+            if (this.fileCopyBackgroundWorker.IsBusy)
+            {
+                return;
+            }
+
             LoggingManager.LogEvent("Starting installation.", "Starting installation process.",
                TraceEventType.Information);
             this.UpdateFormStatus("Installing WelvoVia Designer for Web. Please wait...");

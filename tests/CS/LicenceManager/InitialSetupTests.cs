@@ -55,6 +55,8 @@ public class InitialSetupTests : LicenceManagerTest
         DialogDriver.Find<Button>(form, "SelectPhysicalPathButton").PerformClick();
         DialogDriver.Find<Button>(form, "NextButton").PerformClick();
         DialogDriver.Find<Button>(form, "btnInstall12").PerformClick();
+        // A second click while the copy runs is ignored (the button stays enabled).
+        DialogDriver.Find<Button>(form, "btnInstall12").PerformClick();
 
         Assert.True(DialogDriver.WaitFor(() => driver.Messages.Any(m => m.StartsWith("The local Web Server must be reset"))));
         Assert.Contains("Installation completed successfully for " + site, driver.Messages);
