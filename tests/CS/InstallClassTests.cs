@@ -8,7 +8,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS;
 
-// Job I1: the installer class as installutil runs it. The files it writes under
+// The installer class as installutil runs it. The files it writes under
 // CommonApplicationData are saved before each test and put back after it.
 public class InstallClassTests : IDisposable
 {

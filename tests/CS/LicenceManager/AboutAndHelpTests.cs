@@ -5,7 +5,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS.LicenceManager;
 
-// Job L5: Help opens the help file (a missing file or viewer is told), About shows the program.
+// Help opens the help file (a missing file or viewer is told), About shows the program.
 public class AboutAndHelpTests : LicenceManagerTest
 {
     [Fact]

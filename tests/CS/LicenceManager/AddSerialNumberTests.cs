@@ -6,7 +6,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS.LicenceManager;
 
-// Job L3: a serial number is added only when the licence server validates it; the stand-in refuses.
+// A serial number is added only when the licence server validates it; the stand-in refuses.
 public class AddSerialNumberTests : LicenceManagerTest
 {
     [Fact]

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS.LicenceManager;
 
-// Job L4, behind the licence check: the test writes a licence file holding a serial number by its
+// Behind the licence check: the test writes a licence file holding a serial number by its
 // own call. An ACT! administrator of a fresh demo database associates its users with the serial
 // number's seats; the assignments are viewed and exported.
 public class AssociateUsersTests : LicenceManagerTest

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS.LicenceManager;
 
-// Job L2: Initial Setup copies the web designer's files (the Designer's install folder, as its
+// Initial Setup copies the web designer's files (the Designer's install folder, as its
 // InstallPath.dat names it) into a chosen folder. There is no IIS here: the site lookup fails as
 // the code handles it. InstallPath.dat is saved before the test and put back after it.
 public class InitialSetupTests : LicenceManagerTest

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace WelvoVia.Tests.CS.LicenceManager;
 
-// Job L1: the menu of tasks, with Associate, View and Export behind the licence check.
+// The menu of tasks, with Associate, View and Export behind the licence check.
 public class MenuTests : LicenceManagerTest
 {
     private static MenuForm ShowMenu()
