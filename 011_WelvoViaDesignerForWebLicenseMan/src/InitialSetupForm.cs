@@ -378,14 +378,14 @@ namespace WelvoVia.DesignerForWeb.LicenseManager
                 // entry itself.
                 DirectoryEntry directoryEntry = new DirectoryEntry(selectedWebServer.DirectoryEntry.Path + @"/Root");
 
-                string roodPath = "/LM/W3SVC/" + selectedWebServer.DirectoryEntry.Name + "/ROOT";
+                string rootPath = "/LM/W3SVC/" + selectedWebServer.DirectoryEntry.Name + "/ROOT";
 
                 foreach (DirectoryEntry directoryPath in directoryEntry.Children)
                 {
                     // Children whose AppRoot equals the site's own root application path are
                     // skipped. For site name 1, that path is "/LM/W3SVC/1/ROOT". A child that has
                     // no AppRoot value is listed.
-                    if (!roodPath.Equals(directoryPath.Properties["AppRoot"].Value))
+                    if (!rootPath.Equals(directoryPath.Properties["AppRoot"].Value))
                     {
                         this.VirtualDirectoryComboBox.Items.Add(new DirectoryEntryHelper(directoryPath));
                     }
