@@ -6,7 +6,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A7 and the ACT! view actions of A4, with the dashboard open inside the ACT! program: the Contact
+''' The ACT! views and the ACT! view actions, with the dashboard open inside the ACT! program: the Contact
 ''' Details panel shows ACT!'s contact detail view for the contact chosen in a list panel, in the
 ''' layout chosen in its properties, and saves changes; go-to actions switch ACT! to the records,
 ''' double-clicking an activity edits it in ACT!'s activity dialog, clearing it clears it in ACT!.

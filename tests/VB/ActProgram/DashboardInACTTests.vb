@@ -4,7 +4,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A2: inside the ACT! program the dashboard's plug-in adds the View menu item, the toolbar button
+''' Inside the ACT! program the dashboard's plug-in adds the View menu item, the toolbar button
 ''' and the nav-bar button; each opens the dashboard as an ACT! view with the side panel (tips, trial
 ''' days) beside it, the first time with the Getting Started wizard. Logoff saves the dashboard once
 ''' it was opened, and the next start opens it again.

@@ -2,7 +2,7 @@ Imports System.IO
 Imports WelvoVia
 
 ''' <summary>
-''' The activation check that D1 runs at start, and the edition gate behind it.
+''' The activation check that the dashboard runs at start, and the edition gate behind it.
 ''' </summary>
 Public Class ActivationTests
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports WelvoVia
 
 ''' <summary>
-''' D4: a dashboard saved to a file opens again with the same layout, colours and print settings.
+''' A dashboard saved to a file opens again with the same layout, colours and print settings.
 ''' </summary>
 Public Class DashboardFileTests
 

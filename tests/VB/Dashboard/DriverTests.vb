@@ -2,7 +2,7 @@ Imports System.IO
 Imports WelvoVia
 
 ''' <summary>
-''' D1 and D6: the dashboard program's start through Driver.Main, as a user or a schedule runs it.
+''' The dashboard program's start through Driver.Main, as a user or a schedule runs it.
 ''' </summary>
 Public Class DriverTests
     Implements IDisposable

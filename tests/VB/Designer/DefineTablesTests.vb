@@ -4,7 +4,7 @@ Imports WelvoVia.Designer
 Imports FieldType = WelvoVia.Designer.MetaDataManager.FieldDataTypes
 
 ''' <summary>
-''' G2: custom tables, their fields, relationships and screens, defined through Tools > Define
+''' Custom tables, their fields, relationships and screens, defined through Tools > Define
 ''' Custom Tables (DefineFields and its wizards) behind the licence check, in the database and the
 ''' metadata file, and there again at the next logon.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports Infragistics.Win.UltraWinTree
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G3: Tools > WelvoVia Designer - Manager (EntityManager) with its panels: a table added on the
+''' Tools > WelvoVia Designer - Manager (EntityManager) with its panels: a table added on the
 ''' Tables panel gets its node in the tree, the tables list goes to Excel (the stand-in's workbook),
 ''' OK saves the metadata, the tree's Delete Table drops a table; it is for managers and
 ''' administrators, another user is told why and gets the About box instead.

@@ -4,7 +4,7 @@ Imports FieldType = WelvoVia.Designer.MetaDataManager.FieldDataTypes
 Imports Record = Act.Framework.CustomEntities.CustomSubEntity
 
 ''' <summary>
-''' G7, G12 on the "Projects" table (RecordProjects) behind the licence check: the sum calculation,
+''' The record form on the "Projects" table (RecordProjects) behind the licence check: the sum calculation,
 ''' the record form's field controls (memo, lookup, grid, related field, file link, static text and
 ''' picture) and the related-record tabs of the company and group detail views.
 ''' </summary>

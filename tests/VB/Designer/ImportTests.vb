@@ -5,7 +5,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports FieldType = WelvoVia.Designer.MetaDataManager.FieldDataTypes
 
 ''' <summary>
-''' G9: File > WelvoVia Designer Import (the ImportData wizard and ImportHelper) behind the licence
+''' File > WelvoVia Designer Import (the ImportData wizard and ImportHelper) behind the licence
 ''' check: a CSV file's rows become records of the Projects table linked to the contacts they match.
 ''' </summary>
 Public Class ImportTests

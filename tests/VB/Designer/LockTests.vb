@@ -4,7 +4,7 @@ Imports WelvoVia.Designer
 Imports WelvoVia.Designer.Store
 
 ''' <summary>
-''' G13: a script or table locked for resale (LockItem) stays disabled, with its reason, unless a
+''' A script or table locked for resale (LockItem) stays disabled, with its reason, unless a
 ''' Full purchase or an unexpired trial of its product is recorded. The purchases are read from
 ''' the Designer user "designer x do not delete", where the app store (not in the repo) keeps
 ''' them; here only the test's own call records one.

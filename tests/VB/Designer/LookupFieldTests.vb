@@ -1,7 +1,7 @@
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G7 on the "Projects" table (RecordProjects) behind the licence check: the record form's
+''' On the "Projects" table (RecordProjects) behind the licence check: the record form's
 ''' opportunity and activity lookup fields with their button's menus; the screen designer's
 ''' gridlines and save link.
 ''' </summary>

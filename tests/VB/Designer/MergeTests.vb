@@ -4,7 +4,7 @@ Imports WelvoVia.Designer
 Imports Word = Microsoft.Office.Interop.Word
 
 ''' <summary>
-''' G11: Word templates made with the merge toolbars, and merges of "Projects" records (as the
+''' Word templates made with the merge toolbars, and merges of "Projects" records (as the
 ''' record grid merges its selected rows), of the current contact (Write menu) and of a group's
 ''' license records into a Word document and to e-mail, behind the licence check, on the Word,
 ''' Excel and Outlook stand-ins.

@@ -2,7 +2,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G4-G7, G12 on the "Projects" table (RecordProjects) behind the licence check: the tab of a
+''' Records on the "Projects" table (RecordProjects) behind the licence check: the tab of a
 ''' contact's projects, the list view and lookup, the record grid's jobs, the record form with its
 ''' field controls, and the count calculation into the contact's field.
 ''' </summary>
@@ -227,7 +227,7 @@ Public Class RecordTests
     End Sub
 
     ''' <summary>
-    ''' The dashboard's Custom Sub Entity component inside ACT! (A3, A4): it lists the table's rows
+    ''' The dashboard's Custom Sub Entity component inside ACT!: it lists the table's rows
     ''' with their contact's fields, and a double-click opens the row in the Designer's record form.
     ''' </summary>
     <Fact>

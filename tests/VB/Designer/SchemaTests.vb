@@ -2,7 +2,7 @@ Imports System.IO
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G10: a schema exported from one demo database (Define Custom Tables > Export Schema) is imported
+''' A schema exported from one demo database (Define Custom Tables > Export Schema) is imported
 ''' into a fresh one (Define Custom Tables > Import Schema) behind the licence check: tables, fields,
 ''' pick lists, relationships, and the layouts and templates written to the workgroup's folders.
 ''' </summary>

@@ -3,7 +3,7 @@ Imports Infragistics.Win.UltraWinGrid
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G7's screen designer on the "Projects" screen (RecordProjects): the record form opened in
+''' The screen designer on the "Projects" screen (RecordProjects): the record form opened in
 ''' design mode from QuickView, fields added, moved, spanned, removed and restyled, colour, pictures
 ''' and text, and a field dropped from QuickView.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports WelvoVia.Designer
 
 ''' <summary>
-''' G8: scripts written in the script editor (from its template), compiled at run time by the
+''' Scripts written in the script editor (from its template), compiled at run time by the
 ''' VB compiler, and run by the Designer on ACT! events, screen events and field exits, behind the
 ''' licence check (the test sets the edition by its own call).
 ''' </summary>

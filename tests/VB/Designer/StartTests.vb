@@ -2,7 +2,7 @@ Imports System.IO
 Imports Act.Framework.CustomEntities
 
 ''' <summary>
-''' G1: the ACT! program loads the Designer and logs on. The activation check runs first (the
+''' The ACT! program loads the Designer and logs on. The activation check runs first (the
 ''' activation dialog asks the licence server stand-in, which refuses). Behind the check (the test
 ''' sets the edition by its own call) logon loads the metadata from the metadata file, adds the
 ''' Tools/File/Write menus and the nav-bar group, and shows the welcome window; logoff saves the

@@ -9,7 +9,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A4 with J8: the right-click actions of the ACT! components, run from the list of a panel on a
+''' The right-click actions of the ACT! components, run from the list of a panel on a
 ''' dashboard on the rows the user selected, change the demo records as their names say (read back
 ''' through ACT!), the mass update dialog only on the selected records.
 ''' </summary>

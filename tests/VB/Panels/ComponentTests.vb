@@ -6,7 +6,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A3 with D3 and D8: each ACT! component in an ACT Panel, refreshed as the dashboard refreshes
+''' Each ACT! component in an ACT Panel, refreshed as the dashboard refreshes
 ''' it, lists in the ACT! list style the demo records that its preferences select.
 ''' </summary>
 Public Class ComponentTests

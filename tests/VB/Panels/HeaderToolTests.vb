@@ -2,7 +2,7 @@ Imports WelvoVia
 Imports WelvoVia.ACTPanels
 
 ''' <summary>
-''' A9: the tools in an ACT Panel's header (quick date range, users, group) change the component's
+''' The tools in an ACT Panel's header (quick date range, users, group) change the component's
 ''' filter and refresh the panel with the records the new filter selects.
 ''' </summary>
 Public Class HeaderToolTests

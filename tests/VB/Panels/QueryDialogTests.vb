@@ -4,7 +4,7 @@ Imports WelvoVia
 Imports WelvoVia.ACTPanels
 
 ''' <summary>
-''' A6: the lookup dialog of the query components, opened from the panel's preferences button: the
+''' The lookup dialog of the query components, opened from the panel's preferences button: the
 ''' lines built from ACT!'s entities, fields, operators and values, with parentheses and And/Or,
 ''' preview the records, and the panel lists them, also after the dashboard is saved and opened again.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' D4 with ACT! panels: a dashboard saved with ACT Panels opens again, in another dashboard, with
+''' A dashboard saved with ACT Panels opens again, in another dashboard, with
 ''' the same components, filters, date field, list columns, graph category and KPIs, and refreshes
 ''' to the same demo records.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A1 and D2: the dashboard program started alone with /f /u /p logs on to ACT!, and its Panel
+''' The dashboard program started alone with /f /u /p logs on to ACT!, and its Panel
 ''' Wizard offers the ACT! components and display styles, also while the program stays locked.
 ''' </summary>
 Public Class StandaloneTests

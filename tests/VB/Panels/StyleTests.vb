@@ -2,7 +2,7 @@ Imports WelvoVia
 Imports WelvoVia.ACTPanels
 
 ''' <summary>
-''' A5 with D9 and D10: the ACT! graph and KPI styles over ACT! data.
+''' The ACT! graph and KPI styles over ACT! data.
 ''' </summary>
 Public Class StyleTests
     Implements IClassFixture(Of DemoDashboard)

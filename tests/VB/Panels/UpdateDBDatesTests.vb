@@ -6,7 +6,7 @@ Imports WelvoVia.ACTPanels
 Imports ACTGlobals = WelvoVia.ACTPanels.Globals
 
 ''' <summary>
-''' A8: the Update DB Dates display, offered inside ACT! on a demo database, moves the dates of the
+''' The Update DB Dates display, offered inside ACT! on a demo database, moves the dates of the
 ''' record kinds ticked by the days given.
 ''' </summary>
 Public Class UpdateDBDatesTests

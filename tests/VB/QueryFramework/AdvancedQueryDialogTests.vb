@@ -4,7 +4,7 @@ Imports Act.WelvoVia.QueryFramework
 Imports Infragistics.Win.UltraWinEditors
 Imports Infragistics.Win.UltraWinGrid
 
-''' <summary>Q1 through the AdvancedQuery dialog (shown modeless, so nothing waits for a user).</summary>
+''' <summary>The query engine through the AdvancedQuery dialog (shown modeless, so nothing waits for a user).</summary>
 Public Class AdvancedQueryDialogTests
     Implements IClassFixture(Of DemoQueryEngine)
 

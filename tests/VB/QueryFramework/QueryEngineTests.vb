@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports Act.WelvoVia.QueryFramework
 
-''' <summary>Q1: the query engine over the demo database (build, run, describe, save and load).</summary>
+''' <summary>The query engine over the demo database (build, run, describe, save and load).</summary>
 Public Class QueryEngineTests
     Implements IClassFixture(Of DemoQueryEngine)
 

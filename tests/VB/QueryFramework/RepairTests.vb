@@ -1,6 +1,6 @@
 Imports Act.WelvoVia.QueryFramework
 
-''' <summary>Q2: a query on a reporting view that lacks a column is mended by the maintenance procedures.</summary>
+''' <summary>A query on a reporting view that lacks a column is mended by the maintenance procedures.</summary>
 Public Class RepairTests
     Implements IClassFixture(Of DemoQueryEngine)
 

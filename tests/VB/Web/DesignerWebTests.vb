@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' W1-W5: the Designer for the web (004 + 006) through its pages, requests sent to the web host
+''' The Designer for the web (004 + 006) through its pages, requests sent to the web host
 ''' stand-in on 127.0.0.1 as a browser sends them (a page that a script opens in a window is opened
 ''' as the next request).
 ''' </summary>

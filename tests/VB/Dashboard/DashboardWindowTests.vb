@@ -4,9 +4,9 @@ Imports WelvoVia
 Imports Infragistics.Win.UltraWinExplorerBar
 
 ''' <summary>
-''' D2, D4, D5 and D7: the dashboard's own jobs in its window, with ACT! panels on the demo database.
+''' The dashboard's own tasks in its window, with ACT! panels on the demo database.
 ''' </summary>
-Public Class DashboardJobsTests
+Public Class DashboardWindowTests
     Implements IDisposable
 
     Private ReadOnly Demo As New DemoDashboard
