@@ -1084,8 +1084,8 @@ Public Class ACTComponentController
         Dim SplitPct As Single = dfQuamenixUsersSplitPct(Name, Obj)
         Dim Opportunity As Opportunity = Obj
         If SplitPct = 0 Then Return 0
-        Dim WightedTotal As Decimal = Opportunity.WeightedTotal
-        Return SplitPct * WightedTotal
+        Dim WeightedTotal As Decimal = Opportunity.WeightedTotal
+        Return SplitPct * WeightedTotal
     End Function
     Private Shared Function dfQuamenixUsersClosed(ByVal Name As String, ByVal Obj As Object) As Object
         Dim SplitPct As Single = dfQuamenixUsersSplitPct(Name, Obj)

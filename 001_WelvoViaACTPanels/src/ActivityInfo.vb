@@ -168,7 +168,7 @@ Public Class ActivityInfo
     Protected Overrides Sub InnerDeserialize(ByVal reader As System.Xml.XmlReader)
         MyBase.InnerDeserialize(reader)
 
-        Dim bActivitiesForGroup As String
+        Dim showActivitiesForGroupText As String
         Dim Types As ArrayList
         Dim Priorities As ArrayList
         Logging.WriteBeginDeserializationLoopToLog()
@@ -181,10 +181,10 @@ Public Class ActivityInfo
                     Case "Activity"
                         Me.Status = reader.Item("Status")
                         Me.Regardings = reader.Item("Regardings")
-                        bActivitiesForGroup = reader("ShowActivitiesForGroup")
+                        showActivitiesForGroupText = reader("ShowActivitiesForGroup")
                         ' TryParse sets the value to False when the attribute is missing or
                         ' unreadable.
-                        Boolean.TryParse(bActivitiesForGroup, Me.ShowActivitiesForGroup)
+                        Boolean.TryParse(showActivitiesForGroupText, Me.ShowActivitiesForGroup)
 
                     Case "Types"
                         Types = New ArrayList

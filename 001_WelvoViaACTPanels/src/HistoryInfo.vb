@@ -278,8 +278,8 @@ Public Class HistoryInfo
                     stfColl.Add(stf)
                 Next
 
-                Dim lol As New Act.Framework.FilterClause(stfColl.ToArray(GetType(Act.Framework.StaticTextFilterCriteria)), Act.Framework.FilterClause.LogicalConnector.Or_)
-                _FilterCriteria.Add(lol)
+                Dim regardingClause As New Act.Framework.FilterClause(stfColl.ToArray(GetType(Act.Framework.StaticTextFilterCriteria)), Act.Framework.FilterClause.LogicalConnector.Or_)
+                _FilterCriteria.Add(regardingClause)
 
             End If
 

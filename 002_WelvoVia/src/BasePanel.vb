@@ -510,10 +510,10 @@ Public Class BasePanel
         ' disposal, no redraw is queued.
         If Me.Created AndAlso Not Me.IsDisposed Then
             Refreshing = True
-            Dim uiHanderThread As New UIHandler(AddressOf RefreshDisplayThread)
+            Dim refreshHandler As New UIHandler(AddressOf RefreshDisplayThread)
             ' Control.BeginInvoke queues the redraw on the UI thread, so the display overrides may
             ' touch controls directly.
-            BeginInvoke(uiHanderThread)
+            BeginInvoke(refreshHandler)
         End If
     End Sub
 
@@ -808,13 +808,13 @@ Public Class BasePanel
         Dim g As Graphics = Me.CreateGraphics()
         If Not Title = "" Then
             If lblName.Width > 0 And lblName.Height > 0 Then
-                Dim height, hei, width As Single
-                hei = g.MeasureString(Title, lblName.Font).Height
+                Dim height, lineHeight, width As Single
+                lineHeight = g.MeasureString(Title, lblName.Font).Height
                 ' The height is the line height times the number of lines the title wraps to,
                 ' capped at three. For example, with a 16 px line, a 500 px title and a 200 px
                 ' label: 500 \ 200 = 2, giving 3 lines and 48 px.
-                height = hei * (1 + g.MeasureString(Title, lblName.Font).Width \ lblName.Width)
-                If height > hei * 3 Then height = hei * 3
+                height = lineHeight * (1 + g.MeasureString(Title, lblName.Font).Width \ lblName.Width)
+                If height > lineHeight * 3 Then height = lineHeight * 3
                 ' The title label shares the header with the line and the options strip docked
                 ' under it, so their height is added: Mono's Label draws no line that does not fit.
                 height += pnlLine.Height + pnlOptionsText.Height

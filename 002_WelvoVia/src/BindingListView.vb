@@ -2,7 +2,7 @@ Imports System.ComponentModel
 
 
 ''' <summary>
-''' Bindable list that keeps every added item in m_lstOrginal, so removing a filter refills the view
+''' Bindable list that keeps every added item in m_lstOriginal, so removing a filter refills the view
 ''' from that copy; sorting reorders only the shown items.
 ''' </summary>
 Public Class BindingListView(Of T)
@@ -15,7 +15,7 @@ Public Class BindingListView(Of T)
     Private m_SortDirection As ListSortDirection
     Private m_SortProperty As PropertyDescriptor
     Private m_strFilter As String
-    Dim m_lstOrginal As New List(Of T)
+    Dim m_lstOriginal As New List(Of T)
     Dim filtering As Boolean = False
 
     Public Sub New()
@@ -26,7 +26,7 @@ Public Class BindingListView(Of T)
     Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
         MyBase.InsertItem(index, item)
         If Not filtering Then
-            m_lstOrginal.Insert(index, item)
+            m_lstOriginal.Insert(index, item)
         End If
     End Sub
 
@@ -37,14 +37,14 @@ Public Class BindingListView(Of T)
 
     ''' <summary>
     ''' The old item must be read before MyBase.SetItem overwrites the slot. IndexOf matches by
-    ''' Equals, so with duplicates the first equal entry in m_lstOrginal is replaced.
+    ''' Equals, so with duplicates the first equal entry in m_lstOriginal is replaced.
     ''' </summary>
     Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As T)
         Dim used As T = Me.Items.Item(index)
         MyBase.SetItem(index, item)
-        Dim i As Integer = m_lstOrginal.IndexOf(used)
+        Dim i As Integer = m_lstOriginal.IndexOf(used)
 
-        m_lstOrginal.Item(i) = item
+        m_lstOriginal.Item(i) = item
     End Sub
 
 #Region "IBindingList Overrides"
@@ -135,11 +135,11 @@ Public Class BindingListView(Of T)
     End Property
 
     ''' <summary>
-    ''' Refilling from m_lstOrginal restores insertion order and drops any sort applied to the view.
+    ''' Refilling from m_lstOriginal restores insertion order and drops any sort applied to the view.
     ''' </summary>
     Public Sub RemoveFilter() Implements System.ComponentModel.IBindingListView.RemoveFilter
         m_bIsFiltered = False
-        FillList(m_lstOrginal)
+        FillList(m_lstOriginal)
 
     End Sub
 

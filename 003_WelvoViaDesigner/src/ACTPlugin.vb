@@ -253,7 +253,7 @@ Partial Public Class ACTPlugin
                         AddHandler MetadataManager.ActFwk.Activities.ActivityCleared, AddressOf ACTApp_ActivityCleared
 
                         AddHandler Globals.EntityManagerClosed, AddressOf EntityManagerClosed
-                        AddHandler Globals.EntityManagerOpening, AddressOf EntityMangerOpening
+                        AddHandler Globals.EntityManagerOpening, AddressOf EntityManagerOpening
                     End If
 
                     ' The script logon hook runs only with the Scripting feature, and it is
@@ -415,7 +415,7 @@ Partial Public Class ACTPlugin
             RemoveHandler MetadataManager.ActFwk.Activities.ActivityCleared, AddressOf ACTApp_ActivityCleared
 
             RemoveHandler Globals.EntityManagerClosed, AddressOf EntityManagerClosed
-            RemoveHandler Globals.EntityManagerOpening, AddressOf EntityMangerOpening
+            RemoveHandler Globals.EntityManagerOpening, AddressOf EntityManagerOpening
 
             ' Menus and the cached view-menu lists are removed only when a UI exists. Startup
             ' adds them again on the next logon.
@@ -637,7 +637,7 @@ Partial Public Class ACTPlugin
     ''' Tabs are removed before the Entity Manager opens, and the flag stops LayoutChanged from
     ''' rebuilding them while it is open.
     ''' </summary>
-    Private Sub EntityMangerOpening(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EntityManagerOpening(ByVal sender As Object, ByVal e As System.EventArgs)
         RemoveAllTabs()
         EntityManagerOpened = True
     End Sub

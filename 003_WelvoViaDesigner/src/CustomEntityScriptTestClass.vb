@@ -29,20 +29,20 @@ Public Class CustomEntityScriptTestClass
 
             Dim servicePrefix As String = Me.GetContactFieldValue(currUserContact, "ServicePrefix")
 
-            Dim nextServicId As String = Me.GetContactFieldValue(currUserContact, "NextServiceId")
+            Dim nextServiceId As String = Me.GetContactFieldValue(currUserContact, "NextServiceId")
 
             ' A missing or non-numeric counter starts again at 100.
-            If Not IsNumeric(nextServicId) Then
-                nextServicId = 100
+            If Not IsNumeric(nextServiceId) Then
+                nextServiceId = 100
             End If
 
             ' Year and counter are joined with no separator, so counter 100 gives prefix-, then
             ' the year, then 100.
-            Dim callId As String = servicePrefix & "-" & Now.Year & nextServicId
+            Dim callId As String = servicePrefix & "-" & Now.Year & nextServiceId
 
             ' The counter is stored on the current user's own contact before the number is placed
             ' on the form.
-            Me.SetContactFieldValue(currUserContact, "NextServiceId", CInt(nextServicId) + 1)
+            Me.SetContactFieldValue(currUserContact, "NextServiceId", CInt(nextServiceId) + 1)
 
             Me.SetValue(fieldName) = callId
         End If

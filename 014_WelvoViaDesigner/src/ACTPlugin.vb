@@ -185,7 +185,7 @@ Public Class ACTPlugin
 
 
                             AddHandler Globals.EntityManagerClosed, AddressOf EntityManagerClosed
-                            AddHandler Globals.EntityManagerOpening, AddressOf EntityMangerOpening
+                            AddHandler Globals.EntityManagerOpening, AddressOf EntityManagerOpening
 
                         End If
 
@@ -364,7 +364,7 @@ Public Class ACTPlugin
             RemoveHandler MetadataManager.ActFwk.Activities.ActivityCleared, AddressOf ACTApp_ActivityCleared
 
             RemoveHandler Globals.EntityManagerClosed, AddressOf EntityManagerClosed
-            RemoveHandler Globals.EntityManagerOpening, AddressOf EntityMangerOpening
+            RemoveHandler Globals.EntityManagerOpening, AddressOf EntityManagerOpening
 
 
             Dim ui As UIHelper = New UIHelper(MetadataManager)
@@ -733,7 +733,7 @@ Public Class ACTPlugin
         LayoutChanged(layoutFileInfo)
     End Sub
 
-    Private Sub EntityMangerOpening(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EntityManagerOpening(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Tabs are disposed before the flag is set, so no rebuild can start while the entity
         ' manager is open.
         RemoveAllTabs()

@@ -463,7 +463,7 @@ Partial Public Class ImportData
         gridGroupMatch.DataBind()
     End Sub
 
-    Private Sub btnAddOpportunitMatch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddOpportunityMatch.Click
+    Private Sub btnAddOpportunityMatch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddOpportunityMatch.Click
         IH.OpportunityMatch.Add(New ImportHelper.DataMapItem)
         gridOpportunityMatch.DataBind()
     End Sub

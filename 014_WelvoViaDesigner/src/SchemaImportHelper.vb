@@ -599,8 +599,8 @@ Public Class SchemaImportHelper
             End If
         End If
 
-        Dim returnival As New MetaTable
-        With returnival
+        Dim newTable As New MetaTable
+        With newTable
             .TableName = tn
             .TableDisplayName = dn
             .LinkContact = Contact
@@ -611,7 +611,7 @@ Public Class SchemaImportHelper
             .ShowListViewInMenu = ShowInMenu
             .Picture = p
         End With
-        Return returnival
+        Return newTable
     End Function
 
     Private Function CreateMetaField(ByVal reader As XmlReader, ByVal EntityType As MetaDataManager.EntityTypes, ByVal MetaTable As MetaTable) As MetaField
@@ -669,7 +669,7 @@ Public Class SchemaImportHelper
             .IsTracked = tracking
             .MaxLength = maxlength
             .PrecisionLeft = precl
-            .PrecsionRight = precr
+            .PrecisionRight = precr
             .Dropdown = dropdown
             .PicklistName = picklistname
             .IsLimitToList = limittolist
@@ -906,7 +906,7 @@ Public Class SchemaImportHelper
                     Case MetaDataManager.FieldDataTypes.Decimal
                         Try
                             ' A precision failure is logged, and the field is still saved.
-                            Me.Manager.CTM.SetPrecision(f, MetaField.PrecisionLeft, MetaField.PrecsionRight)
+                            Me.Manager.CTM.SetPrecision(f, MetaField.PrecisionLeft, MetaField.PrecisionRight)
                         Catch ex As Exception
                             Me.ImportTablesWriteToLog("Could not set precision on the field.  " & ex.ToString)
                         End Try
@@ -1043,7 +1043,7 @@ Public Class SchemaImportHelper
         Public Property IsTracked() As Boolean = False
         Public Property MaxLength() As String = ""
         Public Property PrecisionLeft() As Integer = 8
-        Public Property PrecsionRight() As Integer = 4
+        Public Property PrecisionRight() As Integer = 4
         Public Property Dropdown() As Boolean = False
         Public Property PicklistName() As String = ""
         Public Property IsLimitToList() As Boolean = False

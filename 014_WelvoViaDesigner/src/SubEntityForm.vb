@@ -913,7 +913,7 @@ Public Class SubEntityForm
         End If
     End Sub
 
-    Private Sub picBackgroundColor_ClickgbBackgroundColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picBackgroundColor.Click, gbBackgroundColor.Click
+    Private Sub BackgroundColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picBackgroundColor.Click, gbBackgroundColor.Click
 
         Dim dlg As New ColorDialog
         dlg.Color = picBackgroundColor.BackColor
