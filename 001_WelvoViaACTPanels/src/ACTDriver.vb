@@ -313,7 +313,7 @@ Public Class ACTDriver : Implements IPluginDriver
         Exit Sub
       End If
 
-      Dim mSideBar As DevComponents.DotNetBar.SideBar = CType(CType(Globals.ACTUI.Controls.Find("NavBar", True)(0), System.Windows.Forms.Control), DevComponents.DotNetBar.SideBar)
+      Dim mSideBar As DevComponents.DotNetBar.SideBar = CType(Globals.ACTUI.Controls.Find("NavBar", True)(0), DevComponents.DotNetBar.SideBar)
 
       ' The name check keeps later ticks from adding a second button.
       If Not mSideBar.ExpandedPanel.SubItems.Contains("btnDashboard") Then

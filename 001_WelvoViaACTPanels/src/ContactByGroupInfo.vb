@@ -199,7 +199,7 @@ Public Class ContactByGroupInfo
             For Each lvw As System.Windows.Forms.ListViewItem In e.SelectedObjects
                 ' Items without a Tag are skipped. A Tag is cast straight to Contact, so any
                 ' other object in it throws here.
-                If Not lvw.Tag Is Nothing Then cids.Add(CType(CType(lvw.Tag, Act.Framework.Contacts.Contact).ID, Guid))
+                If Not lvw.Tag Is Nothing Then cids.Add(CType(lvw.Tag, Act.Framework.Contacts.Contact).ID)
             Next
             ' Replaces the ACT! current contact list with exactly the selected contacts, in
             ' selection order.

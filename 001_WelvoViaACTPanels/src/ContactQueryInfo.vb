@@ -257,7 +257,7 @@ Public Class ContactQueryInfo
             For Each lvw As System.Windows.Forms.ListViewItem In e.SelectedObjects
                 ' Items without a Tag are skipped. Any other Tag object fails the cast to
                 ' Contact.
-                If Not lvw.Tag Is Nothing Then cids.Add(CType(CType(lvw.Tag, Act.Framework.Contacts.Contact).ID, Guid))
+                If Not lvw.Tag Is Nothing Then cids.Add(CType(lvw.Tag, Act.Framework.Contacts.Contact).ID)
             Next
             Globals.ACTUI.ApplicationState.SetCurrentContactList(Globals.ACTApp.Contacts.GetContactsByID(Nothing, CType(cids.ToArray(GetType(Guid)), Guid())), Nothing)
             If cids.Count > 1 Then

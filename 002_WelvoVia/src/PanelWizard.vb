@@ -370,7 +370,7 @@ Public Class PanelWizard
                     ' This is a late-bound Tag access. The Tag must hold a BaseDisplayStyle.
                     Panel.DisplayStyle = CType(sender.tag, BaseDisplayStyle)
 
-                    Dim ctrl As Control = CType(CType(sender.tag, BaseDisplayStyle).PropertiesControl, Control)
+                    Dim ctrl As Control = CType(sender.tag, BaseDisplayStyle).PropertiesControl
                     If Not ctrl Is Nothing Then
                         ctrl.Top = 0
                         ctrl.Left = 0

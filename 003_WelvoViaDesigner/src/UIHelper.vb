@@ -82,11 +82,11 @@ Public Class UIHelper
         Dim ViewObject As ACT.UI.ViewAgent = MetadataManager.ActUI.GetType().Assembly.CreateInstance("ACT.UI.ViewAgent", True, newBinding, Nothing, Args, newInfo, Nothing)
         If Not ViewObject Is Nothing Then
             Try
-                Args = New Object() {CType(x, Control), CType(x, TableList).InterfaceDisplayName, ViewObject, CType(x, TableList).GetCommandBarCollection, CType(x, TableList).InterfaceDisplayName}
+                Args = New Object() {x, x.InterfaceDisplayName, ViewObject, x.GetCommandBarCollection, x.InterfaceDisplayName}
                 oTableListView = MetadataManager.ActUI.GetType().Assembly.CreateInstance("ACT.UI.ViewPacket", True, newBinding, Nothing, Args, newInfo, Nothing)
                 Dim vm As ACT.UI.ViewManager = MetadataManager.ActUI.GetType.GetProperty("ViewManager", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MetadataManager.ActUI, New Object() {})
                 Dim viewHash As Hashtable = vm.GetType().GetField("views", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vm)
-                viewHash.Add(CType(x, TableList).InterfaceDisplayName, oTableListView)
+                viewHash.Add(x.InterfaceDisplayName, oTableListView)
             Catch ex As Exception
                 'Some kind of exception was thrown.
             End Try

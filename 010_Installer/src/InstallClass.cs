@@ -31,22 +31,19 @@ public class InstallClass : System.Configuration.Install.Installer
     {
         base.Install(stateSaver);
         var fileLocation = Path.GetDirectoryName(base.Context.Parameters["assemblypath"]);
-        string str = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard";
-        string fileName = str + "\\InstallPath.dat";
-        bool flag = !Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results");
-        if (flag)
+        string dashboardFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard";
+        string fileName = dashboardFolder + "\\InstallPath.dat";
+        if (!Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results"))
         {
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results");
         }
 
-        flag = !Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard");
-        if (flag)
+        if (!Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard"))
         {
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard");
         }
 
-        flag = File.Exists(fileName);
-        if (flag)
+        if (File.Exists(fileName))
         {
             try
             {
@@ -55,7 +52,6 @@ public class InstallClass : System.Configuration.Install.Installer
             catch (Exception ex)
             {
                 ProjectData.SetProjectError(ex);
-                var ex2 = ex;
                 ProjectData.ClearProjectError();
             }
         }
@@ -69,7 +65,6 @@ public class InstallClass : System.Configuration.Install.Installer
         catch (Exception ex)
         {
             ProjectData.SetProjectError(ex);
-            var ex2 = ex;
             ProjectData.ClearProjectError();
         }
 
