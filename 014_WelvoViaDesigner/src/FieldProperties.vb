@@ -93,7 +93,7 @@ Public Class FieldProperties
         ' Height in pixels maps to a line count as one 29 px line plus 28 px per extra line. For
         ' example, 85 px gives (85 - 29) / 28 + 1 = 3 lines. This must stay the inverse of the
         ' formula in txtNumLines_ValueChanged.
-        txtNumLines.Value = CInt((ControlItem.FieldControlHeight - 29) / 28) + 1
+        txtNumLines.Value = CInt((ControlItem.FieldControlHeight - Constants.DEFAULTFIELDCONTROLHEIGHT) / 28) + 1
 
         ' LayoutPosition must be a TableLayoutPosition here, or CType throws.
         txtRowSpan.Value = CType(ControlItem.LayoutPosition, Layout.TableLayoutPosition).RowSpan
@@ -149,7 +149,7 @@ Public Class FieldProperties
         Else
             ' Lines back to pixels with the same 29 + 28 per extra line rule. For example, 3 lines
             ' gives 2 * 28 + 29 = 85 px.
-            ControlItem.FieldControlHeight = ((txtNumLines.Value - 1) * 28) + 29
+            ControlItem.FieldControlHeight = ((txtNumLines.Value - 1) * 28) + Constants.DEFAULTFIELDCONTROLHEIGHT
         End If
     End Sub
 

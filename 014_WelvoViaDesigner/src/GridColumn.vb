@@ -26,7 +26,7 @@ Public Class GridColumn
     Public Sub New(ByVal Field As Field)
         ' Defaults: width 120, unsorted, and SummaryType "-1" (the integer is converted to a
         ' string).
-        Me.New(Field, 120, SortIndicator.None, -1)
+        Me.New(Field, Constants.DEFAULTCOLUMNWIDTH, SortIndicator.None, -1)
     End Sub
 
     Public Sub New(ByVal Field As Field, ByVal Width As Integer, ByVal SortType As SortIndicator, ByVal SummaryType As String)

@@ -79,7 +79,7 @@ Namespace Layout
             If _LayoutPosition IsNot Nothing Then _LayoutPosition.ParentControl = Me
             _Screen = Screen
             FieldControlWidth = 200
-            FieldControlHeight = 29
+            FieldControlHeight = Constants.DEFAULTFIELDCONTROLHEIGHT
             FieldBackColor = Color.Transparent
         End Sub
 
@@ -173,7 +173,7 @@ Namespace Layout
 
         Public Property FieldControlWidth() As Integer
             Get
-                If _FieldControlWidth = 0 Then _FieldControlWidth = 150
+                If _FieldControlWidth = 0 Then _FieldControlWidth = Constants.DEFAULTFIELDCONTROLWIDTH
                 Return _FieldControlWidth
             End Get
             Set(ByVal Value As Integer)
@@ -186,13 +186,13 @@ Namespace Layout
 
         Public Property FieldControlHeight() As Integer
             Get
-                If _FieldControlHeight = 0 Then _FieldControlHeight = 29
+                If _FieldControlHeight = 0 Then _FieldControlHeight = Constants.DEFAULTFIELDCONTROLHEIGHT
                 Return _FieldControlHeight
             End Get
             Set(ByVal Value As Integer)
-                If Value <= 0 Then Value = 29
+                If Value <= 0 Then Value = Constants.DEFAULTFIELDCONTROLHEIGHT
                 If (Me.Field IsNot Nothing AndAlso Me.Field.ACTFieldType = MetaDataManager.FieldDataTypes.Memo) OrElse Me.IsLabel Then
-                    If Value >= 29 Then
+                    If Value >= Constants.DEFAULTFIELDCONTROLHEIGHT Then
                         _FieldControlHeight = Value
                         If Not FieldControl Is Nothing Then
                             FieldControl.InputControl.Height = Value
