@@ -38,9 +38,9 @@ public class InstallClass : System.Configuration.Install.Installer
             Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results");
         }
 
-        if (!Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard"))
+        if (!Directory.Exists(dashboardFolder))
         {
-            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\\WelvoVia Results\\WelvoVia Dashboard");
+            Directory.CreateDirectory(dashboardFolder);
         }
 
         if (File.Exists(fileName))
