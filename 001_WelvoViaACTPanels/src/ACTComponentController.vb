@@ -349,14 +349,16 @@ Public Class ACTComponentController
                             Dim CompanyID As Guid = CType(Component, Contact).CompanyID
                             If CompanyID.ToString <> Guid.Empty.ToString Then
                                 Component = Globals.ACTApp.Companies.GetCompaniesByID(Nothing, New Guid() {CompanyID})(0)
+                            Else
+                                Component = Nothing
                             End If
 
                         ' Picks one open activity for the contact. The filter keeps activities
                         ' whose ListDisplayCompleted is "False", and UseFirstInstance returns each
                         ' recurring activity once.
                         Case Globals.ComponentTypes.Activity
-                            ' Sorted by ContactPrimaryID, not by StartTime, so "first" and "last"
-                            ' in the loop below follow that order.
+                            ' Sorted by ContactPrimaryID, not by StartTime, so the loop below
+                            ' compares start times itself.
                             Dim ActivityCriteria As New ActivitySortCriteria(New ActivityFieldDescriptor(ActivityField.ContactPrimaryID), System.ComponentModel.ListSortDirection.Ascending)
                             Dim ActivityFilter As IActivityFilterCriteria() = _
                                               {New ActivityComparisonFilterCriteria _
@@ -366,21 +368,14 @@ Public Class ACTComponentController
                             Dim ContactActivities As ActivityList = Globals.ACTApp.Activities.GetActivitiesForContact(ActivityCriteria, ActivityFilter, Component, FirstInstanceRestriction.UseFirstInstance)
                             If ContactActivities.Count > 0 Then
                                 Dim FoundFirstActivityAfterToday As Boolean = False
-                                ' Every activity starting before today's midnight overwrites
-                                ' Component, so the last such one in list order wins. One starting
-                                ' today or later is taken only if no earlier-dated one came before
-                                ' it, and then the loop stops. Examples in list order: yesterday A
-                                ' then tomorrow B gives A; tomorrow B then yesterday A gives B;
-                                ' tomorrow B then next week C gives B.
+                                ' Activities starting before today's midnight are skipped. Of
+                                ' those starting today or later, the one with the earliest
+                                ' StartTime is taken, whatever its place in the list.
                                 For Each activity As Activities.Activity In ContactActivities
-                                    If activity.StartTime < New Date(Now.Year, Now.Month, Now.Day) Then
-                                        FoundFirstActivityAfterToday = True
-                                        Component = activity
-                                    Else
-                                        If Not FoundFirstActivityAfterToday Then
+                                    If activity.StartTime >= New Date(Now.Year, Now.Month, Now.Day) Then
+                                        If Not FoundFirstActivityAfterToday OrElse activity.StartTime < CType(Component, Activities.Activity).StartTime Then
                                             Component = activity
                                             FoundFirstActivityAfterToday = True
-                                            Exit For
                                         End If
                                     End If
 
@@ -640,8 +635,8 @@ Public Class ACTComponentController
         Return ""
     End Function
     ''' <summary>
-    ''' Joins contact display names with ";", as in "A;B". With no activity contacts, Result is ""
-    ''' and Substring(0, -1) throws ArgumentOutOfRangeException to the caller.
+    ''' Joins contact display names with ";", as in "A;B". With no activity contacts, "" is
+    ''' returned.
     ''' </summary>
     Private Shared Function dfScheduledContacts(ByVal Name As String, ByVal Obj As Object) As Object
         Dim Activity As Activities.Activity
@@ -650,7 +645,10 @@ Public Class ACTComponentController
         For Each ac As ActivityContact In Activity.ActivityContacts
             Result &= ac.DisplayName & ";"
         Next
-        Return Result.Substring(0, Result.Length - 1)
+        If Result.Length > 0 Then
+            Return Result.Substring(0, Result.Length - 1)
+        End If
+        Return ""
     End Function
     Private Shared Function dfDetails(ByVal Name As String, ByVal Obj As Object) As Object
         Dim ADFD As DBFieldDescriptor
@@ -985,7 +983,8 @@ Public Class ACTComponentController
                     For Each s As Act.Framework.Opportunities.Stage In p.Stages
                         If s.Name = First Then
                             _pos1st = s.Number
-                        ElseIf s.Name = Second Then
+                        End If
+                        If s.Name = Second Then
                             _pos2nd = s.Number
                         End If
                     Next
@@ -1375,7 +1374,7 @@ Public Class ACTComponentController
                             ElseIf Name = "SyncDur" AndAlso Lines(LineIndex).Contains("SYNC DUR") Then
                                 Dim SyncDur As String
                                 Dim sIndex As Integer = Part.IndexOf("SYNC DUR")
-                                SyncDur = Trim(Part.Substring(sIndex + 20))
+                                SyncDur = Trim(Part.Substring(sIndex + 10))
                                 Return SyncDur
                             ElseIf Name = "RecvSuccessDate" AndAlso Lines(LineIndex).Contains("RECV SUCCESS DATE") Then
                                 Dim RecvSuccessDate As String
@@ -1565,6 +1564,7 @@ Public Class ACTComponentController
                 Cost += p.Cost
             End If
         Next
+        If Price = 0 Then Return ""
         Result = Math.Round(((Price - Cost) / Price) * 100, 2) & "%"
 
         Return Result
@@ -1579,6 +1579,7 @@ Public Class ACTComponentController
                 Cost += p.Cost
             End If
         Next
+        If Price = 0 Then Return ""
         Result = Math.Round(((Price - Cost) / Price) * 100, 2) & "%"
 
         Return Result
@@ -1593,6 +1594,7 @@ Public Class ACTComponentController
                 Cost += p.Cost
             End If
         Next
+        If Price = 0 Then Return ""
         Result = Math.Round(((Price - Cost) / Price) * 100, 2) & "%"
 
         Return Result
