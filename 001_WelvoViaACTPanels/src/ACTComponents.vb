@@ -266,6 +266,7 @@ Public Class ProductInfo
                         Next
                         ' An opportunity with no matching products contributes nothing. An
                         ' empty filter result is an empty list, not Nothing.
+                        onRetrieveDataComplete(Me, New EventArgs)
                         Return componentsToReturn
                     End If
                 Else
@@ -278,6 +279,7 @@ Public Class ProductInfo
                                 OpportunityProductRelationship.Add(opportunityProduct, opportunity)
                             Next
                         Next
+                        onRetrieveDataComplete(Me, New EventArgs)
                         Return componentToReturn
                     End If
                 End If
