@@ -107,6 +107,7 @@ Public Class ACTDriver : Implements IPluginDriver
       ' The side bar is polled once a second until the button can be added. If Find returns no
       ' match, indexing it throws, the exception is swallowed, and the timer keeps ticking.
       tmrNavBarButton.Interval = 1000
+      RemoveHandler tmrNavBarButton.Tick, AddressOf AddNavBarItem
       AddHandler tmrNavBarButton.Tick, AddressOf AddNavBarItem
       tmrNavBarButton.Enabled = True
     End If
@@ -121,6 +122,8 @@ Public Class ACTDriver : Implements IPluginDriver
   End Sub
 
   Private Sub ACTApp_BeforeLogoff(ByVal sender As Object, ByVal e As System.EventArgs)
+    tmrNavBarButton.Enabled = False
+    RemoveHandler Globals.ACTUI.CurrentViewChanged, AddressOf OnViewChanged
     Globals.DisposeQueryEngine()
     RemoveMenuItem("View/TLRDashboard")
     RemoveToolbarItem("View/TLRDashboard")
@@ -189,11 +192,12 @@ Public Class ACTDriver : Implements IPluginDriver
       If DashForm.Dashboard1.IsInitialStartup AndAlso DashForm.Dashboard1.ShowGettingStartedWizard Then
         Dim gsWizard As New GettingStartedWizard(DashForm.Dashboard1)
         gsWizard.ShowDialog()
+        gsWizard.Dispose()
       End If
 
     Catch ex As Exception
       Try
-
+        ErrorController.HandleError(ex)
       Catch ex2 As Exception
 
       End Try
