@@ -147,12 +147,12 @@ Public Class ACTField
                                 ' Min keeps Substring in range for values shorter than five
                                 ' characters; such a value is compared whole and cannot match.
                                 If Data.ToString.Substring(0, Math.Min(Data.ToString.Length, 5)) = "{\rtf" Then
-                                    Dim rtb As New RichTextBox
+                                    Using rtb As New RichTextBox
                                     ' If the RTF fails to parse, the Catch below keeps the raw
                                     ' string as the value.
                                     rtb.Rtf = Data.ToString
                                     Data = rtb.Text
-                                    rtb.Dispose()
+                                    End Using
                                 End If
                             Catch
                             End Try
