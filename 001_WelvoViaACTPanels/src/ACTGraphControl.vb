@@ -51,7 +51,7 @@ Public Class ACTGraphControl
 		If Not reader.IsEmptyElement Then
 			' Skips ahead to the first field descriptor element.
 			Do While reader.LocalName <> "ACTFieldDescriptor" AndAlso reader.LocalName <> "SQLFieldDescriptor"
-				reader.Read()
+				If Not reader.Read() Then Return Nothing
 			Loop
 
 			' Only an ACT descriptor produces a field; any other descriptor returns Nothing.
