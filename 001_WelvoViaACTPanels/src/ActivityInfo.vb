@@ -427,10 +427,14 @@ Public Class ActivityInfo
                             Throw New Exception("", e)
                         End If
                     Catch ex As OutOfMemoryException
-                        ' Out-of-memory is only logged. activities stays Nothing, so Components
-                        ' returns Nothing.
+                        ' Out-of-memory is logged and shown to the user, and Components returns
+                        ' an empty list.
                         Logging.WriteToLog("There was too much data for ACT! to return.  " & _
                                     "Please refine your filters to show less data", Logging.DiagnosticLevel.Normal)
+                        ErrorController.HandleError(ex, "There was too much data for ACT! to return.  " & _
+                                    "Please refine your filters to show less data", False)
+                        onRetrieveDataComplete(Me, New EventArgs)
+                        Return Results
 
                     End Try
 
@@ -541,8 +545,7 @@ Public Class ActivityInfo
             oUsers.Add(User.ID.ToString, User)
         Next
 
-        ' For Each over Nothing throws. Components returns Nothing after a timeout, or when the
-        ' out-of-memory case left no list.
+        ' For Each over Nothing throws. Components returns Nothing after a timeout.
         For Each a As Framework.Activities.Activity In Components
             ' KPI names are "# " plus the type name, so Substring(2) strips the prefix. "# Call"
             ' gives "Call".
@@ -669,10 +672,12 @@ Public Class ActivityInfo
 
             Dim companyIDs As New ArrayList
             For Each c As Framework.Contacts.Contact In contactsList
-                companyIDs.Add(c.CompanyID)
+                If Not c.CompanyID.Equals(Guid.Empty) Then
+                    companyIDs.Add(c.CompanyID)
+                End If
             Next
             Dim cl As Framework.Companies.CompanyList = Globals.ACTApp.Companies.GetCompaniesByID(Nothing, companyIDs.ToArray(GetType(Guid)))
-            ' companyIDs holds one entry per contact, not per distinct company, so two contacts of
+            ' companyIDs holds one entry per contact with a company, not per distinct company, so two contacts of
             ' one company still open the list view. The company query has already run at this
             ' point, even with no IDs.
             If companyIDs.Count = 0 Then
