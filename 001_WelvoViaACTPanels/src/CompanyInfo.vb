@@ -126,7 +126,7 @@ Public Class CompanyInfo
             Me._FilterCriteria = New ArrayList
 
             Dim datecrit As New Act.Framework.DateFilterCriteria(Me.DateField.FieldDescriptor, CDate(Me.DateFrom), CDate(Me.DateTo))
-            Dim usercrit As New Act.Framework.InFilterCriteria(New Act.Framework.Notes.NoteFieldDescriptor(Act.Framework.Notes.NoteField.RecordManager), Me.UserNames)
+            Dim usercrit As New Act.Framework.InFilterCriteria(Globals.ACTApp.Companies.GetFieldDescriptor("TBL_COMPANY.MANAGERUSERNAME", True), Me.UserNames)
 
             Me._FilterCriteria.Add(datecrit)
             Me._FilterCriteria.Add(usercrit)
@@ -156,6 +156,7 @@ Public Class CompanyInfo
                 ' leaves comps as Nothing, so Nothing is returned. Exceptions of other types
                 ' propagate before the complete event.
                 If LCase(ex.Message).IndexOf("timeout") = -1 Then
+                    Logging.WriteToLog("Could not get companies - " & ex.ToString, Logging.DiagnosticLevel.Errors)
                 Else
                     Globals.ShowTimeoutError(ex, "CompanyInfo")
                 End If
