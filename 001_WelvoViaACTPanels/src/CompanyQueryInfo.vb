@@ -75,8 +75,11 @@ Public Class CompanyQueryInfo
     Private Sub QL_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         RemoveHandler CType(sender, System.Windows.Forms.Form).Closing, AddressOf QL_Closing
 
-        ' This runs on every close, including a cancel, because e is never inspected. The dialog's
-        ' current query replaces the stored one.
+        ' A cancelled dialog leaves the stored query as it was. Otherwise the dialog's current
+        ' query replaces the stored one.
+        If CType(sender, System.Windows.Forms.Form).DialogResult = System.Windows.Forms.DialogResult.Cancel Then
+            Exit Sub
+        End If
         Me.Criteria = CType(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
         Me.XML = CType(sender, QueryDialog).SaveToXML()
     End Sub
