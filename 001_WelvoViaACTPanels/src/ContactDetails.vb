@@ -118,6 +118,7 @@ Public Class ContactDetails
                 LoadContactDetailsControl(False)
                 CType(ACTViews.GetContactDetailsView(False), Act.UI.IView).RefreshView()
             Catch ex As Exception
+                Logging.WriteToLog("There was an error refreshing the contact details view: " & ex.ToString, Logging.DiagnosticLevel.Errors)
 
             End Try
 
@@ -195,6 +196,7 @@ Public Class ContactDetails
                 ' twice.
                 If Me.Controls.Count = 0 Then Me.Controls.Add(ACTViews.GetContactDetailsView(False))
             Catch ex As Exception
+                Logging.WriteToLog("There was an error loading the contact details view: " & ex.ToString, Logging.DiagnosticLevel.Errors)
 
             End Try
 
@@ -226,6 +228,7 @@ Public Class ContactDetails
           Try
               ACTViews.GetContactDetailsView(False).ShowContact(Contact)
           Catch ex As Exception
+              ErrorController.HandleError(ex)
 
           End Try
 
@@ -247,6 +250,7 @@ Public Class ContactDetails
             ACTViews.GetContactDetailsView(False).Save()
             Me.Controls.Remove(ACTViews.GetContactDetailsView(False))
         Catch ex As Exception
+            ErrorController.HandleError(ex)
 
         End Try
 
