@@ -76,7 +76,7 @@ Public Class ContactDetailsPropertiesControl
         If Me.Parent Is Nothing AndAlso ParentControl IsNot Nothing Then
             ' The comparison avoids a needless write, since the LayoutName setter reloads the
             ' layout.
-            If ParentControl.LayoutName <> lstLayouts.Text Then
+            If lstLayouts.SelectedIndex >= 0 AndAlso ParentControl.LayoutName <> lstLayouts.Text Then
                 ParentControl.LayoutName = lstLayouts.Text
             End If
         End If
