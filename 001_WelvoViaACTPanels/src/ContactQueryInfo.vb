@@ -210,12 +210,12 @@ Public Class ContactQueryInfo
                     If CNP(CNP.Length - 1).RightParentheses <> rp Then CNP(CNP.Length - 1).RightParentheses = rp
                     cl = clu.GetContacts(Nothing)
                     onRetrieveDataComplete(Me, New System.EventArgs)
+                Catch ex As Act.Framework.Lookups.CriteriaValidationException
+                    onRetrieveDataComplete(Me, New System.EventArgs)
+                    Return Nothing
                 Catch ex As System.Exception
                     MsgBox("Your query is invalid.", MsgBoxStyle.Critical)
                     Logging.WriteToLog("Your query is invalid.", Logging.DiagnosticLevel.Warning)
-                    onRetrieveDataComplete(Me, New System.EventArgs)
-                    Return Nothing
-                Catch ex As Act.Framework.Lookups.CriteriaValidationException
                     onRetrieveDataComplete(Me, New System.EventArgs)
                     Return Nothing
                 End Try
