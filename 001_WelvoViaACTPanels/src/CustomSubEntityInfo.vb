@@ -482,8 +482,10 @@ Public Class CustomSubEntityInfo
                                                 End If
                                             Case Act.Framework.Database.FieldDataType.SmallDateTime, Act.Framework.Database.FieldDataType.DateOnly, Act.Framework.Database.FieldDataType.TimeOnly
                                                 ' Exact, case-sensitive comparison of the stored
-                                                ' value's text with Value, with no date parsing.
-                                                If objValue.ToString = Value Then
+                                                ' value's text with Value, or of the stored date
+                                                ' with Value parsed as a date.
+                                                Dim dtValue As Date
+                                                If objValue.ToString = Value OrElse (TypeOf objValue Is Date AndAlso Date.TryParse(Me.Value, dtValue) AndAlso CType(objValue, Date) = dtValue) Then
                                                     alReturn.Add(clsSubEntity)
                                                 End If
                                             Case Act.Framework.Database.FieldDataType.BirthDay
@@ -494,7 +496,7 @@ Public Class CustomSubEntityInfo
                                                     ' Example: Value "3/14/1990" against a stored
                                                     ' 1975-03-14 compares 1975-03-14 with 1975-03-14,
                                                     ' which matches.
-                                                    dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, dtValue.Day)
+                                                    If Date.IsLeapYear(CType(objValue, Date).Year) OrElse dtValue.Month <> 2 OrElse dtValue.Day <> 29 Then dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, dtValue.Day)
                                                     If dtValue.ToShortDateString = CType(objValue, Date).ToShortDateString Then
                                                         alReturn.Add(clsSubEntity)
                                                     End If
@@ -648,7 +650,7 @@ Public Class CustomSubEntityInfo
             Dim alReturn As New List(Of RightClickAction)
 
             ' Delete is offered even without ACTUI and needs SubEntityDescriptor to be set.
-            alReturn.Add(New RightClickAction("Delete " & SubEntityDescriptor.DisplayName, AddressOf DeleteCustomSubEntity))
+            If Not SubEntityDescriptor Is Nothing Then alReturn.Add(New RightClickAction("Delete " & SubEntityDescriptor.DisplayName, AddressOf DeleteCustomSubEntity))
 
             If Not ACTUI Is Nothing Then
                 If Me.AllowedLinkToContact Then
