@@ -176,6 +176,7 @@ Public Class HistoryInfo
         Logging.WriteBeginDeserializationLoopToLog()
         ' Reads until the closing History element. Only a Types child is acted on; other nodes
         ' are stepped over.
+        If Not reader.IsEmptyElement Then
         Do
             reader.Read()
             Logging.WriteReaderToLog(reader)
@@ -213,6 +214,7 @@ Public Class HistoryInfo
                     Logging.WriteEndElementToLog(reader)
             End Select
         Loop Until (reader.NodeType = XmlNodeType.EndElement AndAlso reader.LocalName = "History")
+        End If
         Logging.WriteEndDeserializationLoopToLog()
     End Sub
 
@@ -307,9 +309,9 @@ Public Class HistoryInfo
                     hists = Globals.ACTApp.Histories.GetHistories(TheSorts, Group, Act.Framework.ComponentModel.AggregationType.None, FilterCriteria, False)
                 Catch sqlEx As System.Data.SqlClient.SqlException
                     If Globals.IsErrorATimeoutMessage(sqlEx) Then
-
-                    Else
                         Globals.ShowTimeoutError(sqlEx, "HistoryInfo")
+                    Else
+                        ErrorController.HandleError(sqlEx, "There was an error retrieving history")
                     End If
                 Catch oomEx As System.OutOfMemoryException
                     MsgBox("There was too much data for ACT! to return.  Please refine your filters to show less data")
@@ -416,7 +418,7 @@ Public Class HistoryInfo
                         End If
 
                     Catch ex As Exception
-
+                        ErrorController.HandleError(ex, "There was an error reading history for the email")
                     End Try
                 End If
             Next
