@@ -50,6 +50,7 @@ Public Class LeftNavControl
             Dim graphic As Graphics = CreateGraphics()
             Dim sizef As SizeF
             sizef = graphic.MeasureString(ShortDescription, lblShortDesc.Font, New Size(lblShortDesc.Size.Width, 0), Nothing)
+            graphic.Dispose()
             lblShortDesc.Height = sizef.Height
             lblName.Text = Tips.Tables(0).Rows(Position)("Name")
             lblShortDesc.Text = ShortDescription
