@@ -37,9 +37,9 @@ Public Class NoteListPreferences
                 End If
             End If
         Next
-        ' Falls back to the second entry, so at least two date fields other than "Date" must be
-        ' listed.
-        If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = 1
+        ' Falls back to the second entry, or to the first when only one date field other than
+        ' "Date" is listed.
+        If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = Math.Min(1, cboDateField.Items.Count - 1)
         ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
         dfFrom.Text = Me.NoteInfo.DateFrom(False)
         ' An empty saved range defaults to the last and next 30 days, and OK then saves these
