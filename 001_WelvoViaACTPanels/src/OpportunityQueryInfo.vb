@@ -72,10 +72,12 @@ Public Class OpportunityQueryInfo
         ' A new dialog and handler are created on each PropertiesForm read. Removing the
         ' handler here keeps a dialog from firing into this component more than once.
         RemoveHandler DirectCast(sender, System.Windows.Forms.Form).Closing, AddressOf QL_Closing
-        ' The criteria and the XML are both captured on every close, whatever closed the
-        ' dialog. Together they replace the stored query.
-        Criteria = DirectCast(DirectCast(sender, QueryDialog).Lookup.ToArray(GetType(Lookups.Criteria)), Lookups.Criteria())
-        XML = DirectCast(sender, QueryDialog).SaveToXML()
+        ' The criteria and the XML are both captured only when the dialog closes with OK.
+        ' Together they replace the stored query.
+        If DirectCast(sender, System.Windows.Forms.Form).DialogResult = System.Windows.Forms.DialogResult.OK Then
+            Criteria = DirectCast(DirectCast(sender, QueryDialog).Lookup.ToArray(GetType(Lookups.Criteria)), Lookups.Criteria())
+            XML = DirectCast(sender, QueryDialog).SaveToXML()
+        End If
     End Sub
 
     Public Overrides ReadOnly Property fdRecordManager() As IField
@@ -199,6 +201,8 @@ Public Class OpportunityQueryInfo
                     oppList = l.GetOpportunities(Nothing)
                     onRetrieveDataComplete(Me, New EventArgs)
                 Catch CriteriaValEx As CriteriaValidationException
+                    ErrorController.HandleError(CriteriaValEx, "Your query is invalid.", False)
+                    Logging.WriteToLog("Your query is invalid. " + CriteriaValEx.ToString, Logging.DiagnosticLevel.Error)
                     onRetrieveDataComplete(Me, New EventArgs)
                     Return Nothing
                 End Try
@@ -387,6 +391,7 @@ Public Class OpportunityQueryInfo
         Dim initGroups As Boolean = True
         Dim users As New System.Collections.Generic.Dictionary(Of String, Act.Framework.Users.User)
 
+        If Me.Components Is Nothing Then Return New KPI.KPIReturnSet(returnGroups)
         For Each o As Act.Framework.Opportunities.Opportunity In Me.Components
             Dim managerName As String = o.ManagerName
 
@@ -460,6 +465,7 @@ Public Class OpportunityQueryInfo
         Dim Lost As System.Collections.Generic.Dictionary(Of String, Double) = New System.Collections.Generic.Dictionary(Of String, Double)
         Dim users As New System.Collections.Generic.Dictionary(Of String, Act.Framework.Users.User)
 
+        If Me.Components Is Nothing Then Return New KPI.KPIReturnSet(returnGroups)
         For Each o As Act.Framework.Opportunities.Opportunity In Me.Components
             Dim managerName As String = o.ManagerName
 
@@ -467,10 +473,12 @@ Public Class OpportunityQueryInfo
                 ' The user is looked up by ManagerName, but every dictionary here is keyed by
                 ' DisplayName.
                 Dim user As Act.Framework.Users.User = Globals.ACTApp.Users.GetUser(managerName)
-                Won.Add(user.DisplayName, 0)
-                Lost.Add(user.DisplayName, 0)
-                returnGroups.Add(user.DisplayName, 0)
-                users.Add(user.DisplayName, user)
+                If user IsNot Nothing AndAlso Won.ContainsKey(user.DisplayName) = False Then
+                    Won.Add(user.DisplayName, 0)
+                    Lost.Add(user.DisplayName, 0)
+                    returnGroups.Add(user.DisplayName, 0)
+                    users.Add(user.DisplayName, user)
+                End If
             End If 'contains key
         Next '.Components
 
@@ -509,6 +517,7 @@ Public Class OpportunityQueryInfo
         Dim users As New System.Collections.Generic.Dictionary(Of String, Act.Framework.Users.User)
 
 
+        If Me.Components Is Nothing Then Return New KPI.KPIReturnSet(returnGroups)
         For Each o As Act.Framework.Opportunities.Opportunity In Me.Components
             Dim managerName As String = o.ManagerName
 
@@ -592,6 +601,7 @@ Public Class OpportunityQueryInfo
         Dim groups As System.Collections.Generic.Dictionary(Of String, Double) = New System.Collections.Generic.Dictionary(Of String, Double)
         Dim wonGroups As System.Collections.Generic.Dictionary(Of String, System.Collections.ArrayList) = New System.Collections.Generic.Dictionary(Of String, System.Collections.ArrayList)
         Dim users As New System.Collections.Generic.Dictionary(Of String, Act.Framework.Users.User)
+        If Me.Components Is Nothing Then Return New KPI.KPIReturnSet(groups)
         For Each o As Act.Framework.Opportunities.Opportunity In Me.Components
             Dim managerName As String = o.ManagerName
 
@@ -600,8 +610,10 @@ Public Class OpportunityQueryInfo
                 groups.Add(managerName, 0)
                 ' wonGroups is keyed by DisplayName, so only won opportunities whose
                 ' ManagerName equals a DisplayName are collected.
-                wonGroups.Add(user.DisplayName, New System.Collections.ArrayList)
-                users.Add(user.DisplayName, user)
+                If user IsNot Nothing Then
+                    wonGroups.Add(user.DisplayName, New System.Collections.ArrayList)
+                    users.Add(user.DisplayName, user)
+                End If
             End If 'contains key
         Next '.Components
 
