@@ -190,7 +190,7 @@ Public Class PrideLorReferralInfo
             Dim al As New ArrayList
             Try
                 ' Fields are looked up by display name. If any lookup throws, the outer Catch
-                ' returns Nothing and onRetrieveDataComplete is not raised.
+                ' reports the error, raises onRetrieveDataComplete and returns Nothing.
                 Dim cfdBenefactor As ContactFieldDescriptor = Globals.ACTApp.Contacts.GetContactFieldDescriptor(Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("THE_ASSOCIATOR_GUIDS_BY_DC").TableName + "." + Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("THE_ASSOCIATOR_GUIDS_BY_DC").ColumnName, True)
                 Dim cfdReferredDate As ContactFieldDescriptor = Globals.ACTApp.Contacts.GetContactFieldDescriptor(Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("Referral Date").TableName + "." + Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("Referral Date").ColumnName, True)
                 Dim cfdNumOfFundedreferrals As ContactFieldDescriptor = Globals.ACTApp.Contacts.GetContactFieldDescriptor(Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("Num of Funded Referrals").TableName + "." + Globals.ACTApp.Fields.GetFields(Act.Framework.RecordType.Contact).Item("Num of Funded Referrals").ColumnName, True)
@@ -289,6 +289,8 @@ Public Class PrideLorReferralInfo
                 Return al
             Catch ex As Exception
                 ' Callers get Nothing here, not an empty collection.
+                ErrorController.HandleError(ex, "Referral data could not be loaded")
+                onRetrieveDataComplete(Me, New System.EventArgs)
                 Return Nothing
             End Try
         End Get
