@@ -93,7 +93,8 @@ Public Class UpdateDBDates
                 History.StartTime = History.StartTime.AddDays(deltaDays)
                 History.EndTime = History.EndTime.AddDays(deltaDays)
                 History.Update()
-            Catch
+            Catch ex As Exception
+                ErrorController.HandleError(ex)
 
             Finally
                 ' Index advances in Finally, so the bar keeps counting when a record fails.
@@ -117,7 +118,8 @@ Public Class UpdateDBDates
                 pbStatus.Value = CInt(Index)
                 Note.DisplayDate = Note.DisplayDate.AddDays(deltaDays)
                 Note.Update()
-            Catch
+            Catch ex As Exception
+                ErrorController.HandleError(ex)
 
             Finally
                 Index += 1
