@@ -330,7 +330,7 @@ Public Class CellStrip
                 pnlCells.Controls.Remove(SplitterToDelete)
             End If
             _NumCells -= 1
-            CellSizes.Remove(0)
+            CellSizes.RemoveAt(Index)
             'Rename Remaining Cells and Splitters so that they are in succession again
             For i As Integer = Index + 1 To Me.NumCells
                 Me.GetCell(i).Name = "Cell" & CStr(i - 1)
@@ -348,7 +348,7 @@ Public Class CellStrip
     End Sub
 #End Region
     Public Sub Close()
-        For Each c As Control In Me.Controls
+        For Each c As Control In pnlCells.Controls
             If c.GetType Is GetType(Splitter) Then
                 RemoveHandler CType(c, Splitter).SplitterMoved, AddressOf Splitter_SplitterMoved
             End If
