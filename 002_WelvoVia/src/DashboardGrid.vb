@@ -520,8 +520,9 @@ Public Class DashboardGrid
             End If
             If Not theSplitter Is Nothing Then
                 Splitters.Remove(theSplitter)
-                RemoveHandler CType(theSplitter, Splitter).SplitterMoved, AddressOf CellStrip_CellResized
+                RemoveHandler CType(theSplitter, Splitter).SplitterMoved, AddressOf Splitter_SplitterMoved
                 pnlStrips.Controls.Remove(theSplitter)
+                theSplitter.Dispose()
                 theSplitter = Nothing
             End If
             Me._NumStrips -= 1
