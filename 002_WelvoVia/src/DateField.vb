@@ -76,9 +76,10 @@ Public Class DateField
     Private Sub btnCalendar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCalendar.Click
         ' The popup calls ReturnDate to write its chosen date back into the combo box. ShowDialog
         ' blocks until it closes.
-        Dim popup As New CalendarPopup(AddressOf ReturnDate)
-        popup.TopMost = True
-        popup.Location = btnCalendar.Location
-        popup.ShowDialog()
+        Using popup As New CalendarPopup(AddressOf ReturnDate)
+            popup.TopMost = True
+            popup.Location = btnCalendar.Location
+            popup.ShowDialog()
+        End Using
     End Sub
 End Class
