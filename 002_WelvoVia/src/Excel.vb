@@ -43,7 +43,7 @@ Public Class Excel
 
     ''' <summary>
     ''' Only the text after the last dot is dropped, so "report.v2.xls" is saved as "report.v2".
-    ''' Save failures are only logged, and the caller is not told.
+    ''' Save failures are logged and then passed on to the caller.
     ''' </summary>
     Public Sub Save(ByVal Filename As String)
         If IO.Path.HasExtension(Filename) Then
@@ -56,6 +56,7 @@ Public Class Excel
             WorkSheet.SaveAs(Filename)
         Catch ex As Exception
             Logging.WriteToLog("Microsoft Excel could not save file.  The error is " & ex.ToString, Logging.DiagnosticLevel.ErrorLog)
+            Throw
         End Try
 
 
@@ -315,7 +316,7 @@ Public Class Excel
 
                     For Each Row As Infragistics.Win.UltraWinGrid.UltraGridRow In grdData.Rows
                         ' A row with no Cells is taken to be a group-by row. Its child rows are
-                        ' written in its place, and only one level of grouping is expanded.
+                        ' written in its place, and nested group-by rows are expanded as well.
                         If Not Row.Cells Is Nothing Then
                             For Each Entry As Infragistics.Win.UltraWinGrid.UltraGridColumn In Row.Band.Columns
                                 WorkSheet.Cells(YCount, xIndex).Value = Row.Cells(Entry).Text
@@ -328,6 +329,10 @@ Public Class Excel
                         Else
 
                             For Each subEntry As Infragistics.Win.UltraWinGrid.UltraGridRow In CType(Row, Infragistics.Win.UltraWinGrid.UltraGridGroupByRow).Rows
+                                If subEntry.Cells Is Nothing Then
+                                    WriteGridRow(subEntry)
+                                    Continue For
+                                End If
 
                                 For Each subEntry2 As Infragistics.Win.UltraWinGrid.UltraGridColumn In subEntry.Band.Columns
                                     WorkSheet.Cells(YCount, xIndex).Value = subEntry.Cells(subEntry2).Text
@@ -358,6 +363,21 @@ Public Class Excel
         Else
             Logging.WriteToLog("Could not create an instance of Excel.", Logging.DiagnosticLevel.ErrorLog)
             MsgBox("Could not create an instance of Excel.", MsgBoxStyle.Critical)
+        End If
+    End Sub
+
+    Private Sub WriteGridRow(ByVal Row As Infragistics.Win.UltraWinGrid.UltraGridRow)
+        If Not Row.Cells Is Nothing Then
+            Dim xIndex As Integer = 1
+            For Each Entry As Infragistics.Win.UltraWinGrid.UltraGridColumn In Row.Band.Columns
+                WorkSheet.Cells(YCount, xIndex).Value = Row.Cells(Entry).Text
+                xIndex += 1
+            Next
+            YCount += 1
+        Else
+            For Each subEntry As Infragistics.Win.UltraWinGrid.UltraGridRow In CType(Row, Infragistics.Win.UltraWinGrid.UltraGridGroupByRow).Rows
+                WriteGridRow(subEntry)
+            Next
         End If
     End Sub
 
