@@ -78,6 +78,16 @@ Public Class ExcelPrintProvider
                     GC.WaitForPendingFinalizers()
                 Catch ex As Exception
                     Logging.WriteToLog("There was an error printing to Excel.  " & ex.ToString, Logging.DiagnosticLevel.ErrorLog)
+                Finally
+                    If Not ExcelReport Is Nothing Then
+                        Try
+                            If Not Filename = "" Then ExcelReport.CloseExcel()
+                        Catch ex As Exception
+                            Logging.WriteToLog(ex.ToString, Logging.DiagnosticLevel.ErrorLog)
+                        End Try
+                        ExcelReport.Dispose()
+                        ExcelReport = Nothing
+                    End If
                 End Try
             End If
 
