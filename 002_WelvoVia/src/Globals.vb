@@ -247,11 +247,12 @@ Get
 Dim regKey As Microsoft.Win32.RegistryKey
 Dim InstallPath As String
 Dim UIFile As String
-regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\WelvoViaResults\\WelvoViaAlerts\\", True)
+regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\WelvoViaResults\\WelvoViaAlerts\\", False)
 If Not regKey Is Nothing Then
 	InstallPath = CStr(regKey.GetValue("InstallPath"))
+	UIFile = CStr(regKey.GetValue("UIFile"))
+	regKey.Close()
 	If Directory.Exists(InstallPath) Then
-		UIFile = CStr(regKey.GetValue("UIFile"))
 		If File.Exists(InstallPath & "\" & UIFile) Then
 			Return True
 		Else
@@ -280,6 +281,7 @@ Try
 		Dim RegInstallPath As String
 		regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\WelvoViaResults\\WelvoViaDash", False)
 		RegInstallPath = CStr(regKey.GetValue("InstallPath"))
+		regKey.Close()
 		Return RegInstallPath
 	End If
 Catch
@@ -355,10 +357,10 @@ Public Shared Function GetDateFromString(ByVal d As String) As DateTime
                 d = Trim(origD.Substring(0, origD.IndexOf("+")))
                 Operation = "+"
                 Modifier = Trim(origD.Substring(origD.IndexOf("+") + 1)).ToLower
-            ElseIf d.Contains("-") Then
-                d = Trim(origD.Substring(0, origD.IndexOf("-")))
+            ElseIf d.Contains("-") AndAlso Not IsDate(origD) Then
+                d = Trim(origD.Substring(0, origD.LastIndexOf("-")))
                 Operation = "-"
-                Modifier = Trim(origD.Substring(origD.IndexOf("-") + 1))
+                Modifier = Trim(origD.Substring(origD.LastIndexOf("-") + 1)).ToLower
             End If
             If Not String.IsNullOrEmpty(Modifier) AndAlso Modifier.Contains("bd") Then
                 Options = "bd"
