@@ -476,6 +476,7 @@ Public Class GraphControl
         Dim bmp As Bitmap = Chart1.GetChartBitmap
 
         e.Graphics.DrawImage(bmp, e.MarginBounds.Left, pa.PrintPosition, pageWidth, pageHeight)
+        bmp.Dispose()
 
         pa.PrintPosition += pageHeight
 
@@ -731,7 +732,9 @@ Public Class GraphControl
                                     End If
                                 Else
 
-                                    ParentPanel.RightHeaderText += " (Graph is Limited)"
+                                    If InStr(ParentPanel.RightHeaderText, " (Graph is Limited)") = 0 Then
+                                        ParentPanel.RightHeaderText += " (Graph is Limited)"
+                                    End If
 
                                     Exit For
                                 End If
@@ -743,7 +746,9 @@ Public Class GraphControl
                         End If
                     Else
 
-                        ParentPanel.RightHeaderText += " (Graph is Limited)"
+                        If InStr(ParentPanel.RightHeaderText, " (Graph is Limited)") = 0 Then
+                            ParentPanel.RightHeaderText += " (Graph is Limited)"
+                        End If
 
                         Exit For
                     End If
@@ -952,9 +957,12 @@ Public Class GraphControl
     ''' <remarks></remarks>
     Private Sub DrillDown_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         Dim frm As Form = CType(sender, Form)
-        RemoveHandler CType(frm.Controls.Find("ap", True)(0), BasePanel).BeginningRefresh, AddressOf Me.DrillDown_BeginningRefresh
+        Dim drillPanel As Control = frm.Controls.Find("ap", True)(0)
+        RemoveHandler CType(drillPanel, BasePanel).BeginningRefresh, AddressOf Me.DrillDown_BeginningRefresh
         RemoveHandler frm.Closing, AddressOf Me.DrillDown_Closing
         CType(sender, Form).Controls.Clear()
+        If drillPanel.Contains(_DrilldownDisplayStyle) Then _DrilldownDisplayStyle.Parent = Nothing
+        drillPanel.Dispose()
     End Sub
 
     Private Sub DrillDown_BeginningRefresh(ByVal sender As Object, ByVal e As System.EventArgs)
