@@ -40,9 +40,9 @@ Public Class GraphPreferencesControl
 
     Private Sub GraphPreferences_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        cboCategory.DisplayMember = "DiplayName"
-        cboGroup.DisplayMember = "DiplayName"
-        cboValue.DisplayMember = "DiplayName"
+        cboCategory.DisplayMember = "DisplayName"
+        cboGroup.DisplayMember = "DisplayName"
+        cboValue.DisplayMember = "DisplayName"
 
         ' Setup is skipped when no component was given, as with the parameterless constructor.
         If Not Component Is Nothing Then
@@ -293,6 +293,12 @@ Public Class GraphPreferencesControl
         If CType(sender, System.Windows.Forms.Control).Parent Is Nothing Then
 
             ' A selected entry with an empty Name is stored on the graph as no field.
+            If Not cboCategory.SelectedItem Is Nothing AndAlso CType(cboCategory.SelectedItem, IField).Name = "" Then
+
+                cboCategory.SelectedItem = Nothing
+
+            End If
+
             If Not cboGroup.SelectedItem Is Nothing AndAlso CType(cboGroup.SelectedItem, IField).Name = "" Then
 
                 cboGroup.SelectedItem = Nothing
@@ -508,6 +514,7 @@ Public Class GraphPreferencesControl
         Dim Help As New GraphHelp
 
         Help.ShowDialog(Me)
+        Help.Dispose()
 
         If ParentForm.GetType.BaseType Is GetType(PopupForm) Then
 
