@@ -57,6 +57,7 @@ Public Class InfragisticsPDFPrintProvider
                 Process.Start(PDFFilename)
             End If
             OnComplete(Me, New EventArgs)
+            Return True
 
         End If
     End Function
