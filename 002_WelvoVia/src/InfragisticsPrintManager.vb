@@ -309,7 +309,7 @@ Public Class InfragisticsPrintManager
             'Get the print font.
             Dim Font As Font
             If PrintOptions.PrintFont Is Nothing Then
-                Font = New Font(PrintOptions.PrintFont.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
+                Font = New Font(FontFamily.GenericSansSerif, 8.25, FontStyle.Regular, GraphicsUnit.Point)
             Else
                 Font = PrintOptions.PrintFont
             End If
@@ -364,7 +364,7 @@ Public Class InfragisticsPrintManager
             Dim footer As Section.ISectionFooter = section.AddFooter()
 
             'Create a new font for the footer.
-            Dim smallFont As New Font(PrintOptions.PrintFont.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
+            Dim smallFont As New Font(Font.FontFamily, 8.25, FontStyle.Regular, GraphicsUnit.Point)
 
             footer.Repeat = True
 
