@@ -16,6 +16,7 @@ Public Class InfragisticsPrintPreviewProvider
 			PrintManager.PrintDocument.DefaultPageSettings.Landscape = Me.PrintOptions.IsLandscape
 			dlg.Document = PrintManager.PrintDocument
 			dlg.ShowDialog()
+			dlg.Dispose()
 
 			OnComplete(Me, New System.EventArgs())
 		End If
