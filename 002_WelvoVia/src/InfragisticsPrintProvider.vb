@@ -22,6 +22,7 @@ Public Class InfragisticsPrintProvider
             End If
 
             OnComplete(Me, New System.EventArgs())
+            Return True
         End If
 
 	End Function
