@@ -73,7 +73,9 @@ Public Class ListViewSorter
         Else
             ' A row with no subitem at col sorts first when ascending and last when descending.
             If CType(x, ListViewItem).SubItems.Count <= col Then
-                If Ascending = SortOrder.Ascending Then
+                If CType(y, ListViewItem).SubItems.Count <= col Then
+                    Return 0
+                ElseIf Ascending = SortOrder.Ascending Then
                     Return -1
                 Else
                     Return 1
