@@ -111,11 +111,13 @@ Public Class PDFPrintProvider
             e = New PrintPageEventArgs(g, e.MarginBounds, e.PageBounds, New PageSettings)
 
             MyBase.PrintDoc_PrintPage(sender, e)
+            g.Dispose()
 
             Try
 
                 ' Each page gets its own temp file named after CurrentPage.
                 outputbitmap.Save(System.IO.Path.GetTempPath & "\dashprint" & CurrentPage & ".bmp", System.Drawing.Imaging.ImageFormat.Jpeg)
+                outputbitmap.Dispose()
 
                 Application.DoEvents()
 
