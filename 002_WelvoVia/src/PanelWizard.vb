@@ -146,6 +146,10 @@ Public Class PanelWizard
                 Next
             Case "Display"
                 btnNext.Enabled = False
+                ClearDisplayStyles()
+                Do While pnlDisplayTypes.Controls.Count > 0
+                    pnlDisplayTypes.Controls(0).Dispose()
+                Loop
                 pnlDisplayTypes.Controls.Clear()
                 Dim displayType As Type
                 For Each displayType In Globals.PluginController.DisplayTypes
@@ -233,10 +237,12 @@ Public Class PanelWizard
                             _Panel = PanelFactory.CreateNewPanel(Globals.PluginController.GetPanelType("ACT Panel"))
                         End If
                     End If
-                    ' This compares component instances by reference, not by name. A different
-                    ' component clears the display style below, because styles are allowed per
-                    ' panel.
-                    wasdifferent = Me.Panel.Component IsNot GetSelectedComponent.Component
+                    ' This compares component types, since the list is rebuilt with new instances
+                    ' on each visit. A different component clears the display style below, because
+                    ' styles are allowed per panel.
+                    wasdifferent = Me.Panel.Component IsNot GetSelectedComponent.Component AndAlso _
+                        (Me.Panel.Component Is Nothing OrElse GetSelectedComponent.Component Is Nothing OrElse _
+                        Me.Panel.Component.GetType IsNot GetSelectedComponent.Component.GetType)
                     Me.Panel.Component = GetSelectedComponent.Component
 
                     If Not Me.Panel.Component Is Nothing Then
