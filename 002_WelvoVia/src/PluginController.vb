@@ -153,15 +153,19 @@ Public Class PluginController
                         Logging.WriteToLog("Found a Panels dll file " & DLLs(I), Logging.DiagnosticLevel.InfoLog)
                         ThisAssembly = Assembly.LoadFrom(DLLs(I))
                         Dim assemblyTypes As Type() = Nothing
-                        ' If GetTypes fails, assemblyTypes stays Nothing and none of the types
-                        ' in this file are registered.
+                        ' If some types in this file fail to load, the failures are logged and
+                        ' only the types that did load are checked.
                         Try
                             assemblyTypes = ThisAssembly.GetTypes
                         Catch ex As ReflectionTypeLoadException
                             If Not ex.LoaderExceptions Is Nothing Then
+                                For Each loadEx As Exception In ex.LoaderExceptions
+                                    If Not loadEx Is Nothing Then Logging.WriteToLog("RTLE0: " & loadEx.ToString, Logging.DiagnosticLevel.ErrorLog)
+                                Next
                                 If ex.LoaderExceptions(0).Message.Contains("Could not load file or assembly 'Act.Framework") Then
                                 End If
                             End If
+                            If Not ex.Types Is Nothing Then assemblyTypes = Array.FindAll(ex.Types, Function(t As Type) Not t Is Nothing)
                         End Try
                         If Not assemblyTypes Is Nothing Then
                             ' This flag is reset for each file. Data components found in this
@@ -186,7 +190,7 @@ Public Class PluginController
                                                 If Array.Exists(PanelType.GetMembers, AddressOf Me.predicateAllowedToUse) Then
                                                     If PanelType.InvokeMember("AllowedToUse", BindingFlags.GetProperty, Nothing, Nothing, Nothing) = True Then
                                                         If Array.Exists(PanelType.GetMembers, AddressOf Me.predicateLoadCondition) Then
-                                                            If PanelType.InvokeMember("LoadCondition", BindingFlags.Default, Nothing, Nothing, Nothing) = True Then
+                                                            If PanelType.InvokeMember("LoadCondition", BindingFlags.InvokeMethod, Nothing, Nothing, Nothing) = True Then
                                                                 Logging.WriteToLog("Found valid panel - " & PanelType.InvokeMember("PanelName", BindingFlags.GetProperty, Nothing, Nothing, Nothing), Logging.DiagnosticLevel.InfoLog)
                                                                 ' If the PanelName is already registered, Add
                                                                 ' throws. The catch below logs this and the earlier
