@@ -77,22 +77,24 @@ Public Class Preferences
     End Sub
 
     Private Sub btnBrowseSavedDashLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseSavedDashLocation.Click
-        Dim openFolder As New FolderBrowserDialog
+        Using openFolder As New FolderBrowserDialog
 
         openFolder.SelectedPath = Me.txtDashSavesPath.Text
         If openFolder.ShowDialog() <> DialogResult.Cancel Then
             txtDashSavesPath.Text = openFolder.SelectedPath
         End If
+        End Using
     End Sub
 
     Private Sub btnSelectDash_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectDash.Click
-        Dim OpenDashboard As New OpenFileDialog
+        Using OpenDashboard As New OpenFileDialog
 
         ' Browsing starts in the saved dashboards folder.
         OpenDashboard.InitialDirectory = txtDashSavesPath.Text
         If OpenDashboard.ShowDialog() <> DialogResult.Cancel Then
             Me.txtNamedDashboard.Text = OpenDashboard.FileName
         End If
+        End Using
     End Sub
 
     Private Sub chkGettingStarted_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkGettingStarted.CheckedChanged
