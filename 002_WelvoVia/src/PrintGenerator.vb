@@ -100,9 +100,12 @@ Public MustInherit Class PrintProvider
             ' The date is drawn below the bottom margin, one text height plus 5 units beneath it.
             CurrentTop = e.MarginBounds.Bottom + (grfx.MeasureString(Now.ToString(), PageFooterFont).Height + 5)
             grfx.DrawString(Now.ToString, PageFooterFont, Drawing.Brushes.Black, New Drawing.RectangleF(e.MarginBounds.Left, CurrentTop, e.MarginBounds.Width, grfx.MeasureString(Now.ToString, PageFooterFont).Height), FooterFormat)
+            PageFooterFont.Dispose()
 
 
         Catch ex As Exception
+            Logging.WriteToLog(ex.ToString, Logging.DiagnosticLevel.ErrorLog)
+            e.Cancel = True
         End Try
     End Sub
 
@@ -241,6 +244,7 @@ Public Class PrinterPrintProvider
                     PrintDoc.DefaultPageSettings.Landscape = PrintOptions.IsLandscape
 
                     PrintDoc.Print()
+                    Return True
                 Else : Exit Function
 
                 End If
@@ -248,6 +252,8 @@ Public Class PrinterPrintProvider
 
             Catch ex As Exception
                 MsgBox(ex.ToString)
+            Finally
+                PrintDia.Dispose()
             End Try
         End If
     End Function
@@ -267,6 +273,7 @@ Public Class PrintPreviewPrintProvider
     Inherits PrintProvider
 
     Private WithEvents PrintDoc As Drawing.Printing.PrintDocument
+    Private _PreviewItems As Collection
 
     Public Sub New(ByVal DashboardGrid As DashboardGrid)
 
@@ -281,6 +288,10 @@ Public Class PrintPreviewPrintProvider
             ' re-attaches the PrintPage and EndPrint handlers to it.
             PrintDoc = New Drawing.Printing.PrintDocument()
             CurrentPage = 0
+            _PreviewItems = New Collection
+            For Each item As Object In CurrentPrintList
+                _PreviewItems.Add(item)
+            Next
 
             Dim PrintPreview As New System.Windows.Forms.PrintPreviewDialog
 
@@ -302,12 +313,21 @@ Public Class PrintPreviewPrintProvider
 
             Catch ex As Exception
                 MsgBox(ex.ToString)
+            Finally
+                PrintPreview.Dispose()
             End Try
         End If
     End Function
 
     Private Sub PrintDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDoc.EndPrint
         OnComplete(Me, New EventArgs)
+    End Sub
+    Private Sub PrintDoc_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDoc.BeginPrint
+        CurrentPrintList.Clear()
+        For Each item As Object In _PreviewItems
+            CurrentPrintList.Add(item)
+        Next
+        CurrentPage = 0
     End Sub
     Protected Overrides Sub PrintDoc_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
         MyBase.PrintDoc_PrintPage(sender, e)
