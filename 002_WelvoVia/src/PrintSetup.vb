@@ -301,13 +301,14 @@ Partial Public Class PrintSetup
     End Sub
 
     Private Sub btnTitleFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTitleFont.Click
-        Dim FontDialog As New System.Windows.Forms.FontDialog
+        Using FontDialog As New System.Windows.Forms.FontDialog
 
-        FontDialog.Font = Me.PrintProvider.PrintOptions.PrintFont
-        ' The font changes only when the dialog returns OK; Cancel keeps the previous font.
-        If FontDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            Me.PrintProvider.PrintOptions.PrintFont = FontDialog.Font
-        End If
+            FontDialog.Font = Me.PrintProvider.PrintOptions.PrintFont
+            ' The font changes only when the dialog returns OK; Cancel keeps the previous font.
+            If FontDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                Me.PrintProvider.PrintOptions.PrintFont = FontDialog.Font
+            End If
+        End Using
     End Sub
 
     Private Sub optPortrait_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optPortrait.CheckedChanged
