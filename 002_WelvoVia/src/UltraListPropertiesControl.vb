@@ -65,6 +65,7 @@ Public Class UltraListPropertiesControl
                 MsgBox("Your version of Report Designer is out of date.  You must upgrade to the latest version for this to work.  http://www.reportvendor.example/products/downloads.htm", MsgBoxStyle.Information)
                 Exit Sub
             End If
+            Throw
         End Try
         Dim CategoryKey As String
         ' lstColumns is hidden and sorted. Each label gets its category in brackets unless the
@@ -300,7 +301,16 @@ Public Class UltraListPropertiesControl
             Dim newItem As New UltraExplorerBarItem
             newItem.Text = fld.DisplayName
             newItem.Tag = fld
-            Me.lstAllColumns.Groups(fld.Table).Items.Add(newItem)
+            Dim GroupKey As String = fld.Table
+            If Not String.IsNullOrEmpty(fld.DisplayCategory) Then GroupKey = fld.DisplayCategory
+            If Not Me.lstAllColumns.Groups.Exists(GroupKey) Then
+                Dim NewGroup As New UltraExplorerBarGroup
+                NewGroup.Text = GroupKey
+                NewGroup.Key = GroupKey
+                Me.lstAllColumns.Groups.Add(NewGroup)
+                NewGroup.Expanded = False
+            End If
+            Me.lstAllColumns.Groups(GroupKey).Items.Add(newItem)
         Next
     End Sub
 
@@ -327,7 +337,7 @@ Public Class UltraListPropertiesControl
             NewItem.Tag = fld
 
             Try
-                Me.lstAllColumns.Groups(fld.Table).Items.Remove(Me.lstAllColumns.CheckedItem)
+                Me.lstAllColumns.CheckedItem.Group.Items.Remove(Me.lstAllColumns.CheckedItem)
             Catch
 
             End Try
