@@ -70,8 +70,8 @@ Partial Public Class ACTPlugin
 
     Public Sub OnUnLoad() Implements IPlugin.OnUnLoad
         ' This detaches the logon and logoff handlers that OnLoad attached.
-        RemoveHandler MetadataManager.ActUI.AfterLogon, AddressOf ACTApp_Logon
-        RemoveHandler MetadataManager.ActUI.BeforeLogoff, AddressOf ACTApp_BeforeLogOff
+        RemoveHandler ActApp.AfterLogon, AddressOf ACTApp_Logon
+        RemoveHandler ActApp.BeforeLogoff, AddressOf ACTApp_BeforeLogOff
     End Sub
 
 
@@ -230,7 +230,7 @@ Partial Public Class ACTPlugin
                     If CreateEventHandlers Then
                         MetadataManager.ScriptManager.RegisterGlobalScriptEvents()
                         AddHandler MetadataManager.ActUI.ViewLoaded, AddressOf Me.ViewLoaded
-                        AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf Me.ViewLoaded
+                        AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf Me.ViewUnloaded
                         AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanged, AddressOf Me.LayoutChanged
                         AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanging, AddressOf Me.LayoutChanging
                         AddHandler MetadataManager.ActUI.CurrentContactChanging, AddressOf ACTUI_CurrentContactChanging
@@ -826,11 +826,14 @@ Partial Public Class ACTPlugin
                         Dim filename As String
                         For Each Item As Act.Framework.MutableEntities.MutableEntity In entityList
                             ' A record whose field value is "Smith" gives "<folder>\Smith
-                            ' <short date>". Every "/" in the whole path is turned into "-".
-                            ' Two records with the same value on the same day give the same
-                            ' name.
-                            filename = fbd.SelectedPath & "\" & nameField.GetValue(Item) & " " & Now.ToShortDateString
-                            filename = filename.Replace("/", "-")
+                            ' <short date>". Every character not allowed in a file name is
+                            ' turned into "-". Two records with the same value on the same day
+                            ' give the same name.
+                            filename = nameField.GetValue(Item) & " " & Now.ToShortDateString
+                            For Each c As Char In IO.Path.GetInvalidFileNameChars()
+                                filename = filename.Replace(c, "-"c)
+                            Next
+                            filename = fbd.SelectedPath & "\" & filename
                             mtw.PerformMerge(Item, ent, dlg.FileName, filename, MergeToWord.MergeTypes.Word)
                         Next
                     End If
