@@ -307,9 +307,10 @@ Public Class CustomEntityScriptBaseClass
     Public Overridable Sub SetContactFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
             ' Writes to the first linked contact. Any exception, including having no linked
-            ' contact or a failed conversion, is swallowed.
+            ' contact or a failed conversion, is passed on to the caller.
             Me.SetContactFieldValue(Me.GetParentContacts(0), FieldDisplayName, Value)
         Catch ex As System.Exception
+            Throw
         End Try
     End Sub
     Public Overridable Sub SetContactFieldValue(ByVal Contact As Act.Framework.Contacts.Contact, ByVal FieldDisplayName As String, ByVal Value As Object)
@@ -324,7 +325,7 @@ Public Class CustomEntityScriptBaseClass
                     Case Act.Framework.Database.FieldDataType.Decimals, Act.Framework.Database.FieldDataType.Currency
                         ' Decimal, Integer and Boolean values are converted with CType, which
                         ' throws if the value cannot be converted. The wrapper overload
-                        ' swallows that exception.
+                        ' passes that exception on to its caller.
                         Contact.Fields.Item(FieldDesc.Name, True) = CType(Value, Decimal)
                     Case Act.Framework.Database.FieldDataType.Date, Act.Framework.Database.FieldDataType.DateTime, Act.Framework.Database.FieldDataType.Time
                         Dim d As DateTime
@@ -368,9 +369,10 @@ Public Class CustomEntityScriptBaseClass
 
     Public Overridable Sub SetCompanyFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Writes to the first linked company. Every exception is swallowed.
+            ' Writes to the first linked company. Every exception is passed on to the caller.
             Me.SetCompanyFieldValue(Me.GetParentCompanies(0), FieldDisplayName, Value)
         Catch ex As System.Exception
+            Throw
         End Try
     End Sub
     Public Overridable Sub SetCompanyFieldValue(ByVal Company As Act.Framework.Companies.Company, ByVal FieldDisplayName As String, ByVal Value As Object)
@@ -425,9 +427,10 @@ Public Class CustomEntityScriptBaseClass
 
     Public Overridable Sub SetGroupFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Writes to the first linked group. Every exception is swallowed.
+            ' Writes to the first linked group. Every exception is passed on to the caller.
             Me.SetGroupFieldValue(Me.GetParentGroups(0), FieldDisplayName, Value)
         Catch ex As System.Exception
+            Throw
         End Try
     End Sub
     Public Overridable Sub SetGroupFieldValue(ByVal Group As Act.Framework.Groups.Group, ByVal FieldDisplayName As String, ByVal Value As Object)
@@ -532,10 +535,11 @@ Public Class CustomEntityScriptBaseClass
 #Region " Pick List Related "
 
     Public Overridable Sub AddPickListItem(ByVal DisplayName As String, ByVal Value As String)
-        ' Each control in the table is cast to ACTFieldControl, so the table must hold only
-        ' such controls. Only the first control with a matching display name is changed.
-        For Each ctrl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
+        ' Controls in the table that are not ACTFieldControl are skipped. Only the first
+        ' control with a matching display name is changed.
+        For Each c As System.Windows.Forms.Control In Me.SubEntityForm.Table.Controls
+            Dim ctrl As ACTFieldControl = TryCast(c, ACTFieldControl)
+            If (ctrl IsNot Nothing) AndAlso (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
                 ctrl.AddPickListItem(Value)
                 Exit For
             End If
@@ -543,8 +547,9 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Sub RemovePickListItem(ByVal DisplayName As String, ByVal Value As String)
-        For Each ctrl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
+        For Each c As System.Windows.Forms.Control In Me.SubEntityForm.Table.Controls
+            Dim ctrl As ACTFieldControl = TryCast(c, ACTFieldControl)
+            If (ctrl IsNot Nothing) AndAlso (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
                 ctrl.RemovePickListItem(Value)
                 Exit For
             End If
@@ -552,8 +557,9 @@ Public Class CustomEntityScriptBaseClass
     End Sub
 
     Public Overridable Sub ClearPickListItems(ByVal DisplayName As String)
-        For Each ctrl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
+        For Each c As System.Windows.Forms.Control In Me.SubEntityForm.Table.Controls
+            Dim ctrl As ACTFieldControl = TryCast(c, ACTFieldControl)
+            If (ctrl IsNot Nothing) AndAlso (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
                 ctrl.ClearPickListItems()
                 Exit For
             End If
@@ -563,8 +569,9 @@ Public Class CustomEntityScriptBaseClass
     Public Overridable ReadOnly Property GetFullPickList(ByVal DisplayName As String) As String()
         Get
             ' Returns an empty array when no control has this display name.
-            For Each ctrl As ACTFieldControl In Me.SubEntityForm.Table.Controls
-                If (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
+            For Each c As System.Windows.Forms.Control In Me.SubEntityForm.Table.Controls
+                Dim ctrl As ACTFieldControl = TryCast(c, ACTFieldControl)
+                If (ctrl IsNot Nothing) AndAlso (ctrl.FieldDescriptor IsNot Nothing) AndAlso (ctrl.FieldDescriptor.DisplayName = DisplayName) Then
                     Return ctrl.GetFullPickList
                 End If
             Next
