@@ -493,6 +493,7 @@ Public Class DefineFields
     Private Sub cboTable_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTable.SelectedIndexChanged
 
         UpdateFields()
+        If cboTable.SelectedItem Is Nothing Then Return
 
         ' The change-script link is enabled only for entities whose display name is exactly
         ' Contact, Company, Group or Opportunity.
@@ -566,7 +567,7 @@ Public Class DefineFields
 
     Public Property CustomTable() As CustomTable
         Get
-            Return CType(cboTable.SelectedItem, CustomTable)
+            Return TryCast(cboTable.SelectedItem, CustomTable)
         End Get
         Set(ByVal value As CustomTable)
             For Each item As ACTEntity In cboTable.Items
@@ -633,6 +634,7 @@ Public Class DefineFields
                         ' here, unlike after Add Field.
                         grdFields.DataBind()
                     End If
+                    fw.Dispose()
                 End If
             End If
 
@@ -645,6 +647,7 @@ Public Class DefineFields
         Dim frm As New FieldWizard(MetadataManager)
         frm.CustomTable = DirectCast(cboTable.SelectedItem, CustomTable)
         frm.ShowDialog(Me)
+        frm.Dispose()
         ' Reloads the fields whatever the wizard's result, so any change it saved is shown.
         UpdateFields()
 
@@ -652,7 +655,7 @@ Public Class DefineFields
 
     Private Sub lnkDeleteField_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDeleteField.LinkClicked
 
-        If MsgBox("This action cannot be undone.  Are you sure you want to delete this field?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+        If Me.Field IsNot Nothing AndAlso MsgBox("This action cannot be undone.  Are you sure you want to delete this field?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
             ' The updating form brackets the delete and the grid reload.
             Globals.ShowUpdatingForm = True
             Me.Field.CustomTable.DeleteField(Me.Field)
@@ -673,6 +676,7 @@ Public Class DefineFields
                     Dim fs As New FieldSecurity(MetadataManager)
                     fs.Field = fld.Field
                     fs.ShowDialog(Me)
+                    fs.Dispose()
                 End If
             End If
 
@@ -704,6 +708,7 @@ Public Class DefineFields
                     s.Script = fld.Script
                 End If
                 s.ShowDialog(Me)
+                s.Dispose()
 
             End If
         End If
@@ -717,6 +722,7 @@ Public Class DefineFields
             ' Reload only on OK so the new table appears in the list.
             LoadTableList()
         End If
+        frm.Dispose()
 
     End Sub
 
@@ -726,7 +732,7 @@ Public Class DefineFields
         If t IsNot Nothing Then
             ' Deleting a table removes its data, calculations, relationships and screens, so two
             ' confirmations are required.
-            If MsgBox("WARNING: Deleting this table (" & t.DisplayName & ") will also erase all data stored in this table along with all calculations, relationships and screens associated with this table.  This process cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            If MsgBox("WARNING: Deleting this table (" & t.DisplayName & ") will also erase all data stored in this table along with all calculations, relationships and screens associated with this table.  This process cannot be undone.  Are you sure that you want to delete this table?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical) = MsgBoxResult.Yes Then
                 If MsgBox("This action cannot be undone.  Are you sure you want to continue?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     Globals.ShowUpdatingForm = True
                     ' The dialog is disabled during the delete to block other actions until the
@@ -753,6 +759,7 @@ Public Class DefineFields
             ' Reload only on OK so changes to the table's display name are shown.
             LoadTableList()
         End If
+        frm.Dispose()
 
     End Sub
 
@@ -776,6 +783,7 @@ Public Class DefineFields
         End If
 
         ds.ShowDialog()
+        ds.Dispose()
 
     End Sub
 
@@ -786,6 +794,7 @@ Public Class DefineFields
             frm.SetTable(CType(cboTable.SelectedItem, CustomTable).Name)
         End If
         frm.ShowDialog(Me)
+        frm.Dispose()
 
 
         ' Reruns the selection logic so the grid and links reflect any relationship changes.
@@ -803,6 +812,7 @@ Public Class DefineFields
 
         Dim frm As New ExportSchema(MetadataManager)
         frm.ShowDialog(Me)
+        frm.Dispose()
 
     End Sub
 
@@ -810,6 +820,7 @@ Public Class DefineFields
 
         Dim frm As New QuickView(MetadataManager)
         frm.ShowDialog(Me)
+        frm.Dispose()
 
     End Sub
 
@@ -822,5 +833,6 @@ Public Class DefineFields
             ' refreshed.
             cboTable_SelectedIndexChanged(Nothing, Nothing)
         End If
+        l.Dispose()
     End Sub
 End Class
