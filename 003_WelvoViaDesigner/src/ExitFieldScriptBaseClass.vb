@@ -100,7 +100,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
                 fld = MetadataManager.ATM(ComponentType).GetField(Field)
             End If
 
-            If Not Field Is Nothing Then
+            If Not fld Is Nothing Then
                 Select Case fld.ACTFieldType
                     Case MetaDataManager.FieldDataTypes.Decimal, MetaDataManager.FieldDataTypes.Currency
                         fld.SetValue(Component, CDec(Value))
