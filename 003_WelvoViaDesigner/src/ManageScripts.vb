@@ -27,6 +27,7 @@ Public Class ManageScripts
                     Dim editor As New ScriptEditor(MetadataManager)
                     editor.Script = CType(grdScripts.Selected.Rows(0).ListObject, Scripting.Script)
                     editor.ShowDialog(Me)
+                    editor.Dispose()
                 End If
             End If
         Else
@@ -43,6 +44,7 @@ Public Class ManageScripts
             Dim editor As New ScriptEditor(MetadataManager)
             editor.Script = MetadataManager.ScriptManager.Script(Scripting.ScriptManager.Events.ACT)
             editor.ShowDialog(Me)
+            editor.Dispose()
         Else
             Globals.FeatureNotAvailable()
         End If
@@ -63,6 +65,7 @@ Public Class ManageScripts
             Dim editor As New ScriptEditor(MetadataManager)
             editor.Script = script
             editor.ShowDialog(Me)
+            editor.Dispose()
         End If
 
     End Sub
@@ -88,6 +91,7 @@ Public Class ManageScripts
             ' Only the first selected row is locked.
             lock.Item = CType(grdScripts.Selected.Rows(0).ListObject, ILockableItem)
             lock.ShowDialog()
+            lock.Dispose()
         End If
     End Sub
 End Class
