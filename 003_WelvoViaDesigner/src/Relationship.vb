@@ -304,7 +304,7 @@ Public Class Relationship
     ''' </summary>
     Public Property ScreenName As String
         Get
-            If MetadataManager.LayoutManager.Screens.ContainsKey(_ScreenName) Then
+            If _ScreenName IsNot Nothing AndAlso MetadataManager.LayoutManager.Screens.ContainsKey(_ScreenName) Then
                 Return _ScreenName
             Else
                 Return ""
