@@ -218,7 +218,7 @@ Public Class Script : Implements ILockableItem
         xw.WriteAttributeString("Version", Version)
         xw.WriteAttributeString("SourceCode", SourceCode.Replace(ControlChars.Tab, "&#x9;"))
         xw.WriteAttributeString("LastEditUser", LastEditUser)
-        xw.WriteAttributeString("LastEditDate", LastEditDate.ToLongDateString & " " & LastEditDate.ToLongTimeString)
+        xw.WriteAttributeString("LastEditDate", LastEditDate.ToString("o", Globalization.CultureInfo.InvariantCulture))
         xw.WriteAttributeString("Name", Name)
         xw.WriteAttributeString("TriggerEvent", TriggerEvent)
         xw.WriteAttributeString("IsDisabled", _IsDisabled)
@@ -311,7 +311,7 @@ Public Class Script : Implements ILockableItem
                 ElseIf FromVersion = 3 AndAlso ToVersion = 0 Then
                     FromV2()
                     FromV3()
-                ElseIf FromVersion = 0 AndAlso ToVersion = 4 Then
+                ElseIf FromVersion < 4 AndAlso ToVersion = 4 Then
                     ToV2()
                     ToV3()
                     ToV4()
@@ -323,7 +323,7 @@ Public Class Script : Implements ILockableItem
             Else
                 If FromVersion = 4 AndAlso ToVersion = 0 Then
                     FromV4()
-                ElseIf FromVersion = 0 AndAlso ToVersion = 4 Then
+                ElseIf FromVersion < 4 AndAlso ToVersion = 4 Then
                     ToV4()
                 End If
             End If
@@ -411,7 +411,7 @@ Public Class Script : Implements ILockableItem
         SourceCode = FinalSource
     End Sub
     Private Sub FromV4()
-        SourceCode.Replace("MetadataManager.", "Globals.")
+        SourceCode = SourceCode.Replace("MetadataManager.", "Globals.")
     End Sub
     Private Function GetMethodName(ByVal Name As String) As String
         Return Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_").Replace("/", "Slash")
