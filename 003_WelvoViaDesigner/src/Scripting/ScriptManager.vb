@@ -221,10 +221,10 @@ Namespace Scripting
                                 ACTS = CType(Activator.CreateInstance(t, New Object() {Me.MetadataManager.ActFwk, Me.MetadataManager.ActUI, Me.MetadataManager}), IACTScript)
                                 ACTScript.Add(F, ACTS)
                             Catch ex1 As Exception
-
+                                Log.WriteToLog(ex1.ToString, Log.DiagnosticLevel.ErrorLog, False)
                             End Try
                         Catch ex As Exception
-
+                            Log.WriteToLog(ex.ToString, Log.DiagnosticLevel.ErrorLog, False)
                         End Try
 
                         Return ACTS
