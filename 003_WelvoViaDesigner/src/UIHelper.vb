@@ -196,6 +196,7 @@ Public Class UIHelper
                     For Each subMenu As Act.UI.Core.CommandBarControl In ParentMenuToolStrip.SubItems
                         If subMenu.Command = SystemMenus.Command Then
                             ParentMenuToolStrip.RemoveSubItem(subMenu)
+                            Exit For
                         End If
                     Next
                 End If
@@ -220,6 +221,7 @@ Public Class UIHelper
                     If subMenu.Command = Menu.Command Then
                         ParentMenuToolStrip.RemoveSubItem(subMenu)
                         Menus.Remove(Menu)
+                        Exit For
                     End If
                 Next
             End If
@@ -244,7 +246,9 @@ Public Class UIHelper
     End Sub
 
     Public Sub RemoveBigButton(ByVal Text As String, ByVal handler As EventHandler)
-        Dim toolbar As DevComponents.DotNetBar.Bar = CType(MetadataManager.ActUI.Controls.Find("ACT! Toolbar", True)(0), DevComponents.DotNetBar.Bar)
+        Dim toolbars As Control() = MetadataManager.ActUI.Controls.Find("ACT! Toolbar", True)
+        If toolbars.Length = 0 Then Exit Sub
+        Dim toolbar As DevComponents.DotNetBar.Bar = CType(toolbars(0), DevComponents.DotNetBar.Bar)
 
         Dim item As DevComponents.DotNetBar.BaseItem = toolbar.Items(Text.Replace(" ", "_"))
         RemoveHandler item.Click, handler
