@@ -17,9 +17,10 @@ Partial Public Class Designer_DeleteRecord
         Try
             designs.DeleteRow(objInfo)
         Catch Ex As Exception
-
+            Me.Response.Write(Server.HtmlEncode("Error deleting record: " & Ex.ToString))
+            Return
         End Try
-        ' The window closes whether or not DeleteRow succeeded.
+        ' The window closes only after DeleteRow succeeds.
         ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "Close", "<script language='javascript'> window.close();</script>", False)
     End Sub
 
