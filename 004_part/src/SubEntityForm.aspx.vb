@@ -145,8 +145,8 @@ Inherits Act.Web.Framework.Page
 
             For y As Integer = 0 To Screen.NumCols - 1
                 Dim ctlItem As Layout.ControlItem = GetControlItem(x, y)
-                ' Any exception while building a position is swallowed, and that position simply
-                ' produces no cells.
+                ' Any exception while building a position is shown as a message, and that position
+                ' simply produces no cells.
                 Try
                     If ctlItem IsNot Nothing AndAlso ctlItem.Field IsNot Nothing Then
                         Dim fldValue As String = ""
@@ -346,6 +346,7 @@ Inherits Act.Web.Framework.Page
                         End If
                     End If
                 Catch ex As Exception
+                    ShowMessage("Error creating field: " & ex.ToString, Color.Red, Color.White)
                 End Try
 
             Next
@@ -427,7 +428,7 @@ Inherits Act.Web.Framework.Page
         ' fields checked earlier may already have been set on Record in memory. Returns True when
         ' nothing changed.
         For Each ctlItem As Layout.ControlItem In Screen.Controls
-            If ctlItem IsNot Nothing AndAlso ctlItem.Field IsNot Nothing Then
+            If ctlItem IsNot Nothing AndAlso ctlItem.Field IsNot Nothing AndAlso ControlsLookup.Contains(ctlItem) Then
                 Dim fldData As String
                 Dim isNullorEmpty As Boolean = False
                 Dim ctrl As Control = ControlsLookup(ctlItem)
