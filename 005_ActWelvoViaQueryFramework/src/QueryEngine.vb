@@ -283,6 +283,7 @@ Public Class QueryEngine
     Public Function DeserializeQueryItems(ByVal XML As String) As QueryItemsList
 
         Dim result As QueryItemsList = DeserializeQueryItemsOnly(XML)
+        If result Is Nothing Then Throw New Exception("The saved query does not contain any query items.")
         Dim baseQuery As BaseQuery = DeserializeBaseQueryOnly(XML)
 
         Dim results As New QueryItemsList
@@ -424,11 +425,11 @@ Public Class QueryEngine
 
             result.Append("You are viewing " & QueryItems.BaseQuery.Name)
 
+            QueryItems.RemoveEmptyQueryItems()
+
             If QueryItems.Count > 0 Then
                 result.Append(" where the ")
             End If
-
-            QueryItems.RemoveEmptyQueryItems()
 
             Dim lastNextOperation As String = ""
 
