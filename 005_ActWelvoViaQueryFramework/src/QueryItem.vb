@@ -183,10 +183,10 @@ Public Class QueryItem
                 d = Trim(originalD.Substring(0, originalD.IndexOf("+")))
                 op = "+"
                 amount = Trim(originalD.Substring(originalD.IndexOf("+") + 1)).ToLower
-            ElseIf d.Contains("-") Then
-                d = Trim(originalD.Substring(0, originalD.IndexOf("-")))
+            ElseIf d.Contains("-") AndAlso Not IsDate(originalD) Then
+                d = Trim(originalD.Substring(0, originalD.LastIndexOf("-")))
                 op = "-"
-                amount = Trim(originalD.Substring(originalD.IndexOf("-") + 1))
+                amount = Trim(originalD.Substring(originalD.LastIndexOf("-") + 1)).ToLower
             End If
 
             If Not String.IsNullOrEmpty(amount) Then
