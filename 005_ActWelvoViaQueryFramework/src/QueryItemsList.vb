@@ -99,6 +99,7 @@ Public Class QueryItemsList
         For Each qi As QueryItem In Me.List
             LParenthesisCount += qi.LParenthesis.Length
             RParenthesisCount += qi.RParenthesis.Length
+            If RParenthesisCount > LParenthesisCount Then Return False
         Next
         If Not LParenthesisCount = RParenthesisCount Then Return False
         Return True
@@ -174,7 +175,6 @@ Public Class QueryItemsList
 
     Public Sub Add(ByVal QueryItem As QueryItem)
         Dim index As Integer = List.Add(QueryItem)
-        OnListChanged(New ListChangedEventArgs(ListChangedType.ItemAdded, index))
     End Sub
 
     Public Sub AddIndex(ByVal [property] As PropertyDescriptor) Implements System.ComponentModel.IBindingList.AddIndex
@@ -195,8 +195,8 @@ Public Class QueryItemsList
     End Sub
 
     Protected Overrides Sub OnSetComplete(ByVal index As Integer, ByVal oldValue As Object, ByVal newValue As Object)
-        If oldValue <> newValue Then
-            OnListChanged(New ListChangedEventArgs(ListChangedType.ItemAdded, index))
+        If oldValue IsNot newValue Then
+            OnListChanged(New ListChangedEventArgs(ListChangedType.ItemChanged, index))
         End If
     End Sub
 
