@@ -72,9 +72,9 @@ Public Class QueryTools
             Dim T As Table
             Dim [Alias] As String = ""
 
-            If TN.Contains("AS") Then
-                T = QueryEngine.TableController.GetTable(Trim(TN.Substring(0, TN.IndexOf("AS"))))
-                [Alias] = Trim(TN.Substring(TN.IndexOf("AS") + 3))
+            If TN.Contains(" AS ") Then
+                T = QueryEngine.TableController.GetTable(Trim(TN.Substring(0, TN.IndexOf(" AS "))))
+                [Alias] = Trim(TN.Substring(TN.IndexOf(" AS ") + 4))
             Else
                 T = QueryEngine.TableController.GetTable(TN)
                 If Not T Is Nothing Then
@@ -119,7 +119,7 @@ Public Class QueryTools
                 Next
             Next
         Catch ex As Exception
-            'nothing
+            IsInvalid = True
         End Try
         Return Not IsInvalid
     End Function
@@ -153,7 +153,7 @@ Public Class QueryTools
                         Next
                     End If
                 End If
-            ElseIf Field.Contains("AS") Then
+            ElseIf Field.Contains(" AS ") Then
                 'could have period or not
                 If Field.Contains(".") Then
                     'there is a period so there has to be a Table aliased with the Field.FunctionColumn
@@ -182,11 +182,13 @@ Public Class QueryTools
                 Dim DisplayName As String = Field.Substring(Field.IndexOf(".") + 1)
 
                 Dim FoundTable As QueryTable = QueryTables.Find(Function(qt) qt.TableAlias.ToUpper = TableAlias.ToUpper)
-                Dim F As Field = FoundTable.Table.GetField(DisplayName)
-                Dim QF As New QueryField()
-                QF.QueryTable = FoundTable
-                QF.Field = F
-                QueryFields.Add(QF)
+                If Not FoundTable Is Nothing Then
+                    Dim F As Field = FoundTable.Table.GetField(DisplayName)
+                    Dim QF As New QueryField()
+                    QF.QueryTable = FoundTable
+                    QF.Field = F
+                    QueryFields.Add(QF)
+                End If
             End If
         Next
 
@@ -231,7 +233,7 @@ Public Class QueryTools
     Public Shared Function AddSelectField(ByVal SQL As String, ByVal Field As String) As String
         Dim SQLFrom As String
         SQLFrom = Trim(SQL.Substring(SQL.IndexOf("FROM")))
-        Return String.Format("SELECT {0}, {1} {2}", SQL.Substring(0, SQLFrom), Field, SQL.Substring(SQLFrom))
+        Return String.Format("{0}, {1} {2}", Trim(SQL.Substring(0, SQL.IndexOf("FROM"))), Field, SQLFrom)
     End Function
 
     Public Shared Function AddQueryItemFieldsToSelect(ByVal SQL As String, ByVal QueryItems As QueryItemsList) As String
