@@ -45,7 +45,7 @@ Public Class TableController
             ' Ordinal Is Null keeps tables that have no primary key row, leaving PrimaryKey taken
             ' from a null Column_Name; Ordinal = 1 keeps only the first column of a composite key,
             ' so each table appears once.
-            Dim dtTables As DataTable = Me.OLEDB.GetData("SELECT * FROM ACT_TABLES LEFT JOIN ACT_PRIMARY_KEYS ON ACT_TABLES.Provider_ViewName = ACT_PRIMARY_KEYS.Table_Name WHERE Ordinal Is Null Or Ordinal = 1 AND ACT_TABLES.IsDisplayed = 'True'")
+            Dim dtTables As DataTable = Me.OLEDB.GetData("SELECT * FROM ACT_TABLES LEFT JOIN ACT_PRIMARY_KEYS ON ACT_TABLES.Provider_ViewName = ACT_PRIMARY_KEYS.Table_Name WHERE (Ordinal Is Null Or Ordinal = 1) AND ACT_TABLES.IsDisplayed = 'True'")
             If Not dtTables Is Nothing Then
                 Try
 
