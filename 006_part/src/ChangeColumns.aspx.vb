@@ -52,7 +52,7 @@ Partial Public Class ChangeColumns
                Dim liCount As Integer = lstAllFields.Items.Count
                Dim li As ListItem
                ' Skip the first item, which is always the Id field
-               Do
+               Do While liIndex < lstAllFields.Items.Count
                   li = lstAllFields.Items(liIndex)
                   If gc.Field.Name = li.Value Then
                      li.Selected = True
@@ -65,14 +65,16 @@ Partial Public Class ChangeColumns
                      ' candidate slides into the same index.
                      liIndex += 1
                   End If
-               Loop Until liIndex = lstAllFields.Items.Count
+               Loop
             Next
          End If
 
          ' Return false stops the postback, so Cancel saves nothing.
          btnCancel.Attributes.Add("onclick", "window.close(); return false;")
       Catch ex As Exception
-         Response.Write(ex.ToString)
+         ' The lists may be incomplete, so OK is disabled and nothing can be saved from them.
+         Response.Write(Server.HtmlEncode(ex.ToString))
+         btnOK.Enabled = False
       End Try
    End Sub
 
@@ -144,7 +146,9 @@ Partial Public Class ChangeColumns
                End If
             End If
          Catch ex As Exception
-            Response.Write("Child Table1: " & (Relationship.ChildTable Is Nothing))
+            ' The settings are not saved and the window stays open with the error.
+            Response.Write(Server.HtmlEncode(ex.ToString))
+            Exit Sub
          End Try
       Next li
       ' Resave the personal settings file
