@@ -80,6 +80,7 @@ Public Class AdvancedQuery
         ' The text is measured at the box width with a 100 px height limit. The box is therefore
         ' at most about 108 px tall, including the 8 px padding.
         Dim sizeString As SizeF = g.MeasureString(txtQueryPlainText.Text, txtQueryPlainText.Font, New SizeF(txtQueryPlainText.Width, 100), StringFormat.GenericDefault)
+        g.Dispose()
 
         txtQueryPlainText.Height = CInt(sizeString.Height + 8)
     End Sub
@@ -157,6 +158,8 @@ Public Class AdvancedQuery
         End If
 
         grdResults.DataSource = Nothing
+        Results = Nothing
+        lblNumRecords.Text = 0
         Try
             ' This commits a cell still being edited, so the SQL includes it.
             grdQuery.UpdateData()
@@ -296,8 +299,9 @@ Public Class AdvancedQuery
     Private Sub PopulateValueDropdown(ByVal Field As Field)
         Select Case Field.ActDataType
             Case "Date", "Date Time", "Time", "Datetime"
-                ' For date fields this expects the Operator cell to already hold a QueryOperator.
+                ' For date fields values are offered only once the Operator cell holds a QueryOperator.
                 Dim Op As QueryOperator = CType(grdQuery.ActiveRow.Cells(3).Value, QueryOperator)
+                If Op Is Nothing Then Exit Sub
                 ' The relative date names are offered only for the two range operators. The other
                 ' date operators get numeric part values, and any other operator gets an empty
                 ' list.
@@ -336,11 +340,11 @@ Public Class AdvancedQuery
                                 cboValues.Items.Add(i)
                             Next
                         Case "Hour Equals"
-                            For i As Integer = 1 To 24
+                            For i As Integer = 0 To 23
                                 cboValues.Items.Add(i)
                             Next
                         Case "Minute Equals"
-                            For i As Integer = 1 To 60
+                            For i As Integer = 0 To 59
                                 cboValues.Items.Add(i)
                             Next
                     End Select
@@ -674,6 +678,7 @@ Public Class AdvancedQuery
         Loop While ShowUpdatingForm
         ' Windows destroys the window when its thread ends; Mono leaves it on screen unless closed.
         frmProgress.Close()
+        frmProgress.Dispose()
     End Sub
 
 #End Region
@@ -789,6 +794,7 @@ Public Class AdvancedQuery
         Dim g As Graphics = Me.CreateGraphics()
         ' Determine the size of the description text
         Dim sizeString As SizeF = g.MeasureString(txtQueryDescription.Text, txtQueryDescription.Font, New SizeF(txtQueryDescription.Width, 1000))
+        g.Dispose()
 
         ' A 10 px tolerance avoids offering expansion for text that barely overflows. For a 55 px
         ' box, text measuring 70 px is expandable and 60 px is not.
