@@ -158,7 +158,7 @@ Public Class ACTPlugin
                         If CreateEventHandlers Then
                             ' Create hooks to ACT!
                             AddHandler MetadataManager.ActUI.ViewLoaded, AddressOf ViewLoaded
-                            AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewLoaded
+                            AddHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewUnloaded
                             AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanged, AddressOf LayoutChanged
                             AddHandler MetadataManager.ActUI.ApplicationState.LayoutChanging, AddressOf LayoutChanging
 
@@ -343,7 +343,7 @@ Public Class ACTPlugin
         End If
         If Not MetadataManager.ActUI Is Nothing Then
             RemoveHandler MetadataManager.ActUI.ViewLoaded, AddressOf ViewLoaded
-            RemoveHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewLoaded
+            RemoveHandler MetadataManager.ActUI.ViewUnloaded, AddressOf ViewUnloaded
             RemoveHandler MetadataManager.ActUI.ApplicationState.LayoutChanged, AddressOf LayoutChanged
             RemoveHandler MetadataManager.ActUI.ApplicationState.LayoutChanging, AddressOf LayoutChanging
 
@@ -370,6 +370,7 @@ Public Class ACTPlugin
             Dim ui As UIHelper = New UIHelper(MetadataManager)
             ui.RemoveAllMenuItems()
             ViewMenuLists.Clear()
+            MetadataManager.ActUI.Controls.RemoveByKey("TaldaTro")
 
         End If
         'uninstall keyboard hook.
@@ -1345,7 +1346,10 @@ Public Class ACTPlugin
                     child.GetType.IsSubclassOf(FindType) Then
                     Return child
                 Else
-                    Return GetRootControl(child, FindType)
+                    Dim returnValue As Control = GetRootControl(child, FindType)
+                    If Not returnValue Is Nothing Then
+                        Return returnValue
+                    End If
                 End If
             Next
         End If
