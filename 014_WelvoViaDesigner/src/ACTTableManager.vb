@@ -125,6 +125,9 @@ Public Class ACTTableManager
             End If
         Else
             Field.Attributes(Act.Framework.Database.FieldProperty.Values) = Act.Framework.Database.PickListAttribute.None
+            If SaveChanges Then
+                MetadataManager.ActFwk.Fields.Save(Field)
+            End If
         End If
 
 
