@@ -61,7 +61,7 @@ Public Class ACT_Script_Script
             End If
 
             Dim ds As DataSet = GetExcelData(excelfile, "State Assignments")
-            Dim dt As DataTable = ds.Tables(0)
+            Dim dt As DataTable = If(ds Is Nothing, New DataTable, ds.Tables(0))
             For Each dr As DataRow In dt.Rows
                 Dim state As String = GetDRValue(dr, "ABBR")
                 ' Rows with an empty abbreviation or an empty username are skipped, so blank
@@ -77,7 +77,7 @@ Public Class ACT_Script_Script
             Next
 
             ds = GetExcelData(excelfile, "Zip Code Assignments")
-            dt = ds.Tables(0)
+            dt = If(ds Is Nothing, New DataTable, ds.Tables(0))
             For Each dr As DataRow In dt.Rows
                 ' Columns are read by position, not by header name, so the sheet's column
                 ' order matters: prefix, prefix owner, full code, full-code owner.
@@ -86,7 +86,7 @@ Public Class ACT_Script_Script
                 ' row is recognized.
                 If String.IsNullOrEmpty(ZipCode) Then
                     'this is a short zip
-                    ZipCode = CStr(dr(0))
+                    ZipCode = dr(0).ToString
                     If ShortZips.ContainsKey(ZipCode) = False Then
                         ShortZips.Add(ZipCode, dr(1))
                     End If
@@ -112,6 +112,9 @@ Public Class ACT_Script_Script
     ''' </summary>
     Private Sub RunZipCodeAssignment(ByVal UseCurrentLookup As Boolean)
         Dim cl As ContactList
+        If Group Is Nothing Then
+            Exit Sub
+        End If
         If UseCurrentLookup = False AndAlso ACTUI.ApplicationState.CurrentContact Is Nothing Then
         Else
             If GetValue(ACTUI.ApplicationState.CurrentContact, "IsUser") = True Then
