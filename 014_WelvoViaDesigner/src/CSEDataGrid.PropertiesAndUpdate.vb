@@ -188,7 +188,7 @@ Partial Public Class CSEDataGrid
                 If Not Relationship.ParentTable Is Nothing Then FieldsList = Relationship.ParentTable.FieldDescriptors
             End If
 
-            btnAdd.ToolTipText = "Add " & Relationship.ChildTable.DisplayName
+            If Not Relationship.ChildTable Is Nothing Then btnAdd.ToolTipText = "Add " & Relationship.ChildTable.DisplayName
 
             ' PrimaryTable depends on ShowType, so ShowType must be set before Relationship or the
             ' wrong table decides which go-to menus appear.
@@ -335,7 +335,7 @@ Partial Public Class CSEDataGrid
             End Try
         End If
 
-        If MetadataManager.ActFwk IsNot Nothing AndAlso MetadataManager.ActFwk.IsLoggedOn Then
+        If MetadataManager IsNot Nothing AndAlso MetadataManager.ActFwk IsNot Nothing AndAlso MetadataManager.ActFwk.IsLoggedOn Then
             ' Export is disabled unless the current user's role grants export from list views.
             ' Both permission checks only run while logged on, and neither re-enables a button.
             If Not MetadataManager.ActFwk.CurrentUser.Role.CanI(MetadataManager.ActFwk.CurrentUser, Features.FeatureManager.DataExchange_ExportToExcel_ListViewsOnly) Then
@@ -350,11 +350,13 @@ Partial Public Class CSEDataGrid
 
         ' Cached data on every field of every custom table is cleared so the reload below does not
         ' show stale values.
-        For Each table As CustomTable In MetadataManager.CTM.CustomTables
-            For Each f As Field In table.FieldDescriptors
-                f.ClearCachedData()
+        If MetadataManager IsNot Nothing Then
+            For Each table As CustomTable In MetadataManager.CTM.CustomTables
+                For Each f As Field In table.FieldDescriptors
+                    f.ClearCachedData()
+                Next
             Next
-        Next
+        End If
 
         ' These show types leave the grid and its data source as they are.
         If ShowType = ShowTypes.Contacts OrElse ShowType = ShowTypes.Companies OrElse ShowType = ShowTypes.Groups Then
