@@ -270,7 +270,7 @@ Partial Public Class CSEDataGrid
 
     ''' <summary>
     ''' The Columns parameter hides the field of the same name, while Groups is assigned to the
-    ''' field directly. ct is set only for ChildRecords, ParentRecords and CustomTable.
+    ''' field directly. ct is set for ChildRecords, ParentRecords, ResultSet and CustomTable.
     ''' </summary>
     Private Sub GetListOfColumnsToDisplay(ByRef Columns As List(Of GridColumn))
 
@@ -288,6 +288,7 @@ Partial Public Class CSEDataGrid
             Groups = Me.Relationship.ParentGridGroups
 
         ElseIf ShowType = ShowTypes.ResultSet Then
+            ct = CustomTable
             If CustomTable.GridColumns Is Nothing OrElse CustomTable.GridColumns.Count = 0 Then
                 Columns = New List(Of GridColumn)
 
