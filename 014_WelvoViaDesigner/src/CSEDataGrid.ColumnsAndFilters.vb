@@ -229,8 +229,8 @@ Partial Public Class CSEDataGrid
 		Dim settings As New XmlReaderSettings()
 
 		Dim reader As XmlReader
-		' When a relationship is set, its filter is read in preference to the custom table's.
-		If Not Me.Relationship Is Nothing Then
+		' When a relationship has a filter, it is read in preference to the custom table's.
+		If Not Me.Relationship Is Nothing AndAlso Me.Relationship.GridFilter <> "" Then
 			reader = XmlReader.Create(New StringReader(Me.Relationship.GridFilter), settings)
 		Else
 			reader = XmlReader.Create(New StringReader(Me.CustomTable.GridFilter), settings)
@@ -356,8 +356,10 @@ Partial Public Class CSEDataGrid
 					Next
 					' Relies on Columns being kept in the same order as the grid's visible
 					' positions, so the list index equals VisiblePosition.
-					Columns.Remove(copy)
-					Columns.Insert(e.ColumnHeaders(0).VisiblePosition, copy)
+					If Not copy Is Nothing Then
+						Columns.Remove(copy)
+						Columns.Insert(e.ColumnHeaders(0).VisiblePosition, copy)
+					End If
 				End If
 		End Select
 	End Sub
@@ -388,7 +390,9 @@ Partial Public Class CSEDataGrid
 					Me.Relationship.ParentGridGroups.Add(copy)
 				ElseIf Me.ShowType = ShowTypes.CustomTable OrElse Me.ShowType = ShowTypes.ResultSet Then
 					Dim copy As New GridColumn(CType(ugc.PropertyDescriptor, Field), ugc.Width, ugc.SortIndicator, GetSummaryType(ugc))
-					Me.CustomTable.GridGroups.Add(copy)
+					If Not Me.CustomTable Is Nothing Then
+						Me.CustomTable.GridGroups.Add(copy)
+					End If
 				End If
 			End If
 		Next
