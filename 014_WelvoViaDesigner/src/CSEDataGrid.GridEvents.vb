@@ -15,6 +15,8 @@ Partial Public Class CSEDataGrid
   ' Variables 
   '==================================================================================================
 #Region " Variables "
+  Private ReadOnly objSearchLock As New Object()
+  Private bSearchResetRunning As Boolean = False
 
 #End Region
 
@@ -110,6 +112,7 @@ Partial Public Class CSEDataGrid
         End If
       Next
     End If
+    If Columns Is Nothing Then Exit Sub
 
     For Each objColumn As GridColumn In Columns
       If objColumn.Field Is e.Column.PropertyDescriptor Then
@@ -200,13 +203,15 @@ Partial Public Class CSEDataGrid
   Private Sub DataGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles _DataGrid.KeyDown
     If e.KeyCode = Keys.Delete Then
       ' The Delete key goes through the button handler, so the same confirmation prompt applies.
-      btnDelete_Click(Nothing, Nothing)
+      If MetadataManager.UserCanDelete Then btnDelete_Click(Nothing, Nothing)
     ElseIf e.KeyCode = Keys.Back Then
       ' Backspace on an empty search string does nothing.
-      If SearchString.Length > 0 Then
-        SearchString = SearchString.Substring(0, SearchString.Length - 1)
-        SearchForRow()
-      End If
+      SyncLock objSearchLock
+        If SearchString.Length > 0 Then
+          SearchString = SearchString.Substring(0, SearchString.Length - 1)
+          SearchForRow()
+        End If
+      End SyncLock
     End If
   End Sub
 
@@ -217,7 +222,9 @@ Partial Public Class CSEDataGrid
       ' the ToUpper comparison in SearchForRow.
       If Asc(e.KeyChar) >= 32 AndAlso Asc(e.KeyChar) <= 126 Then
         Dim sKeyChar As String = UCase(e.KeyChar)
-        SearchString &= sKeyChar
+        SyncLock objSearchLock
+          SearchString &= sKeyChar
+        End SyncLock
         SearchForRow()
       End If
     End If
@@ -241,14 +248,17 @@ Partial Public Class CSEDataGrid
         End If
       End If
     Next
-    Me.SearchStringResetTime = 3
-    ' Only one countdown thread runs at a time. A keystroke while it is alive just pushes
-    ' SearchStringResetTime back to 3, so the search string clears about three idle seconds after
-    ' the last key rather than after the first.
-    If Not Me.tResetSearchString.IsAlive Then
-      tResetSearchString = New Thread(AddressOf ResetSearchString)
-      tResetSearchString.Start()
-    End If
+    SyncLock objSearchLock
+      Me.SearchStringResetTime = 3
+      ' Only one countdown thread counts down at a time. A keystroke while it is counting just pushes
+      ' SearchStringResetTime back to 3, so the search string clears about three idle seconds after
+      ' the last key rather than after the first.
+      If Not bSearchResetRunning Then
+        bSearchResetRunning = True
+        tResetSearchString = New Thread(AddressOf ResetSearchString)
+        tResetSearchString.Start()
+      End If
+    End SyncLock
   End Sub
 
   ''' <summary>
@@ -259,12 +269,17 @@ Partial Public Class CSEDataGrid
   Private Sub ResetSearchString()
     Dim bContinue As Boolean = False
     Do
-      If Me.SearchStringResetTime > 0 Then
-        Me.SearchStringResetTime -= 1
-      Else
-        Me.SearchString = ""
-        bContinue = True
-      End If
+      SyncLock objSearchLock
+        If Me.SearchStringResetTime > 0 Then
+          Me.SearchStringResetTime -= 1
+        Else
+          ' The field is cleared directly: the property's Invoke would wait for the UI thread,
+          ' which may itself be waiting for this lock.
+          Me._SearchString = ""
+          bSearchResetRunning = False
+          bContinue = True
+        End If
+      End SyncLock
       Thread.Sleep(1000) 'should make this thread "sleep" for 1 second
     Loop Until bContinue = True
   End Sub
