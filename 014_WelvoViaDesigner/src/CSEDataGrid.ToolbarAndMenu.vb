@@ -89,6 +89,7 @@ Partial Public Class CSEDataGrid
         dialog.Document = doc
         ' Passing Me makes this control the owner of the modal preview.
         dialog.ShowDialog(Me)
+        dialog.Dispose()
     End Sub
 
     Public Function GetSelectedRowValues() As List(Of Act.Framework.MutableEntities.MutableEntity)
@@ -326,6 +327,7 @@ Partial Public Class CSEDataGrid
         replaceForm.Entities = collection
 
         replaceForm.ShowDialog()
+        replaceForm.Dispose()
     End Sub
 
     ''' <summary>
