@@ -62,10 +62,13 @@ Partial Public Class CSEDataGrid
 		' non-Guid value throws FormatException and nothing opens.
 		Dim fieldValue = DirectCast(oField.GetValue(SubEntity), String)
 		If oField.IsActivityField Then
-			' Only the first returned instance is edited. The array is indexed without a count
-			' check.
-			Dim oActivity As Activity = MetadataManager.ActFwk.Activities.GetActivityInstancesByActivityId(New Guid() {New Guid(fieldValue)})(0)
-			MetadataManager.ActUI.UIActivityManager.EditActivity(oActivity)
+			' Only the first returned instance is edited. An empty result leaves the click
+			' without effect.
+			Dim oActivities As ActivityList = MetadataManager.ActFwk.Activities.GetActivityInstancesByActivityId(New Guid() {New Guid(fieldValue)})
+			If oActivities.Count > 0 Then
+				Dim oActivity As Activity = oActivities(0)
+				MetadataManager.ActUI.UIActivityManager.EditActivity(oActivity)
+			End If
 		ElseIf oField.IsFieldType("Opportunity") Then
 			Dim oOpportunity As Opportunity = DirectCast(oField(fieldValue), Opportunity)
 			MetadataManager.ActUI.UIOpportunityManager.ShowOpportunity(oOpportunity)
