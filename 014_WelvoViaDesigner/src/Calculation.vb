@@ -202,7 +202,7 @@ Public Class Calculation
             Catch ex As Exception
                 ' Every exception in the calculation ends here with this message. Nothing is
                 ' rethrown, and the parent is not updated.
-                Log.WriteToLog("Unable to run calculation because the parent record could not be found.", ex, Log.DiagnosticLevel.ErrorLog, 1, False)
+                Log.WriteToLog("Unable to run calculation.", ex, Log.DiagnosticLevel.ErrorLog, 1, False)
             End Try
         End If
     End Sub
