@@ -65,12 +65,12 @@ Public Class ContactCheckBox
 		Get
 			Try
 				If Not Me.CustomEntityList Is Nothing Then
-					If Not _CurrencyManager Is Nothing Then
-						RemoveHandler _CurrencyManager.PositionChanged, AddressOf PositionChanged
-						RemoveHandler _CurrencyManager.ItemChanged, AddressOf ItemChanged
-					End If
-
 					If Not Me.BindingContext Is Nothing Then
+						If Not _CurrencyManager Is Nothing Then
+							RemoveHandler _CurrencyManager.PositionChanged, AddressOf PositionChanged
+							RemoveHandler _CurrencyManager.ItemChanged, AddressOf ItemChanged
+						End If
+
 						_CurrencyManager = TryCast(Me.BindingContext.Item(Me.CustomEntityList), CurrencyManager)
 						AddHandler _CurrencyManager.PositionChanged, AddressOf PositionChanged
 						AddHandler _CurrencyManager.ItemChanged, AddressOf ItemChanged
