@@ -389,10 +389,11 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable Sub SetContactFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Any failure, including a value that cannot be converted, is swallowed, so the
-            ' caller gets no sign that nothing was written.
+            ' Any failure, including a value that cannot be converted, is passed on to the
+            ' caller, so a value that was not written is always reported.
             SetContactFieldValue(GetParentContacts()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -479,9 +480,10 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable Sub SetCompanyFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Errors are swallowed here, exactly as in the contact version.
+            ' Errors are passed on here, exactly as in the contact version.
             SetCompanyFieldValue(GetParentCompanies()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -562,9 +564,10 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable Sub SetGroupFieldValue(ByVal FieldDisplayName As String, ByVal Value As Object)
         Try
-            ' Errors are swallowed here, exactly as in the contact version.
+            ' Errors are passed on here, exactly as in the contact version.
             SetGroupFieldValue(GetParentGroups()(0), FieldDisplayName, Value)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -698,10 +701,11 @@ Public Class CustomEntityScriptBaseClass
     'Adds a pick list item
     '========================================================================================================
     Overridable Sub AddPickListItem(ByVal DisplayName As String, ByVal Value As String)
-        ' The For Each casts every control to ACTFieldControl, so Table.Controls must hold
-        ' only that type. Only the first matching control gets the item.
-        For Each C As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
+        ' Controls that are not an ACTFieldControl are skipped. Only the first matching
+        ' control gets the item.
+        For Each O As Object In Me.SubEntityForm.Table.Controls
+            Dim C As ACTFieldControl = TryCast(O, ACTFieldControl)
+            If Not C Is Nothing AndAlso Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
                 C.AddPickListItem(Value)
                 Exit For
             End If
@@ -713,8 +717,9 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable Sub RemovePickListItem(ByVal DisplayName As String, ByVal Value As String)
         ' Only the first control with this display name loses the item.
-        For Each C As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
+        For Each O As Object In Me.SubEntityForm.Table.Controls
+            Dim C As ACTFieldControl = TryCast(O, ACTFieldControl)
+            If Not C Is Nothing AndAlso Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
                 C.RemovePickListItem(Value)
                 Exit For
             End If
@@ -726,8 +731,9 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable Sub ClearPickListItems(ByVal DisplayName As String)
         ' Only the first control with this display name is cleared.
-        For Each C As ACTFieldControl In Me.SubEntityForm.Table.Controls
-            If Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
+        For Each O As Object In Me.SubEntityForm.Table.Controls
+            Dim C As ACTFieldControl = TryCast(O, ACTFieldControl)
+            If Not C Is Nothing AndAlso Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
                 C.ClearPickListItems()
                 Exit For
             End If
@@ -740,9 +746,10 @@ Public Class CustomEntityScriptBaseClass
     '========================================================================================================
     Overridable ReadOnly Property GetFullPickList(ByVal DisplayName As String) As String()
         Get
-            ' Every control must be an ACTFieldControl, because the loop casts each one.
-            For Each C As ACTFieldControl In Me.SubEntityForm.Table.Controls
-                If Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
+            ' Controls that are not an ACTFieldControl are skipped.
+            For Each O As Object In Me.SubEntityForm.Table.Controls
+                Dim C As ACTFieldControl = TryCast(O, ACTFieldControl)
+                If Not C Is Nothing AndAlso Not C.FieldDescriptor Is Nothing AndAlso C.FieldDescriptor.DisplayName = DisplayName Then
                     Return C.GetFullPickList
                 End If
             Next
