@@ -22,6 +22,8 @@ Public Class CustomTable
     Public Sub New(ByVal CustomTableManager As CustomTableManager, ByVal reader As System.Xml.XmlReader)
         MyBase.New(CustomTableManager, MetaDataManager.EntityTypes.CustomEntity)
 
+        _CustomTableManager = CustomTableManager
+        _Name = reader.Item("Name")
         Me.Deserialize(reader)
     End Sub
 
@@ -390,7 +392,9 @@ Public Class CustomTable
     End Function
 
     Public Function GetDatabaseFieldDescriptor(ByVal Name As String) As Act.Framework.Database.FieldDescriptor
-        For Each Field As Act.Framework.Database.FieldDescriptor In GetFields()
+        Dim dbFields As Act.Framework.Database.FieldDescriptorCollection = GetFields()
+        If dbFields Is Nothing Then Return Nothing
+        For Each Field As Act.Framework.Database.FieldDescriptor In dbFields
             ' Matches either the descriptor Name, which holds the display name for fields made by
             ' AddField, or the Alias.
             If Field.Name = Name OrElse Field.Alias = Name Then
@@ -509,6 +513,7 @@ Public Class CustomTable
                 MsgBox("The field name contains invalid characters.  Field not created", MsgBoxStyle.Information)
                 Return Nothing
             End If
+            Log.WriteToLog("There was an error creating the field", ex, Log.DiagnosticLevel.ErrorLog)
         End Try
         Return Nothing
     End Function
@@ -559,11 +564,14 @@ Public Class CustomTable
                 field.FieldDescriptor = New ACTFieldDescriptor(fd)
 
                 'OK,now we need to get the respective database field descriptor
-                For Each dfd As Act.Framework.Database.FieldDescriptor In GetFields()
-                    If dfd.ColumnName = fd.ColumnName Then
-                        field.ae = dfd
-                    End If
-                Next
+                Dim dbFields As Act.Framework.Database.FieldDescriptorCollection = GetFields()
+                If dbFields IsNot Nothing Then
+                    For Each dfd As Act.Framework.Database.FieldDescriptor In dbFields
+                        If dfd.ColumnName = fd.ColumnName Then
+                            field.ae = dfd
+                        End If
+                    Next
+                End If
                 FieldDescriptors.Add(field)
             Next
 
