@@ -2,6 +2,7 @@ Imports WelvoVia.Designer
 Imports ACT2WelvoVia.UI
 Imports System.Layout
 Imports System.Xml
+Imports System.Globalization
 
 Namespace Global.DRARAVAN
 Public Class Script
@@ -107,9 +108,9 @@ Public Class Script
         ' into spaces. Deserialize turns that text back into tabs.
         xw.WriteAttributeString("SourceCode", Me.SourceCode.Replace(vbTab, "&#x9;"))
         xw.WriteAttributeString("LastEditUser", Me.LastEditUser)
-        ' Written in the current culture's long formats and read back by Date.TryParse in the
-        ' current culture.
-        xw.WriteAttributeString("LastEditDate", Me.LastEditDate.ToLongDateString & " " & Me.LastEditDate.ToLongTimeString)
+        ' Written in the invariant round-trip format. Deserialize also reads the older
+        ' current-culture long formats.
+        xw.WriteAttributeString("LastEditDate", Me.LastEditDate.ToString("o", CultureInfo.InvariantCulture))
         xw.WriteAttributeString("Name", Me.Name)
         xw.WriteAttributeString("TriggerEvent", Me.TriggerEvent)
         xw.WriteEndElement()
@@ -122,7 +123,12 @@ Public Class Script
             Long.TryParse(reader("Version"), Version)
             ' A Script element without a SourceCode attribute throws here.
             SourceCode = reader("SourceCode").Replace("&#x9;", vbTab)
-            Date.TryParse(reader("LastEditDate"), LastEditDate)
+            Dim parsedDate As Date
+            If Date.TryParseExact(reader("LastEditDate"), "o", CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind, parsedDate) Then
+                LastEditDate = parsedDate
+            Else
+                Date.TryParse(reader("LastEditDate"), LastEditDate)
+            End If
             LastEditUser = reader("LastEditUser")
             Name = reader("Name")
             TriggerEvent = reader("TriggerEvent")
