@@ -103,7 +103,7 @@ Public Class ScriptManager
         Get
             If Not Assembly Is Nothing Then
                 Try
-                    Dim t As Type = Assembly.GetType("DRARAVAN." & SubEntityForm.Screen.Name.Replace(" ", "_") & "_Script")
+                    Dim t As Type = Assembly.GetType("DRARAVAN." & SubEntityForm.Screen.Name.Replace(" ", "_").Replace("(", "").Replace(")", "") & "_Script")
                     If Not t Is Nothing Then
                         ' The generated class needs a constructor taking these three arguments.
                         ' Failures are logged and swallowed here, whereas the two overloads below
@@ -121,7 +121,7 @@ Public Class ScriptManager
     Public ReadOnly Property GetIScript(ByVal Script As Script) As IScript
         Get
             If Not Assembly Is Nothing Then
-                Dim t As Type = Assembly.GetType("DRARAVAN." & Script.Name.Replace(" ", "_") & "_Script")
+                Dim t As Type = Assembly.GetType("DRARAVAN." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "") & "_Script")
                 If Not t Is Nothing Then
                     ' Screen scripts are created here with a Nothing form. The IACTScript variant
                     ' below uses a two-argument constructor.
@@ -135,7 +135,7 @@ Public Class ScriptManager
     Public ReadOnly Property GetIACTScript(ByVal Script As Script) As IACTScript
         Get
             If Not Assembly Is Nothing Then
-                Dim t As Type = Assembly.GetType("DRARAVAN." & Script.Name.Replace(" ", "_") & "_Script")
+                Dim t As Type = Assembly.GetType("DRARAVAN." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "") & "_Script")
                 If Not t Is Nothing Then
                     Return Activator.CreateInstance(t, ACTApp, ACTUI)
                 End If
