@@ -44,7 +44,11 @@ Public Class Scripting
             ' /rootnamespace:DRARAVAN places the generated classes in DRARAVAN, which is why ScriptManager
             ' looks types up as "DRARAVAN.<name>_Script". /rootnamespace and /imports are Visual Basic
             ' compiler options.
-            .CompilerOptions = "/libpath:""" & ProgramFilesFolder & """ /target:library /rootnamespace:DRARAVAN /debug+ /debug:Full /imports:System,System.Windows.Forms,DRARAVAN,Microsoft.VisualBasic"
+            If TypeOf Provider Is VBCodeProvider Then
+                .CompilerOptions = "/libpath:""" & ProgramFilesFolder & """ /target:library /rootnamespace:DRARAVAN /debug+ /debug:Full /imports:System,System.Windows.Forms,DRARAVAN,Microsoft.VisualBasic"
+            Else
+                .CompilerOptions = "/lib:""" & ProgramFilesFolder & """ /target:library /debug+ /debug:full"
+            End If
             If Not Reference Is Nothing AndAlso Reference.Length > 0 Then
                 .ReferencedAssemblies.Add(Reference)
             End If
