@@ -21,13 +21,15 @@ Namespace Global.DRARAVAN
                                                        ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, _
                                                        ByVal context As System.Windows.Forms.DataGridViewDataErrorContexts) As Object
 
-            ' Shows whatever the last GetValue call left in FValue, not the value argument.
+            ' Shows the value argument as text, unless the last GetValue call cleared the text in FValue.
+            If FValue Is Nothing Then Return Convert.ToString(value)
             Return FValue
 
         End Function
         Protected Overrides Function GetValue(ByVal rowIndex As Integer) As Object
 
             Dim v As Object = MyBase.GetValue(rowIndex)
+            FValue = Nothing
             Dim Col As DataGridViewColumn = OwningColumn
             ' The column Tag must hold a GridColumn whose Field names the lookup table and display
             ' field.
