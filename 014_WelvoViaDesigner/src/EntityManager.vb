@@ -59,6 +59,7 @@ Partial Public Class EntityManager
         If MetadataManager.ActFwk.ActDatabase.IsSubscriber Then
             MsgBox("You cannot perform this action within a remote database.", MsgBoxStyle.Exclamation)
             Me.Close()
+            Exit Sub
         End If
 
         ' Only administrators and managers get the tree.
@@ -243,11 +244,14 @@ Partial Public Class EntityManager
                     ' The form stays disabled while the table is dropped, so no tree click can
                     ' open a panel on the table being deleted.
                     Me.Enabled = False
-                    MetadataManager.CTM.DeleteTable(tbl.Name)
-                    ' The tree is rebuilt so the deleted table no longer appears.
-                    CreateTree()
-                    Me.Enabled = True
-                    Globals.ShowUpdatingForm = False
+                    Try
+                        MetadataManager.CTM.DeleteTable(tbl.Name)
+                        ' The tree is rebuilt so the deleted table no longer appears.
+                        CreateTree()
+                    Finally
+                        Me.Enabled = True
+                        Globals.ShowUpdatingForm = False
+                    End Try
                 End If
             End If
         End If
