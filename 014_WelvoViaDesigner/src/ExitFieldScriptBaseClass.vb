@@ -81,6 +81,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
 
     Public Overridable Sub SetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String, ByVal Value As Object, Optional ByVal UpdateComponent As Boolean = False)
         Dim ComponentType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Exit Sub
         ' Types are matched exactly, not by inheritance.
         If Component.GetType Is GetType(Act.Framework.Contacts.Contact) Then
             ComponentType = MetaDataManager.EntityTypes.Contact
@@ -108,7 +109,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
 
             If Not ACTField Is Nothing Then
                 Select Case ACTField.ACTFieldType
-                    Case MetaDataManager.FieldDataTypes.CHAR, MetaDataManager.FieldDataTypes.NUMERIC
+                    Case MetaDataManager.FieldDataTypes.NUMERIC
                         ACTField.SetValue(Component, CDec(Value))
                     Case MetaDataManager.FieldDataTypes.DATE, MetaDataManager.FieldDataTypes.DATETIME, MetaDataManager.FieldDataTypes.TIME
                         Dim theTime As DateTime
@@ -176,6 +177,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
 
     Public Overridable Function GetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String) As Object
         Dim ComponentType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Return Nothing
         If Component.GetType Is GetType(Act.Framework.Contacts.Contact) Then
             ComponentType = MetaDataManager.EntityTypes.Contact
         ElseIf Component.GetType Is GetType(Act.Framework.Companies.Company) Then
