@@ -934,17 +934,18 @@ Public Class Field
                             ' Only Script children are read; other elements are passed over until
                             ' the closing Field tag.
                             Case "Script"
-                                Dim lScript As New WelvoVia.Designer.Scripting.Script(Me.Entity.ATM.MetadataManager)
+                                ' The reader constructor sets only CustomTable, so the table stands in
+                                ' for Entity when Entity is not set.
+                                Dim lOwner As ACTEntity = Me.Entity
+                                If lOwner Is Nothing Then lOwner = Me.CustomTable
+                                Dim lScript As New WelvoVia.Designer.Scripting.Script(lOwner.ATM.MetadataManager)
 
                                 lScript.Deserialize(reader)
 
                                 ' The script is linked back to this field before it is registered.
                                 lScript.Field = Me
 
-                                ' Registration goes through Entity, so Entity must be set when a
-                                ' Script element is read. The reader constructor sets only
-                                ' CustomTable.
-                                Me.Entity.ATM.MetadataManager.ScriptManager.AddScript(lScript)
+                                lOwner.ATM.MetadataManager.ScriptManager.AddScript(lScript)
 
                         End Select
                     End If
