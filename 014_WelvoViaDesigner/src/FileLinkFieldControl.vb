@@ -26,7 +26,7 @@ Public Class FileLinkFieldControl
 
         txtText.CustomEntityList = CustomEntityList
         txtText.SetPosition(CustomEntity)
-        txtText.CustomFieldDescriptor = field.FieldDescriptor
+        If Not field Is Nothing Then txtText.CustomFieldDescriptor = field.FieldDescriptor
         If Not field Is Nothing AndAlso Not field.Field Is Nothing Then
             If field.Field.AccessType = 0 OrElse field.Field.AccessType = 1 Then 'either disabled or read only
                 InputControl.Enabled = False
@@ -149,7 +149,7 @@ Public Class FileLinkFieldControl
 
 
     Private Sub btnExtra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExtra.Click
-        Dim oFileDialog As New System.Windows.Forms.OpenFileDialog
+        Using oFileDialog As New System.Windows.Forms.OpenFileDialog
         'check the folder..
         Dim sFolder As String = ""
         Try
@@ -172,6 +172,7 @@ Public Class FileLinkFieldControl
             Me.Value = "file://" & oFileDialog.FileName
 
         End If
+        End Using
     End Sub
 
 Public Overrides Sub RefreshValue(ByVal CSE As CustomSubEntity)
