@@ -248,6 +248,7 @@ Public Class Globals
             If CLSIDkey Is Nothing Then
                 Return False
             End If
+            CLSIDkey.Close()
 
             Return True
         Catch eRegistry As System.Security.SecurityException
@@ -372,6 +373,7 @@ Public Class Globals
 
     Public Shared Function DeserializeObject(ByVal data As String) As Object
         Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        If data = "" Then Return Nothing
         Dim ms As New System.IO.MemoryStream(Convert.FromBase64String(data))
         Try
             If data <> "" Then
