@@ -38,11 +38,14 @@ Public Class Home
 
     Private Sub lnkGettingStarted_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkGettingStarted.LinkClicked
         ' The database is locked for schema management for the whole template import, and unlocked
-        ' only after ImportSchema returns.
+        ' once ImportSchema ends, whether or not it succeeds.
         MetadataManager.ActFwk.Database.LockDatabase(Act.Framework.DatabaseLockReason.SchemaManagement)
-        Dim UIHelper As New UIHelper(MetadataManager)
-        UIHelper.ImportSchema()
-        MetadataManager.ActFwk.Database.UnlockDatabase()
+        Try
+            Dim UIHelper As New UIHelper(MetadataManager)
+            UIHelper.ImportSchema()
+        Finally
+            MetadataManager.ActFwk.Database.UnlockDatabase()
+        End Try
     End Sub
 
     Private Sub lnkExportSchema_LinkClicked(ByVal sender As System.Object, _
@@ -72,8 +75,9 @@ Public Class Home
             MetadataManager.SavePersonalSettingsAsDefault()
             MsgBox("Your settings have now been set as the default.  Users can use these default settings by erasing their current settings.  They can do this by going to Tools->WelvoVia Designer - Manager.  If they are not taken to the about screen, have them click on the About button.  They should then click on the link to Erase Personal Settings and then restart ACT!.", MsgBoxStyle.Information, "Complete")
         Catch ex As Exception
-            ' On failure the error is only logged and the user sees no message.
+            ' On failure the error is logged and the user is told the save failed.
             Log.WriteToLog("Unable to save personal settings as default.", ex, Log.DiagnosticLevel.ErrorLog)
+            MsgBox("Unable to save personal settings as default.", MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
 End Class
