@@ -92,6 +92,7 @@ Partial Public Class ImportData
                     ' A malformed connection string throws ArgumentException here, and only its
                     ' message is shown. Fill opens and closes the connection itself. Mono has no OLE DB;
                     ' an OleDb object made there ends the program when it is finalized.
+                    IH.DataSet = New DataSet
                     If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
                     Dim clnConnection As New OleDbConnection(txtConnectionString.Text)
                     Dim oddaOLE As New OleDbDataAdapter(txtSelectStatement.Text, clnConnection)
@@ -160,13 +161,10 @@ Partial Public Class ImportData
                 NewRecords += 1
             Case 1
                 UpdatedRecords += 1
-                frmImportLog.lblNewRecords.Text = "Updated: " & UpdatedRecords
             Case 2
                 NoFieldChanges += 1
-                frmImportLog.lblNewRecords.Text = "No Field Changed: " & NoFieldChanges
             Case 3
                 NoMainEntityFound += 1
-                frmImportLog.lblNewRecords.Text = "No Main Entity Found: " & NoMainEntityFound
         End Select
 
         ' The label is rebuilt on each record from the running totals, and only nonzero totals are
