@@ -120,8 +120,10 @@ Partial Public Class ImportData
                         End Try
                     Catch exp As ArgumentException
                         MsgBox(exp.Message)
+                        NextTab = tabMain.SelectedTab
                     Catch ex As Exception
                         MsgBox("Invalid data source or select statement.  " & ex.Message)
+                        NextTab = tabMain.SelectedTab
                     End Try
                 End If
                 ' This is reached when no DataSet was ever produced, for example when no CSV file
