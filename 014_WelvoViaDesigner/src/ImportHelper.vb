@@ -217,7 +217,7 @@ Public Class ImportHelper
         _GroupMatch.Clear()
         _OpportunityMatch.Clear()
         _ParentMatch.Clear()
-        _DataMap.Clear()
+        DataMap.Clear()
 
         Dim tbl As String
         tbl = reader.Item("ImportEntity")
@@ -575,7 +575,7 @@ Public Class ImportHelper
                                             End Select
                                         End If
                                     Catch ex As Exception
-                                        ImportTablesWriteToLog(Log, "ERROR updating field " & dmi.ACTField.DisplayName & " to " & dr(dmi.SourceField).ToString & ".  " & ex.ToString, 0)
+                                        ImportTablesWriteToLog(Log, "ERROR updating field " & dmi.ACTField.DisplayName & " from " & dmi.SourceField & ".  " & ex.ToString, 0)
                                     End Try
                                 Next
 
@@ -719,7 +719,7 @@ Public Class ImportHelper
                     Dim MatchingCriteria As New ArrayList
 
                     For Each dmi As DataMapItem In DataMap
-                        If dmi.DupeCheck Then
+                        If dmi.DupeCheck AndAlso Not dmi.ACTField Is Nothing Then
                             DupeCriteriaFound = True
                             ' An existing row is a duplicate when at least one DupeCheck field is
                             ' mapped and none of its non-empty stored values differs from the
