@@ -184,6 +184,7 @@ Public Class LLMergeWordToolbar
         Dim HelpDialog As MergeToWordHelp
         HelpDialog = New MergeToWordHelp
         HelpDialog.ShowDialog(Me)
+        HelpDialog.Dispose()
        
     End Sub
 
