@@ -198,7 +198,7 @@ Namespace Layout
                             FieldControl.InputControl.Height = Value
                         End If
                     End If
-                ElseIf Me.Relationship IsNot Nothing Then
+                ElseIf Me.Relationship IsNot Nothing OrElse Me.IsPicture Then
                     _FieldControlHeight = Value
                     If Not FieldControl Is Nothing Then
                         FieldControl.InputControl.Height = Value
@@ -325,6 +325,12 @@ Namespace Layout
                     Me.Picture.Save(mstream, format)
                 Catch ex As Exception
                     Log.WriteToLog("Unable to save picture (.NET)", ex, Log.DiagnosticLevel.ErrorLog)
+                    mstream.SetLength(0)
+                    Try
+                        Me.Picture.Save(mstream, ImageFormat.Png)
+                    Catch
+                        mstream.SetLength(0)
+                    End Try
                 End Try
 
                 Try
