@@ -86,8 +86,9 @@ Public Class Log
                     Trace.WriteLine(Message & " - " & Err.ToString)
                     If Message <> "" AndAlso ShowMsgBox Then
                         Try
-                            Dim EW As New ErrorWindow(DisplayMessage, Err.ToString, Err)
-                            EW.ShowDialog()
+                            Using EW As New ErrorWindow(DisplayMessage, Err.ToString, Err)
+                                EW.ShowDialog()
+                            End Using
                         Catch ex As Exception
                         End Try
                     End If
