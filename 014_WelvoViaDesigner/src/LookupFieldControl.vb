@@ -238,7 +238,7 @@ Public Class LookupFieldControl
             End If
         ElseIf Me.FieldType = FieldTypes.Activity Then
             Dim theID As String = Me.Field.FieldDescriptor.GetValue(Me.CustomEntity)
-            If theID.Length > 0 Then
+            If Not theID Is Nothing AndAlso theID.Length > 0 Then
                 If MetadataManager.ActUI.UIActivityManager.EditActivity(DirectCast(Me.Field.Item(theID), Activity), False) = DialogResult.OK Then
                     SetLookupFieldValues()
                     SetActivityFieldFormat()
@@ -308,7 +308,7 @@ Public Class LookupFieldControl
     ''' SetLookupFieldValues set.
     ''' </summary>
     Private Sub SetActivityFieldFormat()
-        If FieldType = FieldTypes.Activity AndAlso Me.CustomEntity IsNot Me.CustomEntity Then
+        If FieldType = FieldTypes.Activity AndAlso Me.CustomEntity IsNot Nothing Then
             Dim theID As String = Me.Field.FieldDescriptor.GetValue(Me.CustomEntity)
             Dim Activity As Activity = DirectCast(Me.Field.Item(theID), Activity)
             If Not Activity Is Nothing Then
@@ -618,17 +618,21 @@ Public Class LookupFieldControl
 
         template.Update()
         Dim Activity As Activity = Nothing
+        Dim FoundById As Boolean = False
         ' After Update, the instance is found by the template's ActivityId. If none is found, the
         ' first activity of the first linked contact is used instead.
         Dim ActivityList As ActivityList = MetadataManager.ActFwk.Activities.GetActivityInstancesByActivityId(template.ActivityId)
         If ActivityList.Count > 0 Then
             Activity = ActivityList.Item(0)
+            FoundById = True
         Else
             ActivityList = MetadataManager.ActFwk.Activities.GetActivitiesForContact(LinkedContacts.Item(0), CType(0, FirstInstanceRestriction))
             If ActivityList.Count > 0 Then
                 Activity = ActivityList.Item(0)
             End If
         End If
+
+        If Activity Is Nothing Then Exit Sub
 
         If MetadataManager.ActUI.UIActivityManager.EditActivity(Activity, False) = DialogResult.OK Then
             Me.Value = Activity.ActivityId.ToString()
@@ -638,7 +642,9 @@ Public Class LookupFieldControl
         Else
             ' Cancelling the editor deletes the activity created above, so no unlinked activity is
             ' left behind.
-            MetadataManager.ActUI.UIActivityManager.DeleteActivity(Activity, False)
+            If FoundById Then
+                MetadataManager.ActUI.UIActivityManager.DeleteActivity(Activity, False)
+            End If
         End If
 
         SetActivityFieldFormat()
