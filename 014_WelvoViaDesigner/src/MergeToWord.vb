@@ -92,9 +92,11 @@ Partial Public Class MergeToWord
                 ' is built, so they belong to this one record.
                 CreateSubTables(doc, Entity, Record)
 
-                ' GetTempFileName creates a zero-byte .tmp file. The data file is a separate
-                ' path with ".xls" appended.
-                Dim dataFile As String = Path.GetTempFileName & ".xls"
+                ' GetTempFileName creates a zero-byte .tmp file, which is removed. The data file
+                ' is a separate path with ".xls" appended.
+                Dim tempFile As String = Path.GetTempFileName
+                File.Delete(tempFile)
+                Dim dataFile As String = tempFile & ".xls"
                 Log.WriteToLog("Creating temporary data file: " & dataFile, Log.DiagnosticLevel.InfoLog)
 
                 Try
@@ -232,7 +234,9 @@ Partial Public Class MergeToWord
                     MsgBox("This document contains a child table.  You cannot merge more than one record when a document template contains a child table.", MsgBoxStyle.Information)
                 End If
 
-                Dim dataFile As String = Path.GetTempFileName & ".xls"
+                Dim tempFile As String = Path.GetTempFileName
+                File.Delete(tempFile)
+                Dim dataFile As String = tempFile & ".xls"
                 Log.WriteToLog("Creating temporary data file: " & dataFile, Log.DiagnosticLevel.InfoLog)
 
                 Try
@@ -348,7 +352,7 @@ Partial Public Class MergeToWord
 
     ''' <summary>
     ''' Asks whether to record a "Letter Sent" history entry for each merged record, with the
-    ''' saved document attached. Cancel is never set and every error is swallowed, so printing
+    ''' saved document attached. Cancel is never set and errors are logged, not passed on, so printing
     ''' always goes ahead.
     ''' </summary>
     Private Sub exc_DocumentBeforePrint(ByVal Doc As Microsoft.Office.Interop.Word.Document, ByRef Cancel As Boolean)
@@ -441,7 +445,8 @@ Partial Public Class MergeToWord
             End If
 
         Catch ex As Exception
-
+            Globals.ShowUpdatingForm("Recording History") = False
+            Log.WriteToLog("There was a problem recording history.", ex, Log.DiagnosticLevel.ErrorLog, , True)
         End Try
 
 
@@ -751,7 +756,7 @@ Partial Public Class MergeToWord
             ElseIf info.CurrencyPositivePattern = 1 Then
                 Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0") & info.CurrencySymbol)
             ElseIf info.CurrencyPositivePattern = 2 Then
-                Return Format(CDec(Value), info.CurrencySymbol & " #,##0.".PadRight(6 + Field.PrecisionRight, "0"))
+                Return Format(CDec(Value), info.CurrencySymbol & " #,##0.".PadRight(7 + Field.PrecisionRight, "0"))
             ElseIf info.CurrencyPositivePattern = 3 Then
                 Return Format(CDec(Value), "#,##0.".PadRight(6 + Field.PrecisionRight, "0") & " " & info.CurrencySymbol)
             Else
@@ -925,6 +930,8 @@ Partial Public Class MergeToWord
                 FillData(Fields, "Group__", ws, rec, RecordIndex, index, rec.GetGroups(Nothing), MetadataManager.ATM(MetaDataManager.EntityTypes.Group).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Contact Then
                 FillData2(Fields, "Contact__", ws, rec, RecordIndex, index, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Contact).FieldDescriptors)
+                FillData(Fields, "Company__", ws, rec, RecordIndex, index, MetadataManager.ActFwk.Companies.GetCompaniesByID(Nothing, New Guid() {DirectCast(rec, Act.Framework.Contacts.Contact).CompanyID}), MetadataManager.ATM(MetaDataManager.EntityTypes.Company).FieldDescriptors)
+                FillData(Fields, "Group__", ws, rec, RecordIndex, index, MetadataManager.ActFwk.Groups.GetGroupsByStaticContact(DirectCast(rec, Act.Framework.Contacts.Contact), Nothing), MetadataManager.ATM(MetaDataManager.EntityTypes.Group).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Company Then
                 FillData2(Fields, "Company__", ws, rec, RecordIndex, index, Records, MetadataManager.ATM(MetaDataManager.EntityTypes.Company).FieldDescriptors)
             ElseIf Table.EntityType = MetaDataManager.EntityTypes.Group Then
@@ -1000,8 +1007,7 @@ Partial Public Class MergeToWord
     End Sub
 
     ''' <summary>
-    ''' Same as FillData, but takes entities from an ArrayList and does not set text format on
-    ''' the cells.
+    ''' Same as FillData, but takes entities from an ArrayList.
     ''' </summary>
     Private Sub FillData2(ByVal FieldNames As ArrayList, ByVal Prefix As String, ByVal ws As Excel.Worksheet, ByVal CSE As Act.Framework.MutableEntities.MutableEntity, ByRef RowCount As Integer, ByRef Count As Integer, ByVal Entities As ArrayList, ByVal FDs As List(Of Field))
         Try
@@ -1016,6 +1022,7 @@ Partial Public Class MergeToWord
                             value = ""
                         End If
 
+                        CType(ws.Cells(RowCount, Count), Excel.Range).NumberFormat = "@"
                         CType(ws.Cells(RowCount, Count), Excel.Range).Value = value
                         Count += 1
                     End If
@@ -1052,7 +1059,8 @@ Partial Public Class MergeToWord
 
             Dim replacements As New Hashtable
 
-            For Each fld As Word.Field In doc.Fields
+            For fldIndex As Integer = doc.Fields.Count To 1 Step -1
+                Dim fld As Word.Field = doc.Fields(fldIndex)
                 If fld.Type = Word.WdFieldType.wdFieldDocVariable Then
                     If fld.Result.Text.Contains(":") Then
                         Dim value As String = fld.Result.Text.ToString
@@ -1062,7 +1070,7 @@ Partial Public Class MergeToWord
 
                         value = value.Replace(":", "__").Replace("«", "").Replace("»", "").Replace("[", "").Replace("]", "").Replace(" ", "_").Replace("-", "").Replace("&", "_").Replace("/", "")
                         ' The ranges are collected first and the merge fields are added after
-                        ' the loop, so doc.Fields is not changed while it is being enumerated.
+                        ' the loop, which runs backwards so a deleted field skips no other.
                         replacements.Add(doc.Range(iStart, iEnd), value)
 
                         fld.Result.Delete()
