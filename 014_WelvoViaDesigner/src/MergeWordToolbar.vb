@@ -178,18 +178,19 @@ Public Class MergeWordToolbar
 
         If Me.cboFields.Items.Count > 0 Then
             Me.DoNotInsert = True
-            ' Selecting the first field raises cboFields_SelectedIndexChanged, which inserts a
-            ' field. The DoNotInsert flag suppresses that insert, so refilling the list never
-            ' writes into the document.
-            Me.cboFields.SelectedIndex = 0
+            ' No field is preselected, so choosing any field, the first included, raises
+            ' cboFields_SelectedIndexChanged and inserts it. The DoNotInsert flag suppresses any
+            ' insert here, so refilling the list never writes into the document.
+            Me.cboFields.SelectedIndex = -1
             Me.DoNotInsert = False
         End If
 
      End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim frm As MergeToWordHelp = New MergeToWordHelp
-        frm.ShowDialog(Me)
+        Using frm As MergeToWordHelp = New MergeToWordHelp
+            frm.ShowDialog(Me)
+        End Using
     End Sub
 
     ''' <summary>
