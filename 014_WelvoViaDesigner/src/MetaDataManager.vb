@@ -180,6 +180,7 @@ Public Class MetaDataManager
     End Sub
     Private Sub Serialize(ByVal Filename As String, ByVal Description As String, ByVal IncludeCustomEntities As Boolean, ByVal IncludeMainEntities As Boolean, ByVal IncludeGlobalACTScripts As Boolean, ByVal CustomEntitiesToSave As ArrayList, ByVal TemplatesToSave As ArrayList, ByVal LayoutsToSave As ArrayList)
         Dim XMLFile As XmlTextWriter = New XmlTextWriter(Filename, System.Text.Encoding.UTF8)
+        Try
         XMLFile.WriteStartDocument()
         XMLFile.WriteStartElement("MetadataManager")
         XMLFile.WriteAttributeString("Version", GetType(MetaDataManager).Assembly.GetName.Version.ToString)
@@ -201,7 +202,7 @@ Public Class MetaDataManager
             For Each C As Calculation In Me.Calculations
                 ' An empty CustomEntitiesToSave means no filter. A calculation is kept when
                 ' either end of its relationship is listed.
-                If CustomEntitiesToSave.Count = 0 OrElse CustomEntitiesToSave.Contains(C.Relationship.ParentTableName) OrElse CustomEntitiesToSave.Contains(C.Relationship.ChildTableName) Then
+                If CustomEntitiesToSave.Count = 0 OrElse (Not C.Relationship Is Nothing AndAlso (CustomEntitiesToSave.Contains(C.Relationship.ParentTableName) OrElse CustomEntitiesToSave.Contains(C.Relationship.ChildTableName))) Then
                     C.Serialize(XMLFile)
                 End If
             Next
@@ -277,7 +278,9 @@ Public Class MetaDataManager
         XMLFile.WriteEndElement()
         XMLFile.WriteEndDocument()
         XMLFile.Flush()
+        Finally
         XMLFile.Close()
+        End Try
     End Sub
     Private Function GetFileAsBytes(ByVal Filename As String) As Byte()
         Dim fi As New System.IO.FileInfo(Filename)
