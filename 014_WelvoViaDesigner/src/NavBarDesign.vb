@@ -17,9 +17,11 @@ Public Class NavBarDesign
 
         ' Actions are sorted by Text; the list shows Text and uses DisplayWhen as its value.
         Me.BindingSource1.DataSource = d.GetControlButtons(MetaControlType).OrderBy(Function(t) t.Text)
-        For Each t In Me.BindingSource1
-            Me.lstEventlinks.Items.Add(t)
-        Next
+        If Me.lstEventlinks.DataSource Is Nothing Then
+            For Each t In Me.BindingSource1
+                Me.lstEventlinks.Items.Add(t)
+            Next
+        End If
         Me.lstEventlinks.DisplayMember = "Text"
         Me.lstEventlinks.ValueMember = "DisplayWhen"
     End Sub
