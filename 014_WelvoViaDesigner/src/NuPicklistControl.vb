@@ -145,6 +145,7 @@ Public Class NuPicklistControl
                     Case ACTFieldTypes.ACTFieldDateTime, ACTFieldTypes.ACTFieldDateTimeAsString, ACTFieldTypes.ACTFieldPartialDate
                         If Not DatePickerControl Is Nothing Then
                             ' The Leave event commits edits made in the date picker.
+                            RemoveHandler DatePickerControl.Leave, New System.EventHandler(AddressOf combobox_TextBoxLostFocus)
                             AddHandler DatePickerControl.Leave, New System.EventHandler(AddressOf combobox_TextBoxLostFocus)
                         End If
                         If MutableEntityFieldDescriptor.IsReadOnly Then
@@ -416,7 +417,7 @@ Public Class NuPicklistControl
 
                 ignoreChange = False
                 ' A nonzero Length converts to True, so an empty value skips auto-insert.
-                If Not (pickList Is Nothing) AndAlso pickList.IsAutoInsert AndAlso value.ToString().Length Then
+                If Not (pickList Is Nothing) AndAlso pickList.IsAutoInsert AndAlso Not value Is Nothing AndAlso value.ToString().Length Then
                     Dim values() As String
                     If Me.bindingInfo.IsMultiSelect Then
                         ' Multi-select values are stored separated by ";", so "A;B" is checked as
@@ -432,12 +433,9 @@ Public Class NuPicklistControl
                                 pickList.Items.Add(New PickListItem(val))
                             End If
                         Next
-                        Dim f As ActFrameworkComponent = FrameworkComponent
-                        If Not f Is Nothing Then
-                            Dim fwk As ActFramework = Framework
-                            If Not fwk Is Nothing Then
-                                fwk.PickLists.UpdatePickList(pickList)
-                            End If
+                        Dim fwk As ActFramework = Framework
+                        If Not fwk Is Nothing Then
+                            fwk.PickLists.UpdatePickList(pickList)
                         End If
                     Finally
                         ' The binding is rebuilt even if adding items fails, so type-ahead uses
