@@ -4,7 +4,7 @@ Partial Class RelatedEntityFieldControl
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        RemoveHandler CtrlActivator.Click, AddressOf Me.CtrlActivator_Clicked
+        If CtrlActivator IsNot Nothing Then RemoveHandler CtrlActivator.Click, AddressOf Me.CtrlActivator_Clicked
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
