@@ -195,12 +195,12 @@ Public Class Relationship
 
        Public ReadOnly Property ParentTable() As ACTEntity
            Get
-               ' The five built-in names must match MetaDataManager.EntityTypes members exactly,
-               ' since Enum.Parse is case-sensitive. Every other name, including "History", is
+               ' The six built-in names must match MetaDataManager.EntityTypes members exactly,
+               ' since Enum.Parse is case-sensitive. Every other name is
                ' looked up as a custom table.
                If Me.ParentTableName <> "Contact" AndAlso Me.ParentTableName <> "Company" _
                AndAlso Me.ParentTableName <> "Group" AndAlso Me.ParentTableName <> "Activity" _
-               AndAlso Me.ParentTableName <> "Opportunity" Then
+               AndAlso Me.ParentTableName <> "Opportunity" AndAlso Me.ParentTableName <> "History" Then
                    Return Me.MetadataManager.CTM(Me.ParentTableName)
                Else
                    Return Me.MetadataManager.ATM(CType([Enum].Parse(GetType(MetaDataManager.EntityTypes), Me.ParentTableName), MetaDataManager.EntityTypes))
@@ -251,7 +251,7 @@ Public Class Relationship
 	Public Property ScreenName() As String
 		Get
                ' Returns "" when the stored screen has been removed from the layout manager.
-               If Me.MetadataManager.LayoutManager.Screens.ContainsKey(Me._ScreenName) Then
+               If Me._ScreenName IsNot Nothing AndAlso Me.MetadataManager.LayoutManager.Screens.ContainsKey(Me._ScreenName) Then
                    Return Me._ScreenName
 			Else
 				Return ""
