@@ -62,6 +62,7 @@ Public Class SchemaImportHelper
 
         Dim XMLString As String
         Dim xmlSetting As New XmlReaderSettings
+        xmlSetting.IgnoreWhitespace = True
         Dim reader As XmlReader
 
         Dim sr As StreamReader
@@ -94,10 +95,14 @@ Public Class SchemaImportHelper
                                 ' CreateMetaTable reads past it, so this loop never sees it.
                                 currentTable = CreateMetaTable(reader)
                                 MetaTables.Add(currentTable)
+                                ' CreateMetaTable leaves the reader on the first node it did not
+                                ' use, unless it stayed on the start tag.
+                                Dim readNext As Boolean = reader.NodeType = XmlNodeType.Element AndAlso reader.LocalName = "Table"
                                 ' Stops only at the matching Table end tag, so a Table element
                                 ' needs a separate end tag.
                                 Do
-                                    reader.Read()
+                                    If readNext Then reader.Read()
+                                    readNext = True
                                     If reader.NodeType = XmlNodeType.Element Then
                                         l = reader.LocalName
                                         If l = "Field" Then
@@ -133,8 +138,10 @@ Public Class SchemaImportHelper
                                 Dim EntityType As MetaDataManager.EntityTypes = CType([Enum].Parse(GetType(MetaDataManager.EntityTypes), reader.Item("EntityType")), MetaDataManager.EntityTypes)
                                 currentTable = CreateMetaTable(reader)
                                 MetaTables.Add(currentTable)
+                                Dim readNext As Boolean = reader.NodeType = XmlNodeType.Element AndAlso reader.LocalName = "MainEntity"
                                 Do
-                                    reader.Read()
+                                    If readNext Then reader.Read()
+                                    readNext = True
                                     If reader.NodeType = XmlNodeType.Element Then
                                         l = reader.LocalName
                                         If l = "Field" Then
@@ -480,7 +487,7 @@ Public Class SchemaImportHelper
     End Sub
 
     Private Sub CreateLayout(ByVal Entity As String, ByVal Layout64 As String, ByVal FileName As String)
-        Dim decoded As String = System.Text.Encoding.ASCII.GetString(Convert.FromBase64String(Layout64))
+        Dim decoded As String = System.Text.Encoding.UTF8.GetString(Convert.FromBase64String(Layout64))
 
 
         Me.ImportTablesWriteToLog("Creating New Layout File: " & FileName)
@@ -859,7 +866,7 @@ Public Class SchemaImportHelper
                                 If Not Me.Manager.ActFwk.PickLists.GetPickList(MetaField.PicklistName) Is Nothing Then
                                     'picklist already exists
 
-                                    Me.ImportTablesWriteToLog("Picklist already exists.  Using existing picklist.", -1)
+                                    Me.ImportTablesWriteToLog("Picklist already exists.  Using existing picklist.")
 
 
                                     ' An existing picklist with the same name is reused, and its
@@ -895,7 +902,7 @@ Public Class SchemaImportHelper
                                         , MetaField.IsTypeAhead _
                                         , MetaField.ShowDescription)
 
-                                    Me.ImportTablesWriteToLog("Picklist created sucessfully.", -1)
+                                    Me.ImportTablesWriteToLog("Picklist created sucessfully.")
 
                                 End If
 
