@@ -140,7 +140,7 @@ Public Class ScriptEditor
             ' CompileScripts takes no source argument, so the edited text has to be on Script
             ' before this call. The script was registered with ScriptManager on Load.
             Dim Results As System.CodeDom.Compiler.CompilerResults = MetadataManager.ScriptManager.CompileScripts
-            If Results.Errors.Count > 0 Then
+            If Results.Errors.HasErrors Then
                 Me.ListView1.Items.Clear()
                 For Each item As System.CodeDom.Compiler.CompilerError In Results.Errors
                     If item.IsWarning = False Then
@@ -211,6 +211,7 @@ Public Class ScriptEditor
             End If
         End If
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub btnSnippets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSnippets.Click
