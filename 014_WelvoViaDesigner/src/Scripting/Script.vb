@@ -1,4 +1,5 @@
 Imports System.Xml
+Imports System.Globalization
 Imports WelvoVia.Designer.Layout
 Namespace Scripting
 ''' <summary>
@@ -139,9 +140,9 @@ Public Class Script
         ' such literal in user code is read back as a tab.
         xw.WriteAttributeString("SourceCode", SourceCode.Replace(CStr(Chr(9)), "&#x9;"))
         xw.WriteAttributeString("LastEditUser", LastEditUser)
-        ' This uses the current culture's long formats, and Deserialize parses it with the same
-        ' culture.
-        xw.WriteAttributeString("LastEditDate", LastEditDate.ToLongDateString & " " & LastEditDate.ToLongTimeString)
+        ' This uses the invariant round-trip format, which Deserialize reads first before falling
+        ' back to the current culture.
+        xw.WriteAttributeString("LastEditDate", LastEditDate.ToString("o", CultureInfo.InvariantCulture))
         xw.WriteAttributeString("Name", Name)
         xw.WriteAttributeString("TriggerEvent", CStr(CInt(TriggerEvent)))
         xw.WriteEndElement()
@@ -160,7 +161,9 @@ Public Class Script
             SourceCode = reader.Item("SourceCode").Replace("&#x9;", CStr(Chr(9)))
             Dim tmpDate As String = reader.Item("LastEditDate")
             ' An unparsable date becomes DateTime.MinValue.
-            DateTime.TryParse(tmpDate, LastEditDate)
+            If Not DateTime.TryParseExact(tmpDate, "o", CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind, LastEditDate) Then
+                DateTime.TryParse(tmpDate, LastEditDate)
+            End If
             LastEditUser = reader.Item("LastEditUser")
             Name = reader.Item("Name")
             ' TriggerEvent must be a numeric attribute, otherwise CInt throws.
@@ -232,6 +235,8 @@ Public Class Script
 
     End Sub
     Private Sub ToV4()
+        SourceCode = SourceCode.Replace("DRARAVAN.Globals.ACTApp", "ActFwk")
+        SourceCode = SourceCode.Replace("Globals.ACTApp", "ActFwk")
         ' After this rename, ShowUpdatingForm is put back on Globals, and
         ' "Globals.MetadataManager.X" collapses to "MetadataManager.X".
         SourceCode = SourceCode.Replace("Globals.", "MetadataManager.")
@@ -293,7 +298,7 @@ Public Class Script
     End Sub
 
     Private Sub FromV4()
-        SourceCode.Replace("MetadataManager.", "Globals.")
+        SourceCode = SourceCode.Replace("MetadataManager.", "Globals.")
     End Sub
 
     ''' <summary>
