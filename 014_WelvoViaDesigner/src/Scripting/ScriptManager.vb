@@ -210,6 +210,7 @@ Public Class ScriptManager
                         Try
                             ACTScript = Activator.CreateInstance(Type, MetadataManager.ActFwk, MetadataManager.ActUI, MetadataManager)
                         Catch ex As Exception
+                            Log.WriteToLog(ex.ToString, Log.DiagnosticLevel.ErrorLog, False)
                         End Try
                         Return ACTScript
                     End If
@@ -296,7 +297,7 @@ Public Class ScriptManager
                 Log.WriteToLog("Compiling", Log.DiagnosticLevel.InfoLog)
                 compileResults = Scripting.ScriptingHelper.CompileScript(fileset, "", Scripting.ScriptingHelper.Languages.VB)
 
-                If compileResults.Errors.Count = 0 Then
+                If Not compileResults.Errors.HasErrors Then
                     _Assembly = compileResults.CompiledAssembly
                 Else
                     Log.WriteToLog("Found " & compileResults.Errors.Count & " errors compiling.", Log.DiagnosticLevel.ErrorLog, False)
