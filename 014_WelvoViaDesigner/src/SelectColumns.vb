@@ -284,8 +284,8 @@ Public Class SelectColumns
             Dim grp As UltraExplorerBarGroup = lstColumns.CheckedItem.Group
 
             For Each b As UltraExplorerBarItem In grp.Items
-                ' Only the item text is lowercased, so the typed key matches as typed.
-                If LCase(b.Text).StartsWith(e.KeyChar) Then
+                ' Both the item text and the typed key are lowercased, so case is ignored.
+                If LCase(b.Text).StartsWith(LCase(e.KeyChar.ToString())) Then
                     lstColumns.CheckedItem.Checked = False
                     b.Checked = True
                     b.Active = True
