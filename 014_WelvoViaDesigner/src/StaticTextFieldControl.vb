@@ -12,6 +12,9 @@ Public Class StaticTextFieldControl
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        Me.lblLabel.Text = Text
+        Me.ControlItem = ControlItem
+
         ' Keeps the control from shrinking below 10 by 18 pixels.
         Me.MinimumSize = New System.Drawing.Size(10, 18)
 
@@ -62,7 +65,7 @@ Public Class StaticTextFieldControl
         End Get
         Set(ByVal Value As Integer)
             If Not Me.Label Is Nothing Then
-                Me.Label.Width = Me.ControlItem.FieldControlWidth
+                Me.Label.Width = Value
             End If
         End Set
     End Property
