@@ -685,6 +685,8 @@ Public Class SubEntityForm
         RemoveHandler ControlItem.FieldControl.FieldChanged, AddressOf ScreenControl_FieldChanged
 
         Table.Controls.Remove(ControlItem.FieldControl)
+        ControlItem.FieldControl.CleanUp()
+        ControlItem.FieldControl.Dispose()
     End Sub
 
     ''' <summary>
@@ -835,7 +837,7 @@ Public Class SubEntityForm
     Private Sub btnFieldRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFieldRight.Click
         If Not Me.CurrentlySelectedField Is Nothing Then
 
-            If CType(Me.CurrentlySelectedControl.LayoutPosition, Layout.TableLayoutPosition).Column < Me.Screen.NumCols Then
+            If CType(Me.CurrentlySelectedControl.LayoutPosition, Layout.TableLayoutPosition).Column < Me.Screen.NumCols - 1 Then
 
                 Dim column As Integer = GetColumn(Me.CurrentlySelectedField)
                 Dim row As Integer = GetRow(Me.CurrentlySelectedField)
@@ -878,6 +880,7 @@ Public Class SubEntityForm
             ' Removal goes through the Screen, whose ControlRemoved event takes the control out of
             ' Table.
             Me.Screen.RemoveControl(CurrentlySelectedField.ControlItem)
+            Me.CurrentlySelectedField = Nothing
         End If
     End Sub
 
@@ -1095,6 +1098,8 @@ Public Class SubEntityForm
                             Me.SubEntity.Update()
                         Catch ex As Exception
                             Log.WriteToLog("There was an error saving the record.", ex, Log.DiagnosticLevel.ErrorLog)
+                            hasErrors = True
+                            Me.DialogResult = DialogResult.None
                         End Try
                     Else
                         ' DialogResult None keeps the dialog open so the user can fix the marked
@@ -1213,7 +1218,8 @@ Public Class SubEntityForm
                 Dim cell As Point = GetRowColFromScreenCoords(e.X, e.Y)
                 ' If the cell under the pointer holds a control, that control is highlighted
                 ' below. DragDrop restores the colour.
-                Dim c As ACTFieldControl = Me.Table.GetControlFromPosition(cell.X, cell.Y)
+                Dim c As ACTFieldControl = Nothing
+                If cell.X >= 0 AndAlso cell.Y >= 0 Then c = Me.Table.GetControlFromPosition(cell.X, cell.Y)
 
                 Dim ctl As Control
                 Dim val As Object = Nothing
@@ -1544,7 +1550,7 @@ Public Class SubEntityForm
                                 ' Update longest label
                                 Dim sz As SizeF = g.MeasureString(c.LabelText, c.LabelFont)
                                 If sz.Width > Width Then
-                                    Dim sz1 As SizeF = Me.CreateGraphics.MeasureString(c.LabelText, c.LabelFont)
+                                    Dim sz1 As SizeF = g.MeasureString(c.LabelText, c.LabelFont)
                                     Width = CInt(sz1.Width)
                                 End If
                             End If
@@ -1564,6 +1570,7 @@ Public Class SubEntityForm
                         End If
                     End If
                 Next
+                g.Dispose()
             End If
         Catch ex As Exception
             Log.WriteToLog("Error setting label widths.", ex, Log.DiagnosticLevel.ErrorLog)
@@ -1585,7 +1592,7 @@ Public Class SubEntityForm
         RemoveHandler Screen.ControlAdded, AddressOf Screen_ControlAdded
         RemoveHandler Screen.ControlRemoved, AddressOf Screen_ControlRemoved
 
-        For Each o As Object In Table.Controls
+        For Each o As Object In New ArrayList(Table.Controls)
 
             Try
                 If o.GetType Is GetType(ACTFieldControl) Then
