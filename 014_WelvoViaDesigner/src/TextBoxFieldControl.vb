@@ -51,6 +51,9 @@ Public Class TextBoxFieldControl
 #Region "BaseFieldControl Properties and Methods"
 
     Public Overrides Sub CleanUp()
+        If CustomEntity IsNot Nothing Then
+            RemoveHandler CustomEntity.Fields.FieldChanged, AddressOf Fields_FieldChanged
+        End If
         MyBase.CleanUp()
         RemoveHandler txtText.iLostFocus, AddressOf txtText_ILostFocus
 
