@@ -34,6 +34,7 @@ Public Class UIHelper
         Dim Dialog As New ImportSchema(MetadataManager)
         Dialog.ImportFile = ImportFile
         Dialog.ShowDialog()
+        Dialog.Dispose()
     End Sub
 
     Public Sub mnuCSELookup(ByVal CommandID As String)
@@ -43,6 +44,7 @@ Public Class UIHelper
         Dim Table As String = CommandID.Substring(CommandID.LastIndexOf("/") + 1)
         Dialog.CustomTable = MetadataManager.CTM.CustomTable(Table)
         Dialog.ShowDialog(MetadataManager.ActUI)
+        Dialog.Dispose()
     End Sub
 
     ''' <summary>
