@@ -720,7 +720,7 @@ Public Class RelatedEntityFieldDescriptor
 
             bf = Me.GetType.BaseType.BaseType.GetField("nameHash", System.Reflection.BindingFlags.IgnoreCase Or _
             System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
-            bf.SetValue(Me, fieldName.GetHashCode)
+            bf.SetValue(Me, fieldDisplayName.GetHashCode)
 
         End Set
     End Property
