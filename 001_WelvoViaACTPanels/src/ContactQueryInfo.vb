@@ -64,8 +64,11 @@ Public Class ContactQueryInfo
 
     Private Sub QL_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         RemoveHandler CType(sender, System.Windows.Forms.Form).Closing, AddressOf QL_Closing
-        ' Every close overwrites both Criteria and XML from the dialog, which keeps them
-        ' describing the same query.
+        ' A cancelled dialog leaves the stored query as it was. Otherwise both Criteria and XML
+        ' are overwritten from the dialog, which keeps them describing the same query.
+        If CType(sender, System.Windows.Forms.Form).DialogResult = System.Windows.Forms.DialogResult.Cancel Then
+            Exit Sub
+        End If
         Criteria = CType(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
         XML = CType(sender, QueryDialog).SaveToXML
     End Sub
