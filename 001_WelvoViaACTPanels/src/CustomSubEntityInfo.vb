@@ -526,7 +526,7 @@ Public Class CustomSubEntityInfo
                                             Case Act.Framework.Database.FieldDataType.BirthDay
                                                 Dim dtValue As Date
                                                 If Date.TryParse(Me.Value, dtValue) Then
-                                                    dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, dtValue.Day)
+                                                    dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, 1).AddDays(dtValue.Day - 1)
                                                     ' Same-year comparison, so "<" keeps records whose
                                                     ' birthday falls earlier in the year than Value.
                                                     ' Example: Value 6/1 against a stored 1980-03-05
@@ -553,7 +553,7 @@ Public Class CustomSubEntityInfo
                                             Case Act.Framework.Database.FieldDataType.BirthDay
                                                 Dim dtValue As Date
                                                 If Date.TryParse(Me.Value, dtValue) Then
-                                                    dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, dtValue.Day)
+                                                    dtValue = New Date(CType(objValue, Date).Year, dtValue.Month, Math.Min(dtValue.Day, Date.DaysInMonth(CType(objValue, Date).Year, dtValue.Month)))
                                                     ' Mirror of the "<" case: keeps records whose
                                                     ' birthday falls later in the year than Value's
                                                     ' month and day.
