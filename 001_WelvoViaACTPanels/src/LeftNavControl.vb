@@ -30,6 +30,7 @@ Public Class LeftNavControl
                 ' A height of 0 leaves the height unbounded, so the text wraps at the label's
                 ' width and the measured height fits every line.
                 sizef = graphic.MeasureString(lblTrial.Text, lblTrial.Font, New Size(lblTrial.Size.Width, 0), Nothing)
+                graphic.Dispose()
                 lblTrial.Height = sizef.Height
                 ' The panel height is rebuilt from its docked children so the buy link stays
                 ' visible when the trial text wraps.
