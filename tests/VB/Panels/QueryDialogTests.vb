@@ -128,6 +128,16 @@ Public Class QueryDialogTests
         End Using
         Assert.Equal({"Your criteria is invalid: The parentheses do not match."}, Messages)
         Assert.True(StillOpen)
+        ' Opened again after that cancel, the dialog shows the saved query (none), not the cancelled line.
+        Dim Lines As String() = Nothing
+        Using d As New DialogDriver(Sub(f)
+                                        If Not TypeOf f Is QueryDialog Then Exit Sub
+                                        Lines = Texts(ActionTests.Find(Of ListView)(f, "lstSelected").Items)
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub)
+            Preferences(Panel)
+        End Using
+        Assert.Empty(Lines)
     End Sub
 
 End Class
