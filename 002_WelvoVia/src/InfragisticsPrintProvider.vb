@@ -17,7 +17,9 @@ Public Class InfragisticsPrintProvider
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
 				PrintManager.PrintDocument.DefaultPageSettings.Landscape = Me.PrintOptions.IsLandscape
 				PrintManager.PrintDocument.Print()
+				dlg.Dispose()
             Else
+                dlg.Dispose()
                 Exit Function
             End If
 
