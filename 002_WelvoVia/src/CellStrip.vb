@@ -328,6 +328,7 @@ Public Class CellStrip
             If SplitterToDelete IsNot Nothing Then
                 RemoveHandler CType(SplitterToDelete, Splitter).SplitterMoved, AddressOf Splitter_SplitterMoved
                 pnlCells.Controls.Remove(SplitterToDelete)
+                SplitterToDelete.Dispose()
             End If
             _NumCells -= 1
             CellSizes.RemoveAt(Index)
