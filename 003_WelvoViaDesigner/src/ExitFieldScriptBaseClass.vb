@@ -81,6 +81,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
     ''' <remarks>Only works on standard and custom fields.</remarks>
     Public Overridable Sub SetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String, ByVal Value As Object, Optional ByVal UpdateComponent As Boolean = False)
         Dim ComponentType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Exit Sub
         If Component.GetType() Is GetType(Act.Framework.Contacts.Contact) Then
             ComponentType = MetaDataManager.EntityTypes.Contact
         ElseIf Component.GetType() Is GetType(Act.Framework.Companies.Company) Then
@@ -164,6 +165,7 @@ Public Class ExitFieldScriptBaseClass : Implements IExitFieldScript
     ''' <remarks>Only works on standard and custom fields.</remarks>
     Public Overridable Function GetValue(ByVal Component As Object, ByVal CustomTable As String, ByVal Field As String) As Object
         Dim ComponentType As MetaDataManager.EntityTypes
+        If Component Is Nothing Then Return Nothing
         If Component.GetType() Is GetType(Act.Framework.Contacts.Contact) Then
             ComponentType = MetaDataManager.EntityTypes.Contact
         ElseIf Component.GetType() Is GetType(Act.Framework.Companies.Company) Then
