@@ -247,9 +247,8 @@ Public Class Relationship
 
     Public ReadOnly Property ParentTable() As ACTEntity
         Get
-            ' Enum.Parse needs these names to match EntityTypes members exactly. "History" is
-            ' not listed here, so a History parent is looked up as a custom table.
-            If ParentTableName = "Contact" OrElse ParentTableName = "Company" OrElse ParentTableName = "Group" OrElse ParentTableName = "Activity" OrElse ParentTableName = "Opportunity" Then
+            ' Enum.Parse needs these names to match EntityTypes members exactly.
+            If ParentTableName = "Contact" OrElse ParentTableName = "Company" OrElse ParentTableName = "Group" OrElse ParentTableName = "Activity" OrElse ParentTableName = "Opportunity" OrElse ParentTableName = "History" Then
                 Return MetadataManager.ATM(CType([Enum].Parse(GetType(MetaDataManager.EntityTypes), ParentTableName), MetaDataManager.EntityTypes))
             Else
                 Return MetadataManager.CTM.CustomTable(ParentTableName)
