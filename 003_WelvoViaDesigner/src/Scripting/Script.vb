@@ -355,6 +355,8 @@ Public Class Script : Implements ILockableItem
     End Sub
 
     Private Sub ToV4()
+        SourceCode = SourceCode.Replace("DRARAVAN.Globals.ACTApp", "ActFwk")
+        SourceCode = SourceCode.Replace("Globals.ACTApp", "ActFwk")
         SourceCode = SourceCode.Replace("Globals.", "MetadataManager.")
         SourceCode = SourceCode.Replace("MetadataManager.ShowUpdatingForm", "Globals.ShowUpdatingForm")
         SourceCode = SourceCode.Replace("MetadataManager.MetadataManager", "MetadataManager")
