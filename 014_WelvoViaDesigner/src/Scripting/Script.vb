@@ -175,8 +175,8 @@ Public Class Script
     End Sub
 
     ''' <summary>
-    ''' ToVersion is TemplateVersion (4) when called from Deserialize. Any other stored version is
-    ''' left as it is, apart from the renames at the end.
+    ''' ToVersion is TemplateVersion (4) when called from Deserialize. Any stored version below 4
+    ''' is upgraded to 4.
     ''' </summary>
     Private Sub ChangeVersion(ByVal FromVersion As Integer, ByVal ToVersion As Integer)
         If FromVersion <> ToVersion Then
@@ -193,7 +193,7 @@ Public Class Script
                 ElseIf FromVersion = 3 AndAlso ToVersion = 0 Then
                     FromV2()
                     FromV3()
-                ElseIf FromVersion = 0 AndAlso ToVersion = 4 Then
+                ElseIf FromVersion < 4 AndAlso ToVersion = 4 Then
                     ToV2()
                     ToV3()
                     ToV4()
@@ -205,7 +205,7 @@ Public Class Script
             Else
                 If FromVersion = 4 AndAlso ToVersion = 0 Then
                     FromV4()
-                ElseIf FromVersion = 0 AndAlso ToVersion = 4 Then
+                ElseIf FromVersion < 4 AndAlso ToVersion = 4 Then
                     ToV4()
                 End If
             End If
