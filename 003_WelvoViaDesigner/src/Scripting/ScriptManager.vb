@@ -278,7 +278,7 @@ Namespace Scripting
                 Try
                     Log.WriteToLog("Compiling", Log.DiagnosticLevel.InfoLog)
                     cr = ScriptingHelper.CompileScript(FilesToCompile, "", ScriptingHelper.Languages.VB)
-                    If cr.Errors.Count = 0 Then
+                    If Not cr.Errors.HasErrors Then
                         ' Only an error-free compile replaces the assembly. After a failed
                         ' compile, the previously compiled assembly stays in use.
                         _Assembly = cr.CompiledAssembly
