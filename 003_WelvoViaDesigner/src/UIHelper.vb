@@ -26,6 +26,7 @@ Public Class UIHelper
         Dim f As New ImportSchema(MetadataManager)
         f.ImportFile = ImportFile
         f.ShowDialog()
+        f.Dispose()
     End Sub
 
     '
@@ -40,6 +41,7 @@ Public Class UIHelper
         f.CustomTable = MetadataManager.CTM.CustomTable(CSEName)
 
         f.ShowDialog(MetadataManager.ActUI)
+        f.Dispose()
     End Sub
 
     Public Sub mnuCSEList(ByVal CommandID As String)
