@@ -215,6 +215,7 @@ Act.UI.ViewAgent)
                     For Each sbp As CommandBarControl In bp.SubItems
                         If sbp.Command = mi.Command Then
                             bp.RemoveSubItem(sbp)
+                            Exit For
                         End If
                     Next
                 End If
@@ -241,6 +242,7 @@ Act.UI.ViewAgent)
                     If sbp.Command = Menu.Command Then
                         bp.RemoveSubItem(sbp)
                         Menus.Remove(Menu)
+                        Exit For
                     End If
                 Next
             End If
