@@ -707,7 +707,9 @@ Public Class CustomTable
 
   Public Function GetDatabaseFieldDescriptor(ByVal Name As String) As FieldDescriptor
     Dim fd As FieldDescriptor
-    For Each fd In GetFields()
+    Dim fdc As FieldDescriptorCollection = GetFields()
+    If fdc Is Nothing Then Return Nothing
+    For Each fd In fdc
       ' The first descriptor whose name or alias matches wins. The parameter hides the table's
       ' own Name here.
       If fd.Name = Name OrElse fd.Alias = Name Then
@@ -914,13 +916,16 @@ Public Class CustomTable
         ' fill in real fd
         Dim fd As FieldDescriptor
         ' The last matching column wins, and ac stays Nothing when the framework has no column
-        ' of that name. If GetFields returns Nothing after a schema timeout, this loop throws.
-        For Each fd In GetFields()
-          'matching is now on column name
-          If fd.ColumnName = cfd.ColumnName Then
-            f.Field = fd
-          End If
-        Next
+        ' of that name, or when GetFields returns Nothing after a schema load error.
+        Dim fdc As FieldDescriptorCollection = GetFields()
+        If fdc IsNot Nothing Then
+          For Each fd In fdc
+            'matching is now on column name
+            If fd.ColumnName = cfd.ColumnName Then
+              f.Field = fd
+            End If
+          Next
+        End If
 
         Me.FieldDescriptors.Add(f)
       Next
