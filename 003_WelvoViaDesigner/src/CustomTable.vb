@@ -844,12 +844,13 @@ Public Class CustomTable
 
       Return tfd
     Catch e As ArgumentException
-      ' Every ArgumentException returns Nothing, but only the invalid-characters case shows a
-      ' message. Other exceptions reach the caller.
+      ' Every ArgumentException returns Nothing. The invalid-characters case shows a message,
+      ' any other is logged. Other exceptions reach the caller.
       If e.Message.Contains("invalid characters") Then
         MsgBox("The field name contains invalid characters.  Field not created", MsgBoxStyle.Information)
         Return Nothing
       End If
+      Log.WriteToLog("There was an error creating the field", e, Log.DiagnosticLevel.ErrorLog)
     End Try
     Return Nothing
   End Function
