@@ -241,7 +241,11 @@ Public Class MetaDataManager
 
   Private Sub Serialize(ByVal Filename As String, ByVal Description As String, ByVal IncludeCustomEntities As Boolean, ByVal IncludeMainEntities As Boolean, ByVal IncludeGlobalACTScripts As Boolean, ByVal CustomEntitiesToSave As ArrayList, ByVal TemplatesToSave As ArrayList, ByVal LayoutsToSave As ArrayList, ByVal ScriptsToSave As ArrayList)
     Dim xw As New XmlTextWriter(Filename, System.Text.Encoding.UTF8)
-    LoadXmlWriter(xw, Description, IncludeCustomEntities, IncludeMainEntities, IncludeGlobalACTScripts, CustomEntitiesToSave, TemplatesToSave, LayoutsToSave, ScriptsToSave)
+    Try
+      LoadXmlWriter(xw, Description, IncludeCustomEntities, IncludeMainEntities, IncludeGlobalACTScripts, CustomEntitiesToSave, TemplatesToSave, LayoutsToSave, ScriptsToSave)
+    Finally
+      xw.Close()
+    End Try
   End Sub
 
   Private Sub SerializeEncrypted(ByVal Filename As String, ByVal Description As String, ByVal IncludeCustomEntities As Boolean, ByVal IncludeMainEntities As Boolean, ByVal IncludeGlobalACTScripts As Boolean, ByVal CustomEntitiesToSave As ArrayList, ByVal TemplatesToSave As ArrayList, ByVal LayoutsToSave As ArrayList, ByVal ScriptsToSave As ArrayList)
@@ -290,7 +294,7 @@ Public Class MetaDataManager
         r.Serialize(xw)
       Next
       For Each c As Calculation In Calculations
-        If CustomEntitiesToSave.Count = 0 OrElse (CustomEntitiesToSave.Contains(c.Relationship.ParentTableName) OrElse CustomEntitiesToSave.Contains(c.Relationship.ChildTableName)) OrElse CustomEntitiesToSave.Contains(c.Relationship.ParentTableName.ToUpper) OrElse CustomEntitiesToSave.Contains(c.Relationship.ChildTableName.ToUpper) Then
+        If CustomEntitiesToSave.Count = 0 OrElse (c.Relationship IsNot Nothing AndAlso ((CustomEntitiesToSave.Contains(c.Relationship.ParentTableName) OrElse CustomEntitiesToSave.Contains(c.Relationship.ChildTableName)) OrElse CustomEntitiesToSave.Contains(c.Relationship.ParentTableName.ToUpper) OrElse CustomEntitiesToSave.Contains(c.Relationship.ChildTableName.ToUpper))) Then
           c.Serialize(xw)
         End If
       Next
