@@ -176,7 +176,7 @@ Namespace Scripting
                         ' The class name comes from the screen name: "Sales-Lead 2/3" becomes
                         ' "WelvoVia.Designer.Sales_Lead_2Slash3_Script". A screen with no matching
                         ' class yields Nothing.
-                        Dim t As Type = Assembly.GetType("WelvoVia.Designer." & SubEntityForm.Screen.Name.Replace(" ", "_").Replace("-", "_").Replace("/", "Slash") & "_Script")
+                        Dim t As Type = Assembly.GetType("WelvoVia.Designer." & SubEntityForm.Screen.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_").Replace("/", "Slash") & "_Script")
                         If t IsNot Nothing Then
                             ' Constructor arguments come from the objects passed to New, not from
                             ' MetadataManager. A new instance is created on every call.
@@ -199,7 +199,7 @@ Namespace Scripting
 
                     ' Unlike GetIScript, "/" is not replaced here. "ACT Script" maps to
                     ' "WelvoVia.Designer.ACT_Script_Script".
-                    Dim F As String = "WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("-", "_") & "_Script"
+                    Dim F As String = "WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_") & "_Script"
                     ' Return the ACTScript if it is already in the Hashtable (instantiated previously).
                     If ACTScript.ContainsKey(F) Then
                         Return CType(ACTScript(F), IACTScript)
@@ -240,7 +240,7 @@ Namespace Scripting
                 ' errors are not caught here and reach the caller.
                 If Not MetadataManager.ContainsFeature(Globals.Features.Scripting) Then Return Nothing
                 If Assembly IsNot Nothing Then
-                    Dim t As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("-", "_") & "_Script")
+                    Dim t As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_") & "_Script")
                     If t IsNot Nothing Then
                         ' Only the three-argument constructor is used, and a new instance is
                         ' created on every call.
