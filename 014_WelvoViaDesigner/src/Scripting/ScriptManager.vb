@@ -171,7 +171,7 @@ Public Class ScriptManager
                     ' Spaces and hyphens become underscores and a slash becomes Slash, so screen
                     ' "A-B/C" looks for WelvoVia.Designer.A_BSlashC_Script. That type needs a
                     ' constructor taking these four arguments.
-                    Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & SubEntityForm.Screen.Name.Replace(" ", "_").Replace("-", "_").Replace("/", "Slash") & "_Script")
+                    Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & SubEntityForm.Screen.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_").Replace("/", "Slash") & "_Script")
                     If Not Type Is Nothing Then Return Activator.CreateInstance(Type, ActApp, ActUI, SubEntityForm, MetadataManager)
 
                 Catch ex As Exception
@@ -203,7 +203,7 @@ Public Class ScriptManager
                 ' The first instance created is kept in ACTScript and returned on every later
                 ' call, whatever Script is passed.
                 If ACTScript Is Nothing Then
-                    Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("-", "_") & "_Script")
+                    Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_") & "_Script")
                     If Not Type Is Nothing Then
                         ' If construction throws, ACTScript stays Nothing, this call returns
                         ' Nothing, and the next call tries again.
@@ -235,7 +235,7 @@ Public Class ScriptManager
 
             If Not Assembly Is Nothing Then
 
-                Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("-", "_") & "_Script")
+                Dim Type As Type = Assembly.GetType("WelvoVia.Designer." & Script.Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_") & "_Script")
                 ' A new instance is created on each call, using a three-argument constructor.
                 If Not Type Is Nothing Then Return Activator.CreateInstance(Type, MetadataManager.ActFwk, MetadataManager.ActUI, MetadataManager)
 
