@@ -907,13 +907,16 @@ Public Class ACTPlugin
                         ' One merge is run for every record in the current lookup list, in list
                         ' order, using the same template.
                         For Each entity As Act.Framework.MutableEntities.MutableEntity In currentEntityList
-                            ' The file name is "[folder]\[field value] [short date]". The short
-                            ' date may contain slashes, which would be read as path separators, so
-                            ' every "/" becomes "-", including any inside the field value. Records
-                            ' that share a field value get the same name on the same day.
-                            Dim filename As String = folderDialog.SelectedPath & "\" & selectedField.GetValue(entity) & " " & Now.ToShortDateString()
+                            ' The file name is "[folder]\[field value] [short date]". Every
+                            ' character not allowed in a file name becomes "-" in the field value
+                            ' and date. Records that share a field value get the same name on the
+                            ' same day.
+                            Dim filename As String = selectedField.GetValue(entity) & " " & Now.ToShortDateString()
 
-                            filename = filename.Replace("/", "-")
+                            For Each c As Char In IO.Path.GetInvalidFileNameChars()
+                                filename = filename.Replace(c, "-"c)
+                            Next
+                            filename = folderDialog.SelectedPath & "\" & filename
 
 
                             merge.MergeToWord(entity, currentTable, ofdTemplate.FileName, filename, MergeToWord.MergeTypes.Word)
