@@ -73,7 +73,8 @@ Public Class ScriptTests
     Public Sub TheGlobalScriptWrittenInTheEditorRunsWhenTheCurrentContactChanges()
         Using s As New DesignerSession
             s.LogOn("Admin", "admin", "Standard")
-            Compiled(AddGlobalScript(s, "Contact Watch", "Public Overrides Sub CurrentContactChanged(ByVal Contact As Contact)" & vbCrLf &
+            ' The generated class name drops the parentheses; the script is still found by it.
+            Compiled(AddGlobalScript(s, "Contact Watch (2)", "Public Overrides Sub CurrentContactChanged(ByVal Contact As Contact)" & vbCrLf &
                                      "  If Contact IsNot Nothing Then SetValue(Contact, ""Title"", ""Seen by the script"", UpdateComponent:=True)" & vbCrLf & "End Sub"))
             Assert.Empty(s.Errors)
 
