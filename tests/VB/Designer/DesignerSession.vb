@@ -127,8 +127,7 @@ Public Class DesignerSession
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' (ACTPlugin.OnUnLoad reads the metadata manager that logoff releases, so it is not called
-        ' after logoff: the test logs off, which runs the Designer's teardown.)
+        ' (The test logs off, which runs the Designer's teardown.)
         If App.ActFramework.IsLoggedOn Then App.LogOff()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If f IsNot App Then f.Close()

@@ -104,4 +104,17 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UnloadingThePluginAfterLogoffDetachesItsLogonHandler()
+        Using s As New DesignerSession
+            s.LogOn("Admin", "admin", "Standard")
+            s.LogOff()
+            s.Plugin.OnUnLoad()
+            ' Once unloaded, a logon no longer starts the Designer.
+            s.LogOn("Admin", "admin")
+            Assert.False(s.DialogShown)
+            Assert.Null(s.MetadataManager)
+        End Using
+    End Sub
+
 End Class
