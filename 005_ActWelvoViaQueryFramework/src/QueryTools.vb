@@ -99,8 +99,8 @@ Public Class QueryTools
 
             For Each TN As String In Tables
                 Dim T As Table
-                If TN.Contains("AS") Then
-                    T = QueryEngine.TableController.GetTable(Trim(TN.Substring(0, TN.IndexOf("AS"))))
+                If TN.Contains(" AS ") Then
+                    T = QueryEngine.TableController.GetTable(Trim(TN.Substring(0, TN.IndexOf(" AS "))))
                 Else
                     T = QueryEngine.TableController.GetTable(TN)
                 End If
