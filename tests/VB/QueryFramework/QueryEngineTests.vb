@@ -93,5 +93,19 @@ Public Class QueryEngineTests
         Assert.Equal(New Date(Today.Year, 1, 1).AddDays(10), QueryItem.GetDateFromString("Start of Year + 10"))
         Dim businessDay As Date = QueryItem.GetDateFromString("Today +1bd")
         Assert.Equal(If(Today.DayOfWeek = DayOfWeek.Friday, 3, If(Today.DayOfWeek = DayOfWeek.Saturday, 2, 1)), (businessDay - Today).Days)
+        ' A minus offset in business days, written in capitals as the plus one may be.
+        Assert.Equal(If(Today.DayOfWeek = DayOfWeek.Monday, 3, If(Today.DayOfWeek = DayOfWeek.Sunday, 2, 1)), (Today - QueryItem.GetDateFromString("Today -1BD")).Days)
+    End Sub
+
+    <Fact>
+    Public Sub AddingAndReplacingALineNotifiesTheBoundGridOnceEach()
+        Dim q As New QueryItemsList
+        Dim changes As New List(Of ListChangedType)
+        AddHandler q.ListChanged, Sub(s, e) changes.Add(e.ListChangedType)
+
+        q.Add(New QueryItem)
+        q(0) = New QueryItem
+
+        Assert.Equal(New ListChangedType() {ListChangedType.ItemAdded, ListChangedType.ItemChanged}, changes.ToArray)
     End Sub
 End Class
