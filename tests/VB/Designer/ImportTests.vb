@@ -235,6 +235,26 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub AnotherDataSourceAfterACsvWasReadAlsoKeepsTheWizardOnItsPage()
+        Dim file As String = Nothing
+        Using s As DesignerSession = ProjectsSession(file)
+            Dim page As String = PageAfter(s, Sub(w, nxt)
+                                                  DesignerDialogs.Find(Of RadioButton)(w, "optCSV").Checked = True
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtSourceFile").Text = file
+                                                  nxt.PerformClick()
+                                                  DesignerDialogs.Find(Of Button)(w, "btnPrevious").PerformClick()
+                                                  DesignerDialogs.Find(Of RadioButton)(w, "optOtherDataSource").Checked = True
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtConnectionString").Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & s.Folder
+                                                  DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
+                                                  nxt.PerformClick()
+                                              End Sub)
+            ' The CSV file's rows read before are not taken for the other source's.
+            Assert.Equal({"Invalid data source or select statement.  Operation is not supported on this platform."}, s.Messages)
+            Assert.Equal("DataSource", page)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutTheImportingFeatureImportAndMigrateSayTheFeatureIsNotAvailable()
         Using s As New DesignerSession
             s.LogOn("Maria", "manager", "Express")
