@@ -97,6 +97,11 @@ Public Class LookupFieldTests
                                           End Sub
             Dim stored = Function() CType(visit.Item(CStr(visit.FieldDescriptor.GetValue(form.SubEntity))), Act.Framework.Activities.Activity)
 
+            ' A double-click on the still empty field opens nothing.
+            Dim box As Control = cell.FieldControl.Controls.Find("txtTextBox", True)(0)
+            p.Session.Run(Sub() DesignerDialogs.Raise(box, "OnDoubleClick", EventArgs.Empty))
+            Assert.Empty(p.Session.Errors)
+
             ' A new activity with the record's contact, edited in ACT!'s dialog and stored.
             Choose(p, cell, "Create New Activity", edit)
             Assert.Equal(edited(0).ActivityId, stored().ActivityId)
