@@ -29,7 +29,7 @@ Public Class SchemaTests
                 s.LogOn("Maria", "manager", "Standard")
                 ImportTests.MakeProjects(s)
                 Dim wg As String = s.App.ActFramework.SupplementalFileManager.Workgroup.Path
-                IO.File.WriteAllText(Path.Combine(wg, "Layouts", "Projects.cly"), "<Layout>Projects</Layout>")
+                IO.File.WriteAllText(Path.Combine(wg, "Layouts", "Projects.cly"), "<Layout>Projects Caf" & ChrW(233) & "</Layout>")
                 IO.File.WriteAllText(Path.Combine(wg, "Templates", "Projects Letter.adtd"), "Dear {Contact}")
                 DefineFieldsLink(s, "lnkExportSchema", "ExportSchema", Sub(f)
                                                                           DesignerDialogs.Find(Of TextBox)(f, "txtFileName").Text = file
@@ -68,7 +68,7 @@ Public Class SchemaTests
                 Assert.Equal(fields, importedFields)
                 Assert.Equal(relationships, importedRelationships)
                 Dim wg As String = s.App.ActFramework.SupplementalFileManager.Workgroup.Path
-                Assert.Equal("<Layout>Projects</Layout>", IO.File.ReadAllText(Path.Combine(wg, "Layouts", "Projects.cly")))
+                Assert.Equal("<Layout>Projects Caf" & ChrW(233) & "</Layout>", IO.File.ReadAllText(Path.Combine(wg, "Layouts", "Projects.cly")))
                 Assert.Equal("Dear {Contact}", IO.File.ReadAllText(Path.Combine(wg, "Templates", "Projects Letter.adtd")))
                 Assert.Equal({"Open", "Closed"}, DesignerDialogs.Sql(s, "SELECT i.VALUE FROM TBL_SYSFIELD f JOIN TBL_PICKLISTITEM i ON i.PICKLISTID = f.PICKLISTID WHERE f.COLUMNNAME = 'CUST_STATUS' ORDER BY i.ORDINAL").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
             End Using
