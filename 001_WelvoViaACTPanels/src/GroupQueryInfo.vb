@@ -71,8 +71,10 @@ Public Class GroupQueryInfo
         ' The handler is removed on the first close, so one dialog updates this component once.
         RemoveHandler CType(sender, System.Windows.Forms.Form).Closing, AddressOf Me.QL_Closing
 
-        ' DialogResult is not checked, so the dialog's query replaces Criteria and XML on every
-        ' close.
+        ' A cancelled dialog leaves the stored query as it was.
+        If CType(sender, System.Windows.Forms.Form).DialogResult = System.Windows.Forms.DialogResult.Cancel Then
+            Exit Sub
+        End If
         Criteria = CType(CType(sender, QueryDialog).Lookup.ToArray(GetType(Act.Framework.Lookups.Criteria)), Act.Framework.Lookups.Criteria())
         XML = CType(sender, QueryDialog).SaveToXML
     End Sub
