@@ -41,9 +41,9 @@ Public Class HistoryListPreferences
                 End If
             End If
         Next
-        ' With no saved match, the second entry is selected, so at least two date fields must be
-        ' listed.
-        If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = 1
+        ' With no saved match, the second entry is selected, or the first when only one date
+        ' field is listed.
+        If cboDateField.SelectedIndex = -1 Then cboDateField.SelectedIndex = Math.Min(1, cboDateField.Items.Count - 1)
         ' The saved text, so that a relative range such as "Last 30 Days" stays relative after OK.
         dfFrom.Text = Me.HistoryInfo.DateFrom(False)
         dfTo.Text = Me.HistoryInfo.DateTo(False)
