@@ -523,6 +523,7 @@ Public Shared Function GetDateFromString(ByVal d As String) As DateTime
 
     Public Shared Function DeserializeObject(ByVal data As String) As Object
         Dim serializer As New BinaryFormatter
+        If data = "" Then Return Nothing
         Dim ms As New MemoryStream(Convert.FromBase64String(data))
         Try
             If data <> "" Then
