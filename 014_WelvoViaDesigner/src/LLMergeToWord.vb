@@ -48,7 +48,9 @@ Public Class LLMergeToWord
 
         Dim exc As New Word.Application
         Dim doc As Word.Document = exc.Documents.Open(ofd.FileName)
-        Dim dataFile As String = Path.GetTempFileName & ".xls"
+        Dim tempFile As String = Path.GetTempFileName
+        File.Delete(tempFile)
+        Dim dataFile As String = tempFile & ".xls"
         Try
             Dim ExcelApp As New Excel.Application
             Dim wb As Excel.Workbook = ExcelApp.Workbooks.Add
