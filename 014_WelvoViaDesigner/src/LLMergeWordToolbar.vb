@@ -170,11 +170,11 @@ Public Class LLMergeWordToolbar
             Next
         End If
 
-        ' DoNotInsert is set while the first field is selected, so that refilling the list does
-        ' not insert a field. An empty list leaves no field selected.
+        ' No field is preselected, so choosing any field, the first included, inserts it.
+        ' DoNotInsert keeps the refilling from inserting a field.
         If cboFields.Items.Count > 0 Then
             DoNotInsert = True
-            cboFields.SelectedIndex = 0
+            cboFields.SelectedIndex = -1
             DoNotInsert = False
         End If
     End Sub
