@@ -42,7 +42,11 @@ Public Class ScriptingHelper
             .OutputAssembly = Globals.ScriptsFolder & "\" & OutputFile
             ' /libpath points at this add-on's folder, so the scripting assembly, added below by
             ' bare file name, resolves there.
-            .CompilerOptions = "/libpath:""" & IO.Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) & """ /target:library /rootnamespace:WelvoVia.Designer /debug+ /debug:Full /imports:System,System.Windows.Forms,Microsoft.VisualBasic,System.Diagnostics.Debugger"
+            If TypeOf Provider Is VBCodeProvider Then
+                .CompilerOptions = "/libpath:""" & IO.Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) & """ /target:library /rootnamespace:WelvoVia.Designer /debug+ /debug:Full /imports:System,System.Windows.Forms,Microsoft.VisualBasic,System.Diagnostics.Debugger"
+            Else
+                .CompilerOptions = "/lib:""" & IO.Path.GetDirectoryName(GetType(ScriptManager).Assembly.Location) & """ /target:library /debug+ /debug:full"
+            End If
             If Not Reference Is Nothing AndAlso Reference.Length > 0 Then .ReferencedAssemblies.Add(Reference)
             'Add required references
             .ReferencedAssemblies.Add("System.dll")
