@@ -379,7 +379,6 @@ Partial Public Class CSEDataGrid
 
             If Not subentities Is Nothing Then
                 'Version 2.7, 2.8a, 3.1
-                'Issue 3187
                 'Parent table remains hard-coded as Opportunity
                 'Assign ParentTable from relationship information retrieved from database.
                 Dim HasAContact As Boolean
@@ -422,7 +421,6 @@ Partial Public Class CSEDataGrid
                         subentities.FieldDescriptors.Add(groupCol.Field)
                     End If
                 End If
-                'End Issue 3187
                 Try
                     ' The old data source is dropped before the new one is bound. Every exception
                     ' raised here is ignored, not just the ClearSelectedRows one.
@@ -470,7 +468,6 @@ Partial Public Class CSEDataGrid
         End If
 
 
-        'Issue 3111
         Try
             ' Merge and mail need at least one selected row. This matches the disabled state set
             ' in the constructor.
@@ -487,7 +484,6 @@ Partial Public Class CSEDataGrid
         End Try
         ' The footer was blanked before rebinding, so it is rebuilt last from the new contents.
         SetFooterText()
-        'End Issue 3111
 
 
     End Sub
