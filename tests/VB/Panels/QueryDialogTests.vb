@@ -46,6 +46,19 @@ Public Class QueryDialogTests
         Return Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).Where(Function(t) t <> ""))).ToArray
     End Function
 
+    ''' <summary>The lines the panel's query dialog opens on; the dialog is then cancelled.</summary>
+    Private Shared Function SavedLines(ByVal Panel As BasePanel) As String()
+        Dim Lines As String() = Nothing
+        Using d As New DialogDriver(Sub(f)
+                                        If Not TypeOf f Is QueryDialog Then Exit Sub
+                                        Lines = Texts(ActionTests.Find(Of ListView)(f, "lstSelected").Items)
+                                        f.DialogResult = DialogResult.Cancel
+                                    End Sub)
+            Preferences(Panel)
+        End Using
+        Return Lines
+    End Function
+
     <Fact>
     Public Sub AQueryBuiltInTheDialogPreviewsAndListsTheSameRecordsAfterASaveAndReopen()
         Dim Settings As String = If(File.Exists(WelvoVia.Globals.GlobalSettingsPath), File.ReadAllText(WelvoVia.Globals.GlobalSettingsPath), Nothing)
@@ -92,15 +105,7 @@ Public Class QueryDialogTests
             Assert.Equal(Preview, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Restored.DisplayStyle), "Contact").OrderBy(Function(s) s).ToArray)
 
             ' Its preferences open on the same lines.
-            Dim Lines As String() = Nothing
-            Using d As New DialogDriver(Sub(f)
-                                            If Not TypeOf f Is QueryDialog Then Exit Sub
-                                            Lines = Texts(ActionTests.Find(Of ListView)(f, "lstSelected").Items)
-                                            f.DialogResult = DialogResult.Cancel
-                                        End Sub)
-                Preferences(Restored)
-            End Using
-            Assert.Equal({"( Contact City EqualTo Boston Or", "Contact City EqualTo Austin ) And", "Contact Create Date OnOrAfter Last_30_Days None"}, Lines)
+            Assert.Equal({"( Contact City EqualTo Boston Or", "Contact City EqualTo Austin ) And", "Contact Create Date OnOrAfter Last_30_Days None"}, SavedLines(Restored))
         Finally
             If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
             File.Delete(Saved)
@@ -129,15 +134,7 @@ Public Class QueryDialogTests
         Assert.Equal({"Your criteria is invalid: The parentheses do not match."}, Messages)
         Assert.True(StillOpen)
         ' Opened again after that cancel, the dialog shows the saved query (none), not the cancelled line.
-        Dim Lines As String() = Nothing
-        Using d As New DialogDriver(Sub(f)
-                                        If Not TypeOf f Is QueryDialog Then Exit Sub
-                                        Lines = Texts(ActionTests.Find(Of ListView)(f, "lstSelected").Items)
-                                        f.DialogResult = DialogResult.Cancel
-                                    End Sub)
-            Preferences(Panel)
-        End Using
-        Assert.Empty(Lines)
+        Assert.Empty(SavedLines(Panel))
     End Sub
 
 End Class
