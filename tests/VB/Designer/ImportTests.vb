@@ -222,22 +222,7 @@ Public Class ImportTests
     Public Sub AnotherDataSourceShowsTheCodesMessageAndTheWizardStaysOnItsPage()
         Dim file As String = Nothing
         Using s As DesignerSession = ProjectsSession(file)
-            Dim page As String = PageAfter(s, Sub(w, nxt)
-                                                  DesignerDialogs.Find(Of RadioButton)(w, "optOtherDataSource").Checked = True
-                                                  DesignerDialogs.Find(Of TextBox)(w, "txtConnectionString").Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & s.Folder
-                                                  DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
-                                                  nxt.PerformClick()
-                                              End Sub)
-            ' Mono has no OLE DB: the wizard makes no OleDb object there (its finalizer would end the program).
-            Assert.Equal({"Invalid data source or select statement.  Operation is not supported on this platform."}, s.Messages)
-            Assert.Equal("DataSource", page)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AnotherDataSourceAfterACsvWasReadAlsoKeepsTheWizardOnItsPage()
-        Dim file As String = Nothing
-        Using s As DesignerSession = ProjectsSession(file)
+            ' The CSV file is read first and the user goes back: its rows are not taken for the other source's.
             Dim page As String = PageAfter(s, Sub(w, nxt)
                                                   DesignerDialogs.Find(Of RadioButton)(w, "optCSV").Checked = True
                                                   DesignerDialogs.Find(Of TextBox)(w, "txtSourceFile").Text = file
@@ -248,7 +233,7 @@ Public Class ImportTests
                                                   DesignerDialogs.Find(Of TextBox)(w, "txtSelectStatement").Text = "SELECT * FROM [projects.csv]"
                                                   nxt.PerformClick()
                                               End Sub)
-            ' The CSV file's rows read before are not taken for the other source's.
+            ' Mono has no OLE DB: the wizard makes no OleDb object there (its finalizer would end the program).
             Assert.Equal({"Invalid data source or select statement.  Operation is not supported on this platform."}, s.Messages)
             Assert.Equal("DataSource", page)
         End Using
