@@ -62,14 +62,14 @@ Public Class PopupForm
     Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
         Debug.WriteLine(m.ToString)
         Select Case m.Msg
-            Case 512
+            Case 513
                 Dim ctrlClickedControl As System.Windows.Forms.Control = System.Windows.Forms.Control.FromHandle(m.HWnd)
                 If ctrlClickedControl IsNot Nothing AndAlso AllowClose AndAlso ctrlClickedControl.GetType IsNot GetType(CalendarPopup) AndAlso ctrlClickedControl.GetType IsNot GetType(MonthCalendar) Then  'Verify the clicked control was found since we are only interested in clicks within our application, not other applications
                     If Not IsHandleEqual(m.HWnd, Me) = True Then
                         Me.Close()
                     End If
                 End If
-            Case 513
+            Case 512
             Case 514
             Case 256
             Case 257

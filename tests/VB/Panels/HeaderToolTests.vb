@@ -44,13 +44,25 @@ Public Class HeaderToolTests
                                         End If
                                     End Sub)
             Click(Panel, "QuickDate")
-            ' The popup closes when the mouse moves over another of the program's controls; here
-            ' it stays open as it does while the user's mouse is on it.
-            Application.OpenForms.OfType(Of QuickDate).Single.AllowClose = False
             Assert.True(DialogDriver.WaitFor(Function() Notes.DateFrom(False) = "Last 30 Days" AndAlso Not Panel.Refreshing))
         End Using
         Assert.Equal("Today", Notes.DateTo(False))
         Assert.Equal("Interested in the seafood range|New office opens next quarter|Prefers calls in the morning", Regardings(List))
+    End Sub
+
+    <Fact>
+    Public Sub TheQuickDatePopupClosesOnAClickOnAnotherControlNotWhenTheMouseMovesOverIt()
+        Dim Notes As NoteInfo = Nothing, List As ACTUltraListControl = Nothing
+        Dim Panel As BasePanel = NotesPanel(Notes, List)
+        Click(Panel, "QuickDate")
+        Dim Popup As QuickDate = Application.OpenForms.OfType(Of QuickDate).Single
+        ' The messages the program's message loop hands the popup: the mouse moving, then the left
+        ' button going down, over the panel's list.
+        Application.DoEvents()
+        Popup.PreFilterMessage(Message.Create(List.Handle, 512, IntPtr.Zero, IntPtr.Zero))
+        Assert.True(Popup.Visible)
+        Popup.PreFilterMessage(Message.Create(List.Handle, 513, IntPtr.Zero, IntPtr.Zero))
+        Assert.True(Popup.IsDisposed)
     End Sub
 
     <Fact>
