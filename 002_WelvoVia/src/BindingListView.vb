@@ -31,8 +31,9 @@ Public Class BindingListView(Of T)
     End Sub
 
     Protected Overrides Sub RemoveItem(ByVal index As Integer)
+        Dim used As T = Me.Items.Item(index)
         MyBase.RemoveItem(index)
-
+        m_lstOriginal.Remove(used)
     End Sub
 
     ''' <summary>
