@@ -507,13 +507,15 @@ Public Class BasePanel
         Logging.WriteToLog("Refreshing Display on " & Title, Logging.DiagnosticLevel.InfoLog)
         Logging.IncreaseLogIndent()
         ' The panel's handle must exist for Control.BeginInvoke. Before creation or after
-        ' disposal, no redraw is queued.
+        ' disposal, no redraw is queued and the refresh ends here.
         If Me.Created AndAlso Not Me.IsDisposed Then
             Refreshing = True
             Dim refreshHandler As New UIHandler(AddressOf RefreshDisplayThread)
             ' Control.BeginInvoke queues the redraw on the UI thread, so the display overrides may
             ' touch controls directly.
             BeginInvoke(refreshHandler)
+        Else
+            Refreshing = False
         End If
     End Sub
 
