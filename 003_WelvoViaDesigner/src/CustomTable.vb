@@ -58,6 +58,7 @@ Public Class CustomTable
   Public Sub New(ByVal CustomTableManager As CustomTableManager, ByVal reader As XmlReader)
     MyBase.New(CustomTableManager, MetaDataManager.EntityTypes.CustomEntity)
     Me._CustomTableManager = CustomTableManager
+    _Name = reader("Name")
     Me.Deserialize(reader)
   End Sub
 
