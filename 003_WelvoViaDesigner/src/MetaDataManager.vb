@@ -465,7 +465,7 @@ Public Class MetaDataManager
         Dim XMLString As String = sr.ReadToEnd
         sr.Close()
 
-        XMLString.Replace(Chr(1), "")
+        XMLString = XMLString.Replace(Chr(1), "")
 
         If XMLString.StartsWith("<?xml version=""1.0"" encoding=""utf-8""?><WelvoViaDesigner Type=""Locked""") Then
           LoadEncrypted(Filename)
@@ -497,7 +497,7 @@ Public Class MetaDataManager
       If XMLString.StartsWith("<?xml") Then
         Log.WriteToEventLog("Loading from XML")
 
-        XMLString.Replace(Chr(1), "")
+        XMLString = XMLString.Replace(Chr(1), "")
 
         Dim xRS As New XmlReaderSettings
 

@@ -78,6 +78,8 @@ Public Class StartTests
             Assert.Equal(Path.Combine(s.Folder, "Demo-database files", "Layouts", "Metadata.draravan.xml"), metadataFile.Replace("\", "/"))
             Assert.Contains("ShowListViewInMenu=""True""", File.ReadAllText(metadataFile.Replace("\", "/")))
             s.LogOff()
+            ' A stray U+0001 (not allowed in XML) is stripped before the file is parsed.
+            File.WriteAllText(metadataFile.Replace("\", "/"), File.ReadAllText(metadataFile.Replace("\", "/")).Replace("<Table ", ChrW(1) & "<Table "))
 
             s.LogOn("Admin", "admin", "Standard")
             Assert.Empty(s.Errors)
