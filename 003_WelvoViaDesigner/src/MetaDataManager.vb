@@ -441,6 +441,8 @@ Public Class MetaDataManager
                 File.Copy(FileName, Dir & "\Metadata.draravan.xml", True)
                 Load(MetadataFile)
               Catch ex As Exception
+                Log.WriteToLog("There was a problem loading the metadata file, or restoring the backup.", ex, Log.DiagnosticLevel.ErrorLog)
+                Return False
               End Try
             End If
 
