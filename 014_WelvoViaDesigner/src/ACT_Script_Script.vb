@@ -121,6 +121,7 @@ Public Class ACT_Script_Script
                 Exit Sub
             End If
             If UseCurrentLookup Then
+                cl = ACTUI.ApplicationState.CurrentContactList
             Else
                 cl = ACTFwk.Contacts.GetContactAsContactList(ACTUI.ApplicationState.CurrentContact)
             End If
