@@ -267,14 +267,14 @@ Public Class Script
 
 
         Select Case TriggerEvent
-            Case Scripting.ScriptManager.Events.Field
+            Case Scripting.ScriptManager.Events.Screen
                 ' The class name drops parentheses, turns spaces and hyphens into underscores,
                 ' turns "/" into "Slash" and adds "_Script". For example, "Phone (Home)" becomes
                 ' "Phone_Home_Script".
                 newSource = newSource & _
     "Public Class " & Name.Replace(" ", "_").Replace("(", "").Replace(")", "").Replace("-", "_").Replace("/", "Slash") & "_Script : Inherits CustomEntityScriptBaseClass" & Chr(13) & Chr(10) & _
     tmpSource & Chr(13) & Chr(10) & Chr(13) & Chr(10)
-                ' Field scripts get the custom-entity base class, whose constructor also takes a
+                ' Screen scripts get the custom-entity base class, whose constructor also takes a
                 ' SubEntityForm.
                 newSource = newSource & Chr(9) & "Public Sub New(ByVal ACTFwk As Act.Framework.ActFramework, ByVal ACTUI As Act.UI.ActApplication, ByVal SubEntityForm As SubEntityForm, ByVal MetadataManager As MetadataManager)" & _
                 Chr(13) & Chr(10) & Chr(9) & Chr(9) & "MyBase.New(ACTFwk, ACTUI, SubEntityForm, MetadataManager)" & Chr(13) & Chr(10) & Chr(9) & "End Sub" & Chr(13) & Chr(10) & Chr(13) & Chr(10)
