@@ -445,6 +445,7 @@ Public Class NuPicklistControl
                 End If
             End If
         Catch ex As Exception
+            Log.WriteToLog("There was an error saving the field value.", ex, Log.DiagnosticLevel.ErrorLog)
         Finally
             ignoreChange = False
         End Try

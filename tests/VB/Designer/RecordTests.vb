@@ -140,6 +140,9 @@ Public Class RecordTests
                 Assert.False(CType(cell.InputControl, NuPicklistControl).TextBox.ReadOnly)
             Next
             Type(form, "Project Name", "Bridge")
+            ' Letters cannot be stored in the currency field: leaving it says so.
+            p.Session.Run(Sub() Type(form, "Budget", "abc"))
+            Assert.StartsWith("There was an error saving the field value.", p.Session.Errors.Single)
             Type(form, "Budget", "250")
             p.Session.Run(Sub() CType(form.AcceptButton, Button).PerformClick())
             Assert.Equal("", String.Join(vbLf, p.Session.Messages.Concat(p.Session.Errors)))
