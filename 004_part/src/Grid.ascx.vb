@@ -33,12 +33,12 @@ Public Class Designer_Grid
 
 #Region "Properties"
     ''' <summary>
-    ''' Relationship, Table and ShowType are Shared. They hold one value for the whole application
-    ''' domain, not one per page or per user, and Rel, SetTable and SetShowType write to these
-    ''' shared fields.
+    ''' Relationship, Table and ShowType belong to this grid. The page that loads the control sets
+    ''' them through Rel, SetTable and SetShowType (a record form sets no table) on every request,
+    ''' before the grid's Load and its event handlers run.
     ''' </summary>
-    Public Shared Relationship As Relationship
-    Public Shared Table As CustomTable
+    Public Relationship As Relationship
+    Public Table As CustomTable
     Dim ACTApp As ActFramework
     Public CurrentContactID As String
     Public CurrentCompanyID As String
@@ -55,7 +55,7 @@ Public Class Designer_Grid
         Companies
         Groups
     End Enum
-    Public Shared ShowType As ShowTypes
+    Public ShowType As ShowTypes
 
     Public Width As Double
     Public Height As Double
@@ -342,7 +342,7 @@ Public Class Designer_Grid
 
                 If ShowType = ShowTypes.CustomTable Then
                     ' With no columns chosen, the table gets default ones. These are stored in
-                    ' Table.GridColumns and so persist on the shared Table object.
+                    ' Table.GridColumns and so persist on the Designer's table object.
                     If Table.GridColumns.Count = 0 Then
 
                         SetDefaultTableFields()
@@ -490,7 +490,7 @@ Public Class Designer_Grid
     End Sub
 #End Region
 
-    Private Shared Function GetGridColumns() As List(Of GridColumn)
+    Private Function GetGridColumns() As List(Of GridColumn)
         ' Same rule as LoadDataSource: CustomTable mode uses the table's columns and every other
         ' mode uses the relationship's child columns.
         If ShowType = ShowTypes.CustomTable Then

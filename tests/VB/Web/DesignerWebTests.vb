@@ -43,6 +43,19 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
+    Public Sub EachGridOfAMeetingsFormOpensTheRecordsOfItsOwnTable()
+        Dim b As New Browser(Site)
+        b.Open("designer/default.aspx?Table=Meetings&Relationship=Meeting%20Group")
+        b.DoubleClick("Key Accounts Review")
+        b.Open(b.Opened)
+        Assert.Contains("<td>Key Accounts Budget</td>", b.Html)
+        Assert.Contains("<td>Key Accounts Agreed</td>", b.Html)
+        ' The first grid is the agenda's.
+        b.DoubleClick("Key Accounts Budget")
+        Assert.StartsWith("designer/SubEntityForm.aspx?Table=Agenda&", b.Opened)
+    End Sub
+
+    <Fact>
     Public Sub AProjectAddedInTheFormIsTheCurrentContactsAndIsListed()
         Dim b As New Browser(Site)
         b.Open(List)

@@ -9,7 +9,8 @@ Imports WelvoVia.Designer
 ''' "Projects" table with a relationship to Contact (and its screen, with the Contact field) is
 ''' defined through the Designer's own code, with two projects of Laura Chen (the host's current
 ''' contact) and one of David Miller; and a "Meetings" table related to groups, with a meeting of
-''' each group (Key Accounts is the host's current group).
+''' each group (Key Accounts is the host's current group), whose form shows two grids: its "Agenda"
+''' ("<group> Budget") and its "Minutes" ("<group> Agreed").
 ''' </summary>
 Public Class WebSite
     Implements IDisposable
@@ -61,6 +62,15 @@ Public Class WebSite
         Dim meetings As CustomTable = m.CTM.CreateNewTable("Meetings", "Meetings", Act.Framework.CustomEntities.ParentEntity.Group)
         meetings.AddFieldToList(meetings.AddField("Meeting", "Meeting", "Meeting", Act.Framework.Database.FieldDataType.Character, True))
         m.CreateNewRelationship("Meeting Group", MetaDataManager.EntityTypes.Group, "Group", "Meetings", "", "Group Name", "")
+        ' A meeting's form lists its agenda items and its minutes, each in its own grid.
+        Dim ms As Layout.Screen = m.LayoutManager.Screens("Meetings")
+        ms.NumRows = 2
+        Dim children As New List(Of CustomTable)
+        For Each child As String In {"Agenda", "Minutes"}
+            children.Add(m.CTM.CreateNewTable(child, child, Act.Framework.CustomEntities.ParentEntity.Group))
+            children.Last.AddFieldToList(children.Last.AddField("Item", "Item", "Item", Act.Framework.Database.FieldDataType.Character, True))
+            ms.AddControl(New Layout.ControlItem(m.CreateNewRelationship("Meeting " & child, MetaDataManager.EntityTypes.CustomEntity, "Meetings", child, "Meeting ID", "Meeting", ""), New Layout.TableLayoutPosition(children.Count - 1, 0, 1, 1), ms))
+        Next
         m.Save(WelvoVia.Designer.Globals.MetadataFile, "Projects")
         AddProject(m, "Harbor Remodel", "Laura Chen")
         AddProject(m, "Dock Lights", "Laura Chen")
@@ -70,6 +80,12 @@ Public Class WebSite
             meetings.GetField("Meeting").SetValue(row, g.Name & " Review")
             row.Update()
             row.SetGroups(m.ActFwk.Groups.GetGroupAsGroupList(g))
+            For Each t2 As CustomTable In children
+                Dim item As Act.Framework.CustomEntities.CustomSubEntity = t2.CreateRow
+                t2.GetField("Item").SetValue(item, g.Name & If(t2.Name = "Agenda", " Budget", " Agreed"))
+                t2.GetField("Meeting ID").SetValue(item, row.ID.ToString)
+                item.Update()
+            Next
         Next
     End Sub
 
