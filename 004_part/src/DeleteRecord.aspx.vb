@@ -9,18 +9,20 @@ Partial Public Class Designer_DeleteRecord
     Inherits System.Web.UI.Page
 
     Protected Sub btnYes_Click(sender As Object, e As EventArgs) Handles btnYes.Click
-        ' The page that opens this dialog must first put both the table and the chosen record into
+        ' The page that opens this dialog must first put both the table and the chosen records into
         ' session.
         Dim designs As DRARAVAN.CustomTable = CType(Session("DeleteTable"), DRARAVAN.CustomTable)
-        Dim objInfo As Act.Framework.CustomEntities.CustomSubEntity
-        objInfo = CType(Session("DeleteRecord"), Act.Framework.CustomEntities.CustomSubEntity)
+        Dim objInfo As List(Of Act.Framework.CustomEntities.CustomSubEntity)
+        objInfo = CType(Session("DeleteRecord"), List(Of Act.Framework.CustomEntities.CustomSubEntity))
         Try
-            designs.DeleteRow(objInfo)
+            For Each Record As Act.Framework.CustomEntities.CustomSubEntity In objInfo
+                designs.DeleteRow(Record)
+            Next
         Catch Ex As Exception
             Me.Response.Write(Server.HtmlEncode("Error deleting record: " & Ex.ToString))
             Return
         End Try
-        ' The window closes only after DeleteRow succeeds.
+        ' The window closes only after every DeleteRow succeeds.
         ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "Close", "<script language='javascript'> window.close();</script>", False)
     End Sub
 

@@ -593,6 +593,7 @@ Public Class Designer_Grid
 
     Protected Sub imgDelete_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imgDelete.Click
         'for all selected items
+        Dim Records As New List(Of CustomSubEntity)
 
         For Each row As UltraGridRow In grdData.Rows
             If row.Selected = True Then
@@ -603,10 +604,11 @@ Public Class Designer_Grid
                     Dim SubEntity As CustomSubEntity = Relationship.ChildTable.Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(row.Cells(0).Text)})(0)
                     If Not SubEntity Is Nothing Then
                         ' The delete itself is done by DeleteRecord.aspx, which is handed the
-                        ' table and record through these session entries. The script reloads the
-                        ' page once the dialog closes.
+                        ' table and the selected records through these session entries. The
+                        ' script reloads the page once the dialog closes.
                         Session("DeleteTable") = Relationship.ChildTable
-                        Session("DeleteRecord") = SubEntity
+                        Records.Add(SubEntity)
+                        Session("DeleteRecord") = Records
                         Dim scriptString As String
                         Dim winUrl, winName As String
 
@@ -621,7 +623,8 @@ Public Class Designer_Grid
                     Dim SubEntity As CustomSubEntity = Table.Manager.GetCustomEntitiesByID(Nothing, New Guid() {New Guid(row.Cells(0).Text)})(0)
                     If Not SubEntity Is Nothing Then
                         Session("DeleteTable") = Table
-                        Session("DeleteRecord") = SubEntity
+                        Records.Add(SubEntity)
+                        Session("DeleteRecord") = Records
                         Dim scriptString As String
                         Dim winUrl, winName As String
 

@@ -100,11 +100,13 @@ Public Class DesignerWebTests
     End Sub
 
     <Fact>
-    Public Sub ASelectedProjectIsKeptAtNoAndDeletedAtYesAndTheDialogCloses()
+    Public Sub TheSelectedProjectsAreKeptAtNoAndDeletedAtYesAndTheDialogCloses()
         Site.AddProject("Old Shed", "Laura Chen")
+        Site.AddProject("Old Barn", "Laura Chen")
         Dim b As New Browser(Site)
         b.Open(List)
-        b.Click("imgDelete", Fields(b.InputName("grdData$sel"), b.Row("Old Shed")))
+        ' Both rows ticked (the browser posts the two check boxes' values).
+        b.Click("imgDelete", Fields(b.InputName("grdData$sel"), b.Row("Old Shed") & "," & b.Row("Old Barn")))
         Assert.Equal("designer/DeleteRecord.aspx", b.Opened)
         b.Open(b.Opened)
         b.Click("No")
@@ -114,7 +116,8 @@ Public Class DesignerWebTests
         b.Click("Yes")
         Assert.Contains("window.close()", b.Html)
         Assert.Empty(Site.ProjectIDs("Old Shed"))
-        Assert.DoesNotContain("Old Shed", b.Open(List))
+        Assert.Empty(Site.ProjectIDs("Old Barn"))
+        Assert.DoesNotContain("Old ", b.Open(List))
     End Sub
 
     <Fact>
