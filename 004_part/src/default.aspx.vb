@@ -58,7 +58,7 @@ Partial Class _Default
 
             rel = Globals.MetaDataManager.GetRelationship(sEntity)
 
-            Me.Title = sTable
+            Me.Title = Server.HtmlEncode(sTable)
 
             CurrentContactID = CType(ACTSessionManager.ACTSession("CurrentContactID"), String)
             CurrentCompanyID = CType(ACTSessionManager.ACTSession("CurrentCompanyID"), String)

@@ -33,6 +33,8 @@ Public Class DesignerWebTests
         Assert.Contains("Harbor Remodel", html)
         Assert.Contains("Dock Lights", html)
         Assert.DoesNotContain("Trade Show Booth", html)
+        ' The title shows the table name as given, its markup characters too.
+        Assert.Matches("<title>\s*R&amp;D\s*</title>", New Browser(Site).Open("designer/default.aspx?Table=R%26D"))
     End Sub
 
     <Fact>
