@@ -388,9 +388,10 @@ Public Class Designer_Grid
 
                 Next
 
-                ' The DataSet lives in session under DataSource1. RefreshDataGrid binds from there
-                ' for paging, sorting and the grid's own data requests.
-                Session("DataSource1") = ds
+                ' The DataSet lives in session under DataSource1 and this grid's UniqueID, so the
+                ' grids of one page keep their own. RefreshDataGrid binds from there for paging,
+                ' sorting and the grid's own data requests.
+                Session("DataSource1" & UniqueID) = ds
             ElseIf MEL IsNot Nothing Then
                 Select Case ShowType
                     Case ShowTypes.Contacts
@@ -423,16 +424,16 @@ Public Class Designer_Grid
 
                 End Select
 
-                Session("DataSource1") = ds
+                Session("DataSource1" & UniqueID) = ds
             Else
                 ' With neither a custom row list nor a lookup result, for example a picker with an
                 ' empty search, the grid binds to nothing.
-                Session("DataSource1") = Nothing
+                Session("DataSource1" & UniqueID) = Nothing
             End If
 
         Catch ex As Exception
-            ' Any failure is only logged. Session("DataSource1") is then not reassigned, so the
-            ' grid keeps binding to the previous DataSet.
+            ' Any failure is only logged. The grid's DataSource1 entry is then not reassigned, so
+            ' the grid keeps binding to the previous DataSet.
             Log.WriteToLog("Error loading Grid.  ", ex)
         End Try
 
@@ -441,7 +442,7 @@ Public Class Designer_Grid
 #End Region
 
     Private Sub RefreshDataGrid()
-        grdData.DataSource = Session("DataSource1")
+        grdData.DataSource = Session("DataSource1" & UniqueID)
         grdData.DataBind()
         ' The data key and hidden first column are set after binding, once the grid has built its
         ' columns from the DataTable.

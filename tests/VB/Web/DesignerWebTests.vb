@@ -52,7 +52,9 @@ Public Class DesignerWebTests
         b.Open(b.Opened)
         Assert.Contains("<td>Key Accounts Budget</td>", b.Html)
         Assert.Contains("<td>Key Accounts Agreed</td>", b.Html)
-        ' The first grid is the agenda's.
+        ' The first grid is the agenda's, sorted too.
+        Dim grid As String = b.InputName("grdData$sel").Replace("$sel", "")
+        Assert.Contains("<td>Key Accounts Budget</td>", b.Post(New Dictionary(Of String, String) From {{"__EVENTTARGET", grid}, {"__EVENTARGUMENT", "sort:1"}}))
         b.DoubleClick("Key Accounts Budget")
         Assert.StartsWith("designer/SubEntityForm.aspx?Table=Agenda&", b.Opened)
     End Sub
