@@ -413,7 +413,7 @@ Public Class ACTField
                     Case FieldDataType.DateTime
                         Return IField.DataTypes.Date_Period
                     Case FieldDataType.Boolean
-                        Return IField.DataTypes.Date_Year
+                        Return IField.DataTypes.Boolean
                     Case FieldDataType.Text
                         Return IField.DataTypes.Text
                     Case Else

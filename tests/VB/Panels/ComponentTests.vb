@@ -127,4 +127,15 @@ Public Class ComponentTests
         Assert.Equal("David Miller|Laura Chen", String.Join("|", DemoDashboard.Column(List, "Contact").OrderBy(Function(s) s)))
     End Sub
 
+    ''' <summary>A yes/no field (the contact's Private) is a Boolean field, and the list shows it as check boxes.</summary>
+    <Fact>
+    Public Sub AYesNoFieldIsListedAsCheckBoxes()
+        Dim YesNo As IField = ACTComponentController.GetField(ACTGlobals.ComponentTypes.Contact, ACTComponentController.FieldNameType.DisplayName, "Private")
+        Assert.Equal(IField.DataTypes.Boolean, YesNo.DataType)
+        Dim List As New ACTUltraListControl With {.Columns = New ArrayList From {New ListColumn(YesNo, 60)}}
+        DemoDashboard.Show(New ContactByGroupInfo With {.GroupID = "30000000-0000-0000-0000-000000000001"}, List)
+        Dim Grid As Infragistics.Win.UltraWinGrid.UltraGrid = List.Controls.OfType(Of Infragistics.Win.UltraWinGrid.UltraGrid).Single
+        Assert.Equal(Infragistics.Win.UltraWinGrid.ColumnStyle.CheckBox, Grid.DisplayLayout.Bands(0).Columns.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridColumn).Single(Function(c) c.Header.Caption = "Private").Style)
+    End Sub
+
 End Class
