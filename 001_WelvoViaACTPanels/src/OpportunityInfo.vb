@@ -204,8 +204,8 @@ Public Class OpportunityInfo
         ' the Opportunity element.
         MyBase.InnerDeserialize(reader)
         Logging.WriteBeginDeserializationLoopToLog()
-        ' Reads node by node until the closing Opportunity element. Unknown elements are
-        ' skipped.
+        ' Reads node by node until the closing Opportunity element, or the Opportunity element
+        ' itself when it is empty (saved without a process). Unknown elements are skipped.
         Do
             reader.Read()
             Logging.WriteReaderToLog(reader)
@@ -243,7 +243,7 @@ Public Class OpportunityInfo
                 End Select
                 Logging.WriteEndElementToLog(reader)
             End If
-        Loop Until reader.NodeType = Xml.XmlNodeType.EndElement AndAlso reader.LocalName = "Opportunity"
+        Loop Until (reader.NodeType = Xml.XmlNodeType.EndElement OrElse reader.IsEmptyElement) AndAlso reader.LocalName = "Opportunity"
         Logging.WriteEndDeserializationLoopToLog()
     End Sub
 
