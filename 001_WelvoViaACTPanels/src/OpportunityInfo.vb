@@ -317,7 +317,7 @@ Public Class OpportunityInfo
             Dim fdUserID As DBFieldDescriptor = Globals.ACTApp.Opportunities.GetFieldDescriptor(OpportunityField.ManagerName)
             ' An empty process, stage list or user list adds no criterion, so that dimension
             ' is not filtered.
-            If Process.Length <> 0 Then _FilterCriteria.Add(New ComparisonFilterCriteria(fdProcess, ComparisonFilterCriteria.Operation.Equal, Process))
+            If Process <> "" Then _FilterCriteria.Add(New ComparisonFilterCriteria(fdProcess, ComparisonFilterCriteria.Operation.Equal, Process))
             If Stages.Length <> 0 Then _FilterCriteria.Add(New InFilterCriteria(fdStage, Stages))
             ' Record managers are matched by name, the same key that the KPI totals use.
             If UserNames.Length <> 0 Then _FilterCriteria.Add(New InFilterCriteria(fdUserID, UserNames))

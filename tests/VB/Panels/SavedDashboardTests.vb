@@ -108,6 +108,28 @@ Public Class SavedDashboardTests
         Second.FindForm.Close()
     End Sub
 
+    ''' <summary>
+    ''' An Opportunity panel's component saved with no process (its Opportunity element is then
+    ''' empty) is read back, written indented as a saved dashboard is, and lists the opportunities
+    ''' of every process. It is read on a thread of its own, so that a read that never ends fails
+    ''' the test instead of hanging the run.
+    ''' </summary>
+    <Fact>
+    Public Sub AnOpportunityComponentSavedWithoutAProcessIsReadBackAndListsEveryProcess()
+        Dim sw As New StringWriter
+        Using xw As Xml.XmlWriter = Xml.XmlWriter.Create(sw, New Xml.XmlWriterSettings With {.Indent = True})
+            Dim NoProcess As New OpportunityInfo With {.UserNames = {"Admin User", "Maria Lopez", "Sam Carter"}, .ShowOpen = True, .ShowWon = True, .ShowLost = True, .DateFrom = "Last 60 Days"}
+            NoProcess.Serialize(xw)
+        End Using
+        Dim Restored As New OpportunityInfo
+        Dim Reader As Xml.XmlReader = Xml.XmlReader.Create(New StringReader(sw.ToString))
+        Reader.MoveToContent()
+        Assert.True(Task.Run(Sub() Restored.Deserialize(Reader)).Wait(TimeSpan.FromSeconds(30)))
+        Dim List As New ACTUltraListControl
+        DemoDashboard.Show(Restored, List)
+        Assert.Equal("Close|Present|Propose", String.Join("|", DemoDashboard.Column(List, "Stage").OrderBy(Function(s) s)))
+    End Sub
+
     ''' <summary>A second dashboard, in its window as the program shows it, opens the saved file.</summary>
     Private Shared Function Reopen(ByVal Saved As String) As Dashboard
         Dim Host As New Form With {.Width = 1000, .Height = 900}
