@@ -637,15 +637,15 @@ Public Class OpportunityInfo
         For Each oCurrentOpportunity As Opportunity In Components
             Dim myManagerName As String = oCurrentOpportunity.ManagerName
             If myUsers.ContainsKey(myManagerName) Then
-                ' Any status other than Won is counted in the lost tally, including open
-                ' opportunities when they are loaded.
+                ' Only won and lost opportunities are tallied; open ones, when they are loaded,
+                ' are left out of the ratio.
                 If oCurrentOpportunity.Status = OpportunityStatus.Won Then
                     If dWon.ContainsKey(myManagerName) = False Then
                         dWon.Add(myManagerName, 1)
                     Else
                         dWon(myManagerName) += 1
                     End If
-                Else
+                ElseIf oCurrentOpportunity.Status = OpportunityStatus.Lost Then
                     If dLost.ContainsKey(myManagerName) = False Then
                         dLost.Add(myManagerName, 1)
                     Else

@@ -27,7 +27,8 @@ Public Class StyleTests
         Dim KPI As New ACTUltraKPI
         KPI.KPIs = Opportunities.KPIs.Where(Function(k) {"# of Opps", "$ Won Opps", "$ Weighted Open Opps", "Winning Ratio"}.Contains(k.Name)).ToList
         DemoDashboard.Show(Opportunities, KPI)
-        Assert.Equal("Admin User 0 0 0 0; Maria Lopez 2 15000 9720 50; Sam Carter 1 0 0 0", DemoDashboard.KPITable(KPI))
+        ' Maria's open opportunity is left out of her winning ratio: one won, none lost.
+        Assert.Equal("Admin User 0 0 0 0; Maria Lopez 2 15000 9720 100; Sam Carter 1 0 0 0", DemoDashboard.KPITable(KPI))
     End Sub
 
     <Fact>
