@@ -456,8 +456,8 @@ Public Class OpportunityQueryInfo
         Return New KPI.KPIReturnSet(returnGroups)
     End Function
     ''' <summary>
-    ''' Gives won / (won + not won) * 100 per manager. Open opportunities count on the not-won
-    ''' side. For example, 3 won, 1 lost and 2 open give 3 / 6 * 100 = 50.
+    ''' Gives won / (won + lost) * 100 per manager. Open opportunities are left out. For
+    ''' example, 3 won, 1 lost and 2 open give 3 / 4 * 100 = 75.
     ''' </summary>
     Private Function KPIWinningRatio(ByVal sender As Object, ByVal e As KPI.KPIEventHandlerEventArgs) As KPI.KPIReturnSet
         Dim returnGroups As System.Collections.Generic.Dictionary(Of String, Double) = New System.Collections.Generic.Dictionary(Of String, Double)
@@ -491,7 +491,7 @@ Public Class OpportunityQueryInfo
                     Else
                         Won(managerName) += 1
                     End If
-                Else
+                ElseIf o.Status = Act.Framework.Opportunities.OpportunityStatus.Lost Then
                     If Lost.ContainsKey(managerName) = False Then
                         Lost.Add(managerName, 1)
                     Else
@@ -505,8 +505,8 @@ Public Class OpportunityQueryInfo
 
         For Each key As String In Won.Keys
             ' Won and Lost always hold the same keys, so Lost(key) exists for each key read
-            ' here.
-            returnGroups(key) = (Won(key) / (Won(key) + Lost(key))) * 100
+            ' here. A manager with only open opportunities keeps a ratio of 0.
+            If Won(key) + Lost(key) > 0 Then returnGroups(key) = (Won(key) / (Won(key) + Lost(key))) * 100
         Next
 
         Return New KPI.KPIReturnSet(returnGroups)

@@ -29,6 +29,11 @@ Public Class StyleTests
         DemoDashboard.Show(Opportunities, KPI)
         ' Maria's open opportunity is left out of her winning ratio: one won, none lost.
         Assert.Equal("Admin User 0 0 0 0; Maria Lopez 2 15000 9720 100; Sam Carter 1 0 0 0", DemoDashboard.KPITable(KPI))
+        Dim Query As IDataComponent = ComponentTests.Saved(New OpportunityQueryInfo, "OpportunityQuery", ComponentTests.Line("OPPORTUNITY", "Opportunity Name", Act.Framework.Lookups.OperatorEnum.ContainsData, Nothing))
+        KPI = New ACTUltraKPI
+        KPI.KPIs = Query.KPIs.Where(Function(k) k.Name = "Winning Ratio").ToList
+        DemoDashboard.Show(Query, KPI)
+        Assert.Equal("Maria Lopez 100; Sam Carter 0", DemoDashboard.KPITable(KPI))
     End Sub
 
     <Fact>
