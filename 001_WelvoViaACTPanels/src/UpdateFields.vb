@@ -329,8 +329,9 @@ Public Class UpdateFields
                             ElseIf Me.optCharRemove.Checked Then
                                 Dim val As String = GetSelectedField.GetValue(Obj)
                                 ' Removes every occurrence of the text, not just the first, and
-                                ' the match is case-sensitive.
-                                Dim newval As String = val.Replace(Me.txtCharText.Text, "")
+                                ' the match is case-sensitive. An empty field stays empty and an
+                                ' empty text removes nothing.
+                                Dim newval As String = Replace(val, Me.txtCharText.Text, "")
                                 GetSelectedField.SetValue(Obj, newval)
                             End If
                         End If

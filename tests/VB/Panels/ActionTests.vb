@@ -244,6 +244,14 @@ Public Class ActionTests
             RightClick(Style, "Regarding", "Update Fields", "Licence quote (sent)")
         End Using
         Assert.Equal({"Delivery schedule (sent)", "Licence quote", "Quarterly review"}, Regardings.Where(Function(r) r <> "Send price list"))
+        ' Remove with no text typed removes nothing.
+        Using d As New DialogDriver(Fields("Regarding", Sub(f)
+                                                            Find(Of RadioButton)(f, "optCharRemove").Checked = True
+                                                            Find(Of ComboBox)(f, "txtCharText").Text = ""
+                                                        End Sub))
+            RightClick(Style, "Regarding", "Update Fields", "Delivery schedule (sent)")
+        End Using
+        Assert.Equal({"Delivery schedule (sent)", "Licence quote", "Quarterly review"}, Regardings.Where(Function(r) r <> "Send price list"))
     End Sub
 
     ''' <summary>Record manager, stage and status: from an opportunity list, an opportunity query and a product list.</summary>
