@@ -230,27 +230,21 @@ Public Class ActionTests
     <Fact>
     Public Sub TextIsAddedToAndRemovedFromTheSelectedRecordsOnly()
         Dim Style As ACTUltraListControl = List(New HistoryInfo With {.UserNames = Everyone, .Types = {"Call Completed", "Meeting Held", "E-mail Sent"}, .DateFrom = "Last 90 Days"})
-        Using d As New DialogDriver(Fields("Regarding", Sub(f)
-                                                            Find(Of RadioButton)(f, "optCharAdd").Checked = True
-                                                            Find(Of ComboBox)(f, "txtCharText").Text = " (sent)"
-                                                        End Sub))
-            RightClick(Style, "Regarding", "Update Fields", "Delivery schedule", "Licence quote")
-        End Using
+        ' Update Fields on the Regarding of the rows: the option chosen and the text typed.
+        Dim Update = Sub(Choice As String, Text As String, Rows As String())
+                         Using d As New DialogDriver(Fields("Regarding", Sub(f)
+                                                                             Find(Of RadioButton)(f, Choice).Checked = True
+                                                                             Find(Of ComboBox)(f, "txtCharText").Text = Text
+                                                                         End Sub))
+                             RightClick(Style, "Regarding", "Update Fields", Rows)
+                         End Using
+                     End Sub
+        Update("optCharAdd", " (sent)", {"Delivery schedule", "Licence quote"})
         Assert.Equal({"Delivery schedule (sent)", "Licence quote (sent)", "Quarterly review"}, Regardings.Where(Function(r) r <> "Send price list"))
-        Using d As New DialogDriver(Fields("Regarding", Sub(f)
-                                                            Find(Of RadioButton)(f, "optCharRemove").Checked = True
-                                                            Find(Of ComboBox)(f, "txtCharText").Text = " (sent)"
-                                                        End Sub))
-            RightClick(Style, "Regarding", "Update Fields", "Licence quote (sent)")
-        End Using
+        Update("optCharRemove", " (sent)", {"Licence quote (sent)"})
         Assert.Equal({"Delivery schedule (sent)", "Licence quote", "Quarterly review"}, Regardings.Where(Function(r) r <> "Send price list"))
         ' Remove with no text typed removes nothing.
-        Using d As New DialogDriver(Fields("Regarding", Sub(f)
-                                                            Find(Of RadioButton)(f, "optCharRemove").Checked = True
-                                                            Find(Of ComboBox)(f, "txtCharText").Text = ""
-                                                        End Sub))
-            RightClick(Style, "Regarding", "Update Fields", "Delivery schedule (sent)")
-        End Using
+        Update("optCharRemove", "", {"Delivery schedule (sent)"})
         Assert.Equal({"Delivery schedule (sent)", "Licence quote", "Quarterly review"}, Regardings.Where(Function(r) r <> "Send price list"))
     End Sub
 
