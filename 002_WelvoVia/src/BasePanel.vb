@@ -442,6 +442,7 @@ Public Class BasePanel
         ' A request that arrives while a refresh is running is dropped, not queued.
         If Not Refreshing Then
             Refreshing = True
+            KeyRetries = 0
             DoRefreshDisplay = RefreshDisplay
             ' The display is hidden for the whole refresh and shown again in the Finally of
             ' RefreshDisplayThread, even when the redraw throws.
@@ -461,16 +462,17 @@ Public Class BasePanel
             PostRefreshData()
         Catch ex As Exception
             ' An error whose message, or any inner exception's message, contains "KEY" in any case
-            ' is retried. Rnd() is in [0, 1), so the wait is 500 ms to under 2500 ms.
-            If UCase(ex.Message).IndexOf("KEY") <> -1 Then
-                'try again until is actually works
+            ' is retried, up to MaxKeyRetries times in one refresh; after that it ends the refresh
+            ' as other errors do. Rnd() is in [0, 1), so the wait is 500 ms to under 2500 ms.
+            If UCase(ex.Message).IndexOf("KEY") <> -1 AndAlso KeyRetries < MaxKeyRetries Then
+                KeyRetries += 1
                 System.Threading.Thread.Sleep(Rnd() * 2000 + 500)
                 StartRefreshData()
             Else
                 Do Until ex.InnerException Is Nothing
                     ex = ex.InnerException
-                    If UCase(ex.Message).IndexOf("KEY") <> -1 Then
-                        'try again until is actually works
+                    If UCase(ex.Message).IndexOf("KEY") <> -1 AndAlso KeyRetries < MaxKeyRetries Then
+                        KeyRetries += 1
                         System.Threading.Thread.Sleep(Rnd() * 2000 + 500)
                         StartRefreshData()
                         Return
@@ -485,6 +487,9 @@ Public Class BasePanel
             End If
         End Try
     End Sub
+
+    Private Const MaxKeyRetries As Integer = 3
+    Private KeyRetries As Integer
 
     Private RefreshDataThread As New RefreshDataDelegate(AddressOf StartRefreshData)
     Private Delegate Sub RefreshDataDelegate()

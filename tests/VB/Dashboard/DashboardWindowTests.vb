@@ -213,6 +213,26 @@ Public Class DashboardWindowTests
         Assert.Equal("(3)", Companies.RightHeaderText.TrimEnd())
     End Sub
 
+    ''' <summary>A panel whose data fails on every try with a missing key.</summary>
+    Private Class KeyErrorPanel
+        Inherits BasePanel
+        Public Tries As Integer
+        Protected Overrides Sub RefreshData()
+            Tries += 1
+            Dim Owners As New Dictionary(Of String, String)
+            Dim Owner As String = Owners("Owner")
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub APanelWhoseDataKeepsFailingOnAKeyIsTriedThreeTimesMoreThenEndsItsRefresh()
+        Dim Panel As New KeyErrorPanel
+        Window.Controls.Add(Panel)
+        Panel.BeginRefreshData(True)
+        Assert.True(DialogDriver.WaitFor(Function() Not Panel.Refreshing))
+        Assert.Equal(4, Panel.Tries)
+    End Sub
+
     <Fact>
     Public Sub AScheduledRunWritesTheNamedDashboardAndExits()
         ' New asks whether to save the current dashboard, then starts the Panel Wizard on its one panel.
