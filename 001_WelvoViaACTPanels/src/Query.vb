@@ -12,7 +12,7 @@ Namespace Global.Act.WelvoVia.QueryFramework
 
         ''' <summary>
         ''' Rebuilds the criteria from the saved lookup text; whatever comes before its first "&lt;"
-        ''' (the byte-order mark read as ASCII) is skipped.
+        ''' (the byte-order mark) is skipped.
         ''' </summary>
         Public Shared Function LoadFromXML(ByVal ACTApp As ActFramework, ByVal XML As String) As Criteria()
             Dim Result As New List(Of Criteria)

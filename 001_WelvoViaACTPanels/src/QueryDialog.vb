@@ -302,8 +302,8 @@ Public Class QueryDialog
         Dim M As New MemoryStream
         Me.ACTApp.Lookups.SaveLookupCriteria(Criterias, M)
         Dim Buffer() As Byte = M.ToArray
-        ' ASCII decoding turns any byte above 127 into '?'.
-        Dim s As String = System.Text.Encoding.ASCII.GetString(Buffer)
+        ' UTF-8 decoding keeps every character; the byte-order mark stays as the first one.
+        Dim s As String = System.Text.Encoding.UTF8.GetString(Buffer)
         Return s
     End Function
 

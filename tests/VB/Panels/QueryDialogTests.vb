@@ -74,6 +74,7 @@ Public Class QueryDialogTests
                                             AddLine(f, "City", "Equal To", "Boston", "And")
                                             AddLine(f, "City", "Equal To", "Austin", "Or")
                                             AddLine(f, "Create Date", "On Or After", "Last 30 Days", "And")
+                                            AddLine(f, "City", "Not Equal To", "Zürich", "And")
                                             LineMenu(f, 0, "mnuAddlp")
                                             LineMenu(f, 1, "mnuAddrp")
                                             ActionTests.Find(Of Button)(f, "btnPreview").PerformClick()
@@ -105,7 +106,7 @@ Public Class QueryDialogTests
             Assert.Equal(Preview, DemoDashboard.Column(Assert.IsType(Of ACTUltraListControl)(Restored.DisplayStyle), "Contact").OrderBy(Function(s) s).ToArray)
 
             ' Its preferences open on the same lines.
-            Assert.Equal({"( Contact City EqualTo Boston Or", "Contact City EqualTo Austin ) And", "Contact Create Date OnOrAfter Last_30_Days None"}, SavedLines(Restored))
+            Assert.Equal({"( Contact City EqualTo Boston Or", "Contact City EqualTo Austin ) And", "Contact Create Date OnOrAfter Last_30_Days And", "Contact City NotEqualTo Zürich None"}, SavedLines(Restored))
         Finally
             If Settings Is Nothing Then File.Delete(WelvoVia.Globals.GlobalSettingsPath) Else File.WriteAllText(WelvoVia.Globals.GlobalSettingsPath, Settings)
             File.Delete(Saved)
