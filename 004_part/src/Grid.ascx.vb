@@ -142,11 +142,13 @@ Public Class Designer_Grid
         ACTApp = DRARAVAN.Globals.ACTApp
         ReturnAction = Request.QueryString("ReturnAction")
 
-        ' The search controls start hidden on every request. LoadDataSource shows them again in
-        ' picker modes, but only on requests where it runs.
-        txtSearchText.Visible = False
-        btnSearch.Visible = False
-        Filter.Visible = False
+        ' The search controls start hidden on the first request. LoadDataSource shows them in
+        ' picker modes, and the view state keeps them shown on postbacks where it does not run.
+        If Not IsPostBack Then
+            txtSearchText.Visible = False
+            btnSearch.Visible = False
+            Filter.Visible = False
+        End If
 
         ' Temp fix for the enter key
         '--------------------------------------------------------------------------------

@@ -164,6 +164,10 @@ Public Class DesignerWebTests
         b.Click("btnSearch", Fields(b.InputName("txtSearchText"), "David%"))
         Assert.Contains("David Miller", b.Html)
         Assert.DoesNotContain("Laura Chen", b.Html)
+        ' Sorted, the picker keeps its search box.
+        Dim sort As Dictionary(Of String, String) = Fields("__EVENTTARGET", b.InputName("grdData$sel").Replace("$sel", ""))
+        sort("__EVENTARGUMENT") = "sort:1"
+        Assert.Contains("txtSearchText", b.Post(sort))
         b.DoubleClick("David Miller")
         Assert.Contains("window.close()", b.Html)
         Assert.Contains("value=""David Miller"" readonly", b.Open(form))
