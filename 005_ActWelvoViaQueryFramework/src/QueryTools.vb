@@ -130,6 +130,7 @@ Public Class QueryTools
 
         Dim QueryTables As List(Of QueryTable) = GetQueryTablesFromSQL(QueryEngine, SQL)
 
+        SQL = UCase(SQL)
         Dim SelectFields As String = Trim(SQL.Substring(0, SQL.IndexOf(" FROM ")).Replace("SELECT", "").Replace("DISTINCT", "").ToUpper)
 
         Dim SQLFrom As String = Trim(SQL.Substring(SQL.IndexOf(" FROM ")))

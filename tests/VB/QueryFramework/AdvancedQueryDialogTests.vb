@@ -18,8 +18,8 @@ Public Class AdvancedQueryDialogTests
         Return CType(dialog.Controls.Find(name, True)(0), T)
     End Function
 
-    Private Function ShowWithLine(ByVal Line As QueryItem) As AdvancedQuery
-        Dim contacts As New BaseQuery With {.Name = "Contacts", .QuerySQL = "SELECT CONTACT.* FROM CONTACT", .FinalSQL = "SELECT CONTACT.* FROM CONTACT"}
+    Private Function ShowWithLine(ByVal Line As QueryItem, Optional ByVal SQL As String = "SELECT CONTACT.* FROM CONTACT") As AdvancedQuery
+        Dim contacts As New BaseQuery With {.Name = "Contacts", .QuerySQL = SQL, .FinalSQL = SQL}
         Demo.Engine.BaseQueries.Add(contacts)
         Dim dialog As New AdvancedQuery(Demo.Engine)
         dialog.Show()
@@ -28,13 +28,16 @@ Public Class AdvancedQueryDialogTests
         Return dialog
     End Function
 
-    <Fact>
-    Public Sub PreviewShowsTheRecordsOfTheChosenBaseQueryAndLines()
-        Using dialog As AdvancedQuery = ShowWithLine(Demo.Line("CONTACT", "ID/Status", "Equals", "Prospect"))
+    <Theory>
+    <InlineData("SELECT CONTACT.* FROM CONTACT")>
+    <InlineData("select contact.* from contact")>
+    Public Sub PreviewShowsTheRecordsOfTheChosenBaseQueryAndLines(ByVal SQL As String)
+        Using dialog As AdvancedQuery = ShowWithLine(Demo.Line("CONTACT", "ID/Status", "Equals", "Prospect"), SQL), driver As New DialogDriver()
             Dim results As UltraGrid = Find(Of UltraGrid)(dialog, "grdResults")
 
             Find(Of Button)(dialog, "btnPreview2").PerformClick()
 
+            Assert.Empty(driver.Messages)
             Assert.True(DialogDriver.WaitFor(Function() results.DataSource IsNot Nothing))
             Dim names As New List(Of String)
             For Each row As DataRow In CType(results.DataSource, DataTable).Rows
