@@ -784,8 +784,9 @@ Public Class SchemaImportHelper
                 MetaField.FieldType = MetaDataManager.FieldDataTypes.Character
         End Select
 
-        If MetaField.FieldType = MetaDataManager.FieldDataTypes.Phone Then
-            'Phone fields are created through a phone template for the record type.
+        If MetaField.FieldType = MetaDataManager.FieldDataTypes.Phone AndAlso MetaField.EntityType <> MetaDataManager.EntityTypes.CustomEntity Then
+            'Phone fields are created through a phone template for the record type. A custom table's
+            ' phone field has no record type, and its table adds it below as any other field.
             Dim fieldname As String = MetaField.FieldDisplayName
             ' The phone template adds " Phone" to the name itself. For example, "Mobile Phone"
             ' becomes template "Mobile", and the field is looked up as "Mobile Phone". A bare "

@@ -364,6 +364,7 @@ Namespace Act.Framework.ComponentModel
                     Case "Yes/No" : Return FieldDataType.Boolean
                     Case "Memo" : Return FieldDataType.Memo
                     Case "URL" : Return FieldDataType.URL
+                    Case "Phone" : Return FieldDataType.Phone
                     Case Else : Return FieldDataType.Character
                 End Select
             End Get

@@ -27,7 +27,10 @@ Public Class SchemaTests
             Dim tables, fields, relationships As String
             Using s As New DesignerSession
                 s.LogOn("Maria", "manager", "Standard")
-                ImportTests.MakeProjects(s)
+                Dim projects As CustomTable = ImportTests.MakeProjects(s)
+                Dim phone As Act.Framework.Database.FieldDescriptor = projects.AddField("Site Phone", "Site Phone", "Site Phone", Act.Framework.Database.FieldDataType.Phone, False)
+                s.App.ActFramework.Fields.Save(phone)
+                projects.AddFieldToList(phone)
                 Dim wg As String = s.App.ActFramework.SupplementalFileManager.Workgroup.Path
                 IO.File.WriteAllText(Path.Combine(wg, "Layouts", "Projects.cly"), "<Layout>Projects Caf" & ChrW(233) & "</Layout>")
                 IO.File.WriteAllText(Path.Combine(wg, "Templates", "Projects Letter.adtd"), "Dear {Contact}")
@@ -44,6 +47,7 @@ Public Class SchemaTests
                 Dim mm As MetaDataManager = CType(s.MetadataManager, MetaDataManager)
                 tables = Describe(mm, fields, relationships)
                 Assert.Contains("Projects.Status", fields)
+                Assert.Contains("Projects.Site Phone:Phone", fields)
                 Assert.Contains("Project Owner:Contact>", relationships)
             End Using
             Assert.Contains("<Table Name=""Projects""", IO.File.ReadAllText(file))
