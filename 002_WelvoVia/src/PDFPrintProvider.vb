@@ -121,7 +121,7 @@ Public Class PDFPrintProvider
 
                 Application.DoEvents()
 
-                PDF.PDFPAGE_Size = PDFCreatorPilot3Lib.TxPDFPageSize.TxPDFP_A4
+                PDF.PDFPAGE_Size = PDFCreatorPilot3Lib.TxPDFPageSize.TxPDFP_Letter
                 If Me.PrintOptions.IsLandscape Then
                     PDF.PDFPAGE_Orientation = PDFCreatorPilot3Lib.TxPDFPageOrientation.TxPDFO_Landscape
                 Else

@@ -8,6 +8,7 @@ Namespace PDFCreatorPilot3Lib
 
     Public Enum TxPDFPageSize
         TxPDFP_A4
+        TxPDFP_Letter
     End Enum
 
     Public Enum TxPDFPageOrientation
@@ -24,6 +25,7 @@ Namespace PDFCreatorPilot3Lib
         Public Property AutoLaunch As Boolean
 
         Private Class Page
+            Public Size As TxPDFPageSize
             Public Orientation As TxPDFPageOrientation
             ' Image index and the place it is shown at, in points from the top left.
             Public Shows As New List(Of Tuple(Of Integer, RectangleF))
@@ -49,6 +51,13 @@ Namespace PDFCreatorPilot3Lib
         End Sub
 
         Public Property PDFPAGE_Size As TxPDFPageSize
+            Get
+                Return Pages(Pages.Count - 1).Size
+            End Get
+            Set(ByVal value As TxPDFPageSize)
+                Pages(Pages.Count - 1).Size = value
+            End Set
+        End Property
 
         Public Property PDFPAGE_Orientation As TxPDFPageOrientation
             Get
@@ -59,16 +68,21 @@ Namespace PDFCreatorPilot3Lib
             End Set
         End Property
 
-        ''' <summary>A4 in points, turned for landscape.</summary>
+        ''' <summary>The page's size in points (A4 or Letter), turned for landscape.</summary>
+        Private Shared Function Points(ByVal Page As Page) As Size
+            Dim s As Size = If(Page.Size = TxPDFPageSize.TxPDFP_Letter, New Size(612, 792), New Size(595, 842))
+            Return If(Page.Orientation = TxPDFPageOrientation.TxPDFO_Landscape, New Size(s.Height, s.Width), s)
+        End Function
+
         Public ReadOnly Property PDFPAGE_Width As Integer
             Get
-                Return If(PDFPAGE_Orientation = TxPDFPageOrientation.TxPDFO_Landscape, 842, 595)
+                Return Points(Pages(Pages.Count - 1)).Width
             End Get
         End Property
 
         Public ReadOnly Property PDFPAGE_Height As Integer
             Get
-                Return If(PDFPAGE_Orientation = TxPDFPageOrientation.TxPDFO_Landscape, 595, 842)
+                Return Points(Pages(Pages.Count - 1)).Height
             End Get
         End Property
 
@@ -116,8 +130,8 @@ Namespace PDFCreatorPilot3Lib
                 Put(vbLf & "endstream" & vbLf & "endobj" & vbLf)
             Next
             For p As Integer = 0 To Pages.Count - 1
-                Dim w As Integer = If(Pages(p).Orientation = TxPDFPageOrientation.TxPDFO_Landscape, 842, 595)
-                Dim h As Integer = 842 + 595 - w
+                Dim w As Integer = Points(Pages(p)).Width
+                Dim h As Integer = Points(Pages(p)).Height
                 Dim content As New StringBuilder, images As New StringBuilder
                 For Each show In Pages(p).Shows
                     Dim r As RectangleF = show.Item2
